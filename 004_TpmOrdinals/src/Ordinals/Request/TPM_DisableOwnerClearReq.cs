@@ -1,0 +1,26 @@
+using TpmOrdinals.Utils;
+using TpmOrdinals.DataType;
+
+namespace TpmOrdinals.Ordinals.Request
+{
+	/// <summary>
+	/// Owner-authorized request; its only parameter area is the auth1 trailer.
+	/// </summary>
+	public class TPM_DisableOwnerClearReq : TPM_ORD_REQ_AUTH1
+	{
+		public TPM_DisableOwnerClearReq()
+		{
+			_ordinal = 0x0000005C;
+		}
+
+		public TPM_DisableOwnerClearReq(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x0000005C;
+		}
+		public override string ToString()
+		{
+			return base.ToString() + "Trailer1: " + _trailer1.ToString() + Common.NEW_LINE;
+		}
+	}
+}

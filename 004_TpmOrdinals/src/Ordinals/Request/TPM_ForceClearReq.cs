@@ -1,0 +1,22 @@
+using TpmOrdinals.Utils;
+using TpmOrdinals.DataType;
+
+namespace TpmOrdinals.Ordinals.Request
+{
+	/// <summary>
+	/// Request with no parameters beyond the base request fields.
+	/// </summary>
+	public class TPM_ForceClearReq : TPM_ORD_REQ
+	{
+		public TPM_ForceClearReq()
+		{
+			_ordinal = 0x0000005D;
+		}
+
+		public TPM_ForceClearReq(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x0000005D;
+		}
+	}
+}

@@ -1,0 +1,39 @@
+using TpmOrdinals.Utils;
+using TpmOrdinals.DataType;
+
+namespace TpmOrdinals.Ordinals.Request
+{
+	/// <summary>
+	/// Request with a single hashed count of random bytes wanted; zero until set.
+	/// </summary>
+	public class TPM_GetRandomReq : TPM_ORD_REQ
+	{
+		[Sha1]
+		[Order(Order = 2.0)]
+		private uint _bytesRequested;
+        
+		public TPM_GetRandomReq()
+		{
+			_ordinal = 0x00000046;
+			_bytesRequested = 0;
+		}
+
+		public TPM_GetRandomReq(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x00000046;
+			_bytesRequested = 0;
+		}
+
+		public override string ToString()
+		{			
+			return base.ToString() + " bytesRequested: " +
+				Common.ValueOutput(_bytesRequested) + Common.NEW_LINE;
+		}
+		public uint bytesRequested
+		{
+			get { return _bytesRequested; }
+			set { _bytesRequested = value; }
+		}
+	}
+}

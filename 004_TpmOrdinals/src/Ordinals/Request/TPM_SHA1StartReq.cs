@@ -1,0 +1,29 @@
+using TpmOrdinals.Exceptions;
+using TpmOrdinals.Utils;
+
+namespace TpmOrdinals.Ordinals.Request
+{
+	/// <summary>
+	/// 9.5 TPM_SHA1Start
+	/// </summary>
+	public class TPM_SHA1StartReq : TPM_ORD_REQ
+	{
+		/// <summary>
+		/// Takes no parameters; it is the header with the Sha1Start ordinal.
+		/// </summary>
+		public TPM_SHA1StartReq():base()
+		{
+			_ordinal = TPM_ORD.TPM_ORD_Sha1Start;
+		}
+	
+		public TPM_SHA1StartReq(TPM_HEADER header):base(header)
+		{
+			_ordinal = TPM_ORD.TPM_ORD_Sha1Start;
+		}
+		
+		public override string ToString()
+		{
+			return base.ToString() + Utils.Common.NEW_LINE;
+		}
+	}
+}

@@ -1,0 +1,27 @@
+using TpmOrdinals.Utils;
+
+namespace TpmOrdinals.Ordinals.Request
+{
+    /// <summary>
+    ///  Ordinal: TSC_ORD_ResetEstablishmentBit
+    /// </summary>
+    public class TSC_ResetEstablishmentBitReq : TPM_ORD_REQ
+    {
+        public TSC_ResetEstablishmentBitReq()
+            : base()
+        {
+            // The ordinal is set after the base constructor runs, so it replaces whatever the base
+            // left in place.
+            this._ordinal = Common.TPM_ORD_TSC_ResetEstablishmentBit;
+        }
+
+        public TSC_ResetEstablishmentBitReq(TPM_HEADER header)
+            : base(header)
+        {
+            // The supplied header is kept, but the ordinal is always reset to this command.
+            this._ordinal = Common.TPM_ORD_TSC_ResetEstablishmentBit;
+        }
+    }
+
+   
+}

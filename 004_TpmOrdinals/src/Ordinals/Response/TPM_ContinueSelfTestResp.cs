@@ -1,0 +1,25 @@
+using TpmOrdinals.DataStructure; 
+
+namespace TpmOrdinals.Ordinals.Response
+{
+    /// <summary>
+    /// Response for CONTINUE_SELF_TEST, which carries no fields beyond the base response.
+    /// </summary>
+    public class TPM_ContinueSelfTestResp : TPM_ORD_RESP
+    {
+        #region Constructors
+        public TPM_ContinueSelfTestResp()
+            : base()
+        {
+            // Both constructors must set the ordinal so the base class knows which command this
+            // response belongs to.
+            _ordinal = TpmOrdinals.TPM_ORD.CONTINUE_SELF_TEST;
+        }
+        public TPM_ContinueSelfTestResp(TPM_HEADER header)
+            : base(header)
+        {
+            _ordinal = TpmOrdinals.TPM_ORD.CONTINUE_SELF_TEST;
+        }
+        #endregion
+    }
+}

@@ -1,0 +1,34 @@
+using TpmOrdinals.Utils;
+using TpmOrdinals.DataStructure;
+
+
+namespace TpmOrdinals.Ordinals.Response
+{
+    public class TPM_DirWriteAuthResp: TPM_ORD_RESP_AUTH1
+    {
+         public TPM_DirWriteAuthResp()
+            : base()
+        {
+            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_DirWriteAuth;
+
+        }
+        public TPM_DirWriteAuthResp(TPM_HEADER  header)
+            : base(header)
+        {
+            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_DirWriteAuth;
+
+        }
+        public override string ToString()
+        {
+            // A 10-byte response is treated as a header only, so the AUTH1 trailer is printed only
+            // when the reply is longer.
+            if (this.Size == 10)
+            {
+                return base.ToString();
+            }
+            
+            return base.ToString() +
+                "TRAILER AUTH1:" + _trailer1.ToString() + Utils.Common.NEW_LINE;
+        }
+    }
+}

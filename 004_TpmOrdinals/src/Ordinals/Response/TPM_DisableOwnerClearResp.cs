@@ -1,0 +1,40 @@
+using TpmOrdinals.DataEnum;
+using ecd = TpmOrdinals.ErrCode.TPM_Result;
+using TpmOrdinals.ErrCode;
+using TpmOrdinals.Ordinals;
+using TpmOrdinals.Utils;
+
+namespace TpmOrdinals.Ordinals.Response
+{
+    /// <summary>
+    /// This response carries no output parameters beyond the inherited authorization trailer.
+    /// </summary>
+    public class TPM_DisableOwnerClearResp : TPM_ORD_RESP_AUTH1
+    {
+        #region Initialization
+        public TPM_DisableOwnerClearResp()
+        {
+            _ordinal = 92;
+        }
+        /// <summary>
+        /// Initialize defaults and Ordinal (_ordinal) for the class.
+        /// </summary>
+        public TPM_DisableOwnerClearResp(TPM_HEADER header)
+            : base(header)
+        {
+            _ordinal = 92;
+        }
+        #endregion
+
+        #region Override
+        public override string ToString()
+        {
+            // A size of 10 means a header-only response, such as an error reply with no trailer,
+            // so only the base text is printed.
+            if(this.Size == 10) return base.ToString();
+            return base.ToString() +
+                "Trailer1 " + _trailer1.ToString() + Common.NEW_LINE;
+        }
+        #endregion
+    }
+}

@@ -1,0 +1,27 @@
+using System;
+using TpmOrdinals.Utils;
+
+namespace TpmOrdinals.Ordinals.Response
+{
+    /// <summary>
+    /// Reply to a flush; it carries no fields beyond the base header, so ToString adds nothing.
+    /// </summary>
+    public class TPM_FlushSpecificResp : TPM_ORD_RESP
+    {
+        public TPM_FlushSpecificResp()
+        {
+            _ordinal = 0xBA;
+        }
+
+        public TPM_FlushSpecificResp(TPM_HEADER header)
+            : base(header)
+        {
+            _ordinal = 0xBA;
+        }
+
+        public override String ToString()
+        {
+            return base.ToString();
+        }
+    }
+}

@@ -1,0 +1,35 @@
+using TpmOrdinals.Utils;
+using TpmOrdinals.DataStructure;
+
+
+namespace TpmOrdinals.Ordinals.Response
+{
+    public class TPM_OwnerClearResp : TPM_ORD_RESP_AUTH1
+    {
+         public TPM_OwnerClearResp()
+            : base()
+        {
+            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_OwnerClear;
+
+        }
+
+         public TPM_OwnerClearResp(TPM_HEADER header)
+             : base(header)
+        {
+            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_OwnerClear;
+
+        }
+
+        public override string ToString()
+        {
+            // A 10-byte response is treated as a header only, so the auth trailer is printed only
+            // when the reply is longer.
+            if (this.Size == 10)
+            {
+                return base.ToString();
+            }
+            return base.ToString() +
+                "Trailer1 " + _trailer1.ToString() + Utils.Common.NEW_LINE;
+        }
+    }
+}

@@ -1,0 +1,54 @@
+using TpmOrdinals.Attributes;
+using TpmOrdinals.DataStructure;
+using TpmOrdinals.Utils;
+
+namespace TpmOrdinals.Ordinals.Response
+{
+    /// <summary>
+    /// Response to PcrRead. A size of 10 means the response holds only the header, which is what
+    /// comes back on an error, so no digest follows.
+    /// </summary>
+    public class TPM_PCRReadResp : TPM_ORD_RESP
+    {
+        [Sha1]
+        [Order(2)]
+        public TPM_DIGEST _outDigest;
+
+        public TPM_PCRReadResp()
+        {
+            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_PcrRead;
+            _outDigest = new TPM_DIGEST();
+        }
+
+        public TPM_PCRReadResp(TPM_HEADER header)
+            : base(header)
+        {
+            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_PcrRead;
+            _outDigest = new TPM_DIGEST();
+        }
+
+        public override string ToString()
+        {
+            // A 10-byte response has no digest, so only the header is printed.
+            if(Size == 10)
+            {
+                return base.ToString();
+            }
+            else
+            {
+                return base.ToString() +
+                    "OutDigest: " + _outDigest + Common.NEW_LINE;
+            }
+
+        }
+
+        /// <summary>
+        /// Get or sets the output digest value.
+        /// </summary>
+        public TPM_DIGEST OutDigest
+        {
+            get { return _outDigest; }
+            set { _outDigest = value; }
+        }
+    }
+}

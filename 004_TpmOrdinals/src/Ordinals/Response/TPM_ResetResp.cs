@@ -1,0 +1,22 @@
+using TpmOrdinals.DataType;
+
+namespace TpmOrdinals.Ordinals.Response
+{
+    /// <summary>
+    /// Response for TPM_ORD_Reset; it carries only the common response header.
+    /// </summary>
+    public class TPM_ResetResp : TPM_ORD_RESP
+    {
+        #region Constructors
+        public TPM_ResetResp()
+        {
+            _ordinal = Constants.TPM_ORD_Reset;
+        }
+        public TPM_ResetResp(TPM_HEADER header)
+            : base(header)
+        {
+            _ordinal = Constants.TPM_ORD_Reset;
+        }
+        #endregion
+    }
+}

@@ -1,0 +1,27 @@
+namespace TpmOrdinals.Ordinals.Response
+{
+   /// <summary>
+   /// TPM_STARTUP Response
+   /// </summary>
+   /// <remarks>
+   /// <para>Based on "TCG TSS 1.1b commands".</para>
+   /// </remarks>
+   public class TPM_StartupResp : TPM_ORD_RESP
+   {
+      /// <summary>
+      /// Both constructors set the same ordinal, so a message built from a received header still
+      /// identifies as this command.
+      /// </summary>
+      public TPM_StartupResp()
+      {
+         this._ordinal = 0x99;
+      }
+
+      public TPM_StartupResp(TPM_HEADER header)
+         : base(header)
+      {
+         this._ordinal = 0x99;
+      }
+
+   }
+}

@@ -1,0 +1,27 @@
+using TpmOrdinals.Utils;
+using TpmOrdinals.DataStructure;
+
+
+namespace TpmOrdinals.Ordinals.Response
+{
+    /// <summary>
+    /// This is the response to TSC_PhysicalPresence. It adds no fields, so only the base header is
+    /// carried.
+    /// </summary>
+    public class TSC_PhysicalPresenceResp : TPM_ORD_RESP
+    {
+        public TSC_PhysicalPresenceResp()
+            : base()
+        {
+            _ordinal = TpmOrdinals.TddlTpm.ORD_TSC_PhysicalPresence;
+
+        }
+
+        public TSC_PhysicalPresenceResp(TPM_HEADER header)
+            : base(header)
+        {
+            _ordinal = TpmOrdinals.TddlTpm.ORD_TSC_PhysicalPresence;
+
+        }
+    }
+}

@@ -1,0 +1,246 @@
+using System.Runtime.Remoting;
+using TpmOrdinals.Utils;
+using TpmOrdinals.DataType;
+using TpmOrdinals.DataStructure;
+
+namespace TpmOrdinals.Ordinals.Response
+{
+	/// <summary>
+	/// Response to the SHA-1 complete-and-extend ordinal; both digests are hashed and serialized
+	/// after the header fields.
+	/// </summary>
+	public class TPM_SHA1CompleteExtendResp : TPM_ORD_RESP
+	{
+		[Sha1]
+		[Order(Order = 2.0)]
+		private TPM_DIGEST _hashValue;
+		[Sha1]
+		[Order(Order = 3.0)]
+		private TPM_DIGEST _outDigest;
+
+		public TPM_SHA1CompleteExtendResp()
+		{
+			_ordinal = 0x000000A3;
+			_hashValue = new TPM_DIGEST();
+			_outDigest = new TPM_DIGEST();
+		}
+
+		public TPM_SHA1CompleteExtendResp(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x000000A3;
+			_hashValue = new TPM_DIGEST();
+			_outDigest = new TPM_DIGEST();
+		}
+
+		public override string ToString()
+		{
+			// A size of 10 is taken as a header-only response, so the digests are not printed.
+			if (Size == 10)
+				return base.ToString();
+			return base.ToString() + " hashValue: " + _hashValue.ToString() + " outDigest: " + _outDigest.ToString() +
+				Common.NEW_LINE;
+
+		}
+		public TPM_DIGEST hashValue
+		{
+			get { return _hashValue; }
+			set { _hashValue = value; }
+		}
+		public TPM_DIGEST outDigest
+		{
+			get { return _outDigest; }
+			set { _outDigest = value; }
+		}
+	}
+
+	/// <summary>
+	/// Response with no body beyond the base response fields.
+	/// </summary>
+	public class TPM_SetOperatorAuthResp : TPM_ORD_RESP
+	{
+		public TPM_SetOperatorAuthResp()
+		{
+			_ordinal = 0x00000074;
+		}
+
+		public TPM_SetOperatorAuthResp(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x00000074;
+		}
+	}
+
+	/// <summary>
+	/// Carries one authorization trailer from the auth1 base.
+	/// </summary>
+	public class TPM_SetCapabilityResp : TPM_ORD_RESP_AUTH1
+	{
+		public TPM_SetCapabilityResp()
+		{
+			_ordinal = 0x0000003F;
+		}
+
+		public TPM_SetCapabilityResp(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x0000003F;
+		}
+
+		public override string ToString()
+		{
+			// Header-only responses of size 10 carry no trailer, so only the base text is printed.
+			if (Size == 10)
+				return base.ToString();
+			else
+				return base.ToString() + "Trailer1: " + _trailer1.ToString() + Common.NEW_LINE;
+		}
+	}
+
+	public class TPM_ReleaseCounterOwnerResp : TPM_ORD_RESP_AUTH1
+	{
+		public TPM_ReleaseCounterOwnerResp()
+		{
+			_ordinal = 0x000000E0;
+		}
+
+		public TPM_ReleaseCounterOwnerResp(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x000000E0;
+		}
+		/// <summary>
+		/// Same header-only check as the other auth1 responses before the trailer is printed.
+		/// </summary>
+		public override string ToString()
+		{
+			if (Size == 10)
+				return base.ToString();
+			else
+				return base.ToString() + Common.NEW_LINE + " Trailer : " + _trailer1.ToString();
+		}
+	}
+
+	public class TPM_EvictKeyResp : TPM_ORD_RESP
+	{
+		public TPM_EvictKeyResp()
+		{
+			_ordinal = 0x00000022;
+		}
+		public TPM_EvictKeyResp(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x00000022;
+		}
+		public override string ToString()
+		{
+			return base.ToString() + Common.NEW_LINE;
+		}
+	}
+	
+	public class TPM_DisableForceClearResp : TPM_ORD_RESP
+	{
+		public TPM_DisableForceClearResp()
+		{
+			_ordinal = 0x0000005E;
+		}
+
+		public TPM_DisableForceClearResp(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x0000005E;
+		}
+	}
+
+	/// <summary>
+	/// The signature length comes first and sets how many bytes of the signature follow.
+	/// </summary>
+	public class TPM_CertifySelfTestResp : TPM_ORD_RESP_AUTH1
+	{
+		[Order(Order = 2.0)]
+		[Sha1]
+		private uint _sigSize;
+		[Order(Order = 3.0)]
+		[Sha1]
+		[Size(VariableSize = "_sigSize")]
+		private byte[] _sig;
+		public TPM_CertifySelfTestResp()
+		{
+			_ordinal = 0x00000052;
+			_sigSize = 0;
+			_sig = null;
+		}
+		public TPM_CertifySelfTestResp(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x00000052;
+			_sigSize = 0;
+			_sig = null;
+		}
+		public override string ToString()
+		{
+			if (Size == 10)
+				return base.ToString();
+			else
+				return base.ToString() + Common.NEW_LINE + " Signature Size: " + Common.ValueOutput(_sigSize) +
+					Common.NEW_LINE + " Signature: " + HexEncoding.ToString(_sig) + Common.NEW_LINE + " Trailer: " +
+					_trailer1.ToString();
+		}
+		public uint SigSize
+		{
+			get { return _sigSize; }
+			set { _sigSize = value; }
+		}
+		public byte[] Sig
+		{
+			get { return _sig; }
+			set { _sig = value; }
+		}
+	}
+
+	/// <summary>
+	/// The returned data is variable length, counted by _retDataSize.
+	/// </summary>
+	public class TPM_Delegate_ManageResp : TPM_ORD_RESP_AUTH1
+	{
+		[Sha1]
+		[Order(Order = 2.0)]
+		private uint _retDataSize;
+		/// <summary>
+		/// The array length is read from _retDataSize, which is serialized first at order 2.
+		/// </summary>
+		[Size(VariableSize = "_retDataSize")]
+		[Order(Order = 3.0)]
+		[Sha1]
+		private byte[] _retData;
+		public TPM_Delegate_ManageResp()
+		{
+			_ordinal = 0x000000D2;
+		}
+		public TPM_Delegate_ManageResp(TPM_HEADER header)
+			: base(header)
+		{
+			_ordinal = 0x000000D2;
+		}
+		public override string ToString()
+		{
+			if (Size == 10)
+				return base.ToString();
+			else
+				return base.ToString() + "RetDataSize: " + Common.ValueOutput(_retDataSize) + Common.NEW_LINE +
+					"RetData: " + HexEncoding.ToString(_retData) + Common.NEW_LINE; 
+		}
+		public uint RetDataSize
+		{
+			get { return _retDataSize; }
+			set { _retDataSize = value; }
+		}
+		public byte[] RetData
+		{
+			get { return _retData; }
+			set { _retData = value; }
+		}
+		
+	}
+
+}

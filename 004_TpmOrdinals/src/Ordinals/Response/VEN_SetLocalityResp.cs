@@ -1,0 +1,24 @@
+namespace TpmOrdinals.Ordinals.Response
+{
+   /// <summary>
+   /// VEN_SetLocalityResp 
+   /// </summary>
+   /// <remarks>
+   /// <para>Based on "TCG TSS 1.1b commond".</para>
+   /// </remarks>
+   public class VEN_SetLocalityResp : TPM_ORD_RESP
+   {
+      public VEN_SetLocalityResp()
+      {
+         // This ordinal lies outside the TPM command range and marks a vendor-specific command.
+         this._ordinal = 0x20000001;
+      }
+
+      public VEN_SetLocalityResp(TPM_HEADER header)
+         : base(header)
+      {
+         this._ordinal = 0x20000001;
+      }
+
+   }
+}

@@ -1,0 +1,10 @@
+namespace Utils
+{
+	/// <summary>
+	/// Reports whether the remote link to the machine is up.
+	/// </summary>
+	public interface IRemoting
+	{
+		bool isConnected();
+	}
+}
