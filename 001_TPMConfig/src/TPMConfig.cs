@@ -823,6 +823,7 @@ namespace TPMConfig
         /// 
         /// Updated in the ReadbackKeySlots test and the LoadKey/EvictKey api.
         /// </summary>
+        [XmlIgnore]
         public Dictionary<uint, TpmStorage.KeyHandle> LoadedKeys
         {
             get { return _loadedKeys; }
@@ -1049,6 +1050,7 @@ namespace TPMConfig
         /// <summary>
         /// Counters indexed by their label as an unsigned int.
         /// </summary>
+        [XmlIgnore]
         public Dictionary<uint, TpmCrypto.Counter> CounterStore
         {
             get { return _counterStore; }

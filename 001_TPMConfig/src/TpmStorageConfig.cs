@@ -52,7 +52,9 @@ namespace TPMConfig
         /// that collection.
         /// </summary>
         public List<TpmStorage.KeyHandle> KeyList { get { return _keyList; } set { _keyList = value; } }
+        [XmlIgnore]
         public Dictionary<UInt32, TpmStorage.KeyHandle> LoadedKeys { get { return _loadedKeys; } set { _loadedKeys = value; } }
+        [XmlIgnore]
         public Dictionary<int, TpmStorage.KeyHandle> KeyStore { get { return _keyStore; } set { _keyStore = value; } }
         public UInt32 NoOwnerNvWrite { get { return _noOwnerNvWrite; } set { _noOwnerNvWrite = value; } }
     }
