@@ -8,7 +8,7 @@ Imports iPlotLibrary
 Public Class frmPlot
 
     Private Sub frmPlot_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
+        frmPlot_Resize(Me, e)
     End Sub
 
     ''' <summary>
