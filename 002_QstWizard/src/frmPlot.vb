@@ -8,6 +8,8 @@ Imports iPlotLibrary
 Public Class frmPlot
 
     Private Sub frmPlot_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono scales the form from its font after the first Resize; laying out once more when it
+        ' loads keeps the zoom buttons on the window.
         frmPlot_Resize(Me, e)
     End Sub
 
