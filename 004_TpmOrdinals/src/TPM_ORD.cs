@@ -85,7 +85,7 @@ namespace TpmOrdinals
       protected TPM_TRAILER_REQ_AUTH1 _trailer1;
       public TPM_ORD_REQ_AUTH1()
       {
-         _header.Tag = (ushort)TPM_TAG._TPM_TAG_RQU_AUTH1_COMMAND;
+         _header.Tag = (ushort)TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND;
          _trailer1 = new TPM_TRAILER_REQ_AUTH1();
       }
       /// <summary>
@@ -94,7 +94,7 @@ namespace TpmOrdinals
       /// </summary>
       public TPM_ORD_REQ_AUTH1(uint ordinal)
 		{
-			_header.Tag = (ushort)TPM_TAG._TPM_TAG_RQU_AUTH1_COMMAND;
+			_header.Tag = (ushort)TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND;
          _trailer1 = new TPM_TRAILER_REQ_AUTH1();
          _ordinal = ordinal;
 		}
@@ -104,7 +104,7 @@ namespace TpmOrdinals
       /// </summary>
       public TPM_ORD_REQ_AUTH1(TPM_HEADER header) : base(header)
 		{
-			_header.Tag = (ushort)TPM_TAG._TPM_TAG_RQU_AUTH1_COMMAND;
+			_header.Tag = (ushort)TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND;
          _trailer1 = new TPM_TRAILER_REQ_AUTH1();
 		}
       

@@ -28,7 +28,7 @@ namespace TpmOrdinals
       {
          // The tag is set after the base constructor runs, so it overrides the single-auth tag the
          // base class sets.
-         _header.Tag = Constants.TPM_TAG_RQU_AUTH2_COMMAND;
+         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH2_COMMAND;
          base._trailer1 = new TPM_TRAILER_REQ_AUTH1();
          _trailer2 = new TPM_TRAILER_REQ_AUTH2();
       }
@@ -36,7 +36,7 @@ namespace TpmOrdinals
       public TPM_ORD_REQ_AUTH2(TPM_HEADER header)
          : base(header)
       {
-         _header.Tag = Constants.TPM_TAG_RQU_AUTH2_COMMAND;
+         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH2_COMMAND;
          base._trailer1 = new TPM_TRAILER_REQ_AUTH1();
          _trailer2 = new TPM_TRAILER_REQ_AUTH2();
       }

@@ -13,12 +13,12 @@ namespace TpmOrdinals
       protected TPM_TRAILER_RESP_AUTH1 _trailer1;
       public TPM_ORD_RESP_AUTH1()
       {
-         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG_RSP_AUTH1_COMMAND;
+         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH1_COMMAND;
          _trailer1 = new TPM_TRAILER_RESP_AUTH1();
       }
       public TPM_ORD_RESP_AUTH1(uint ordinal)
       {
-         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG_RSP_AUTH1_COMMAND;
+         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH1_COMMAND;
          _trailer1 = new TPM_TRAILER_RESP_AUTH1();
          _ordinal = ordinal;
       }
@@ -28,7 +28,7 @@ namespace TpmOrdinals
       /// </summary>
       public TPM_ORD_RESP_AUTH1(TPM_HEADER header) : base(header)
       {
-         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG_RSP_AUTH1_COMMAND;
+         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH1_COMMAND;
          _trailer1 = new TPM_TRAILER_RESP_AUTH1();
       }
 

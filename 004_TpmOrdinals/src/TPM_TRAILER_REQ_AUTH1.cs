@@ -1,5 +1,6 @@
 using System;
 using TpmOrdinals.Utils;
+using TpmOrdinals.DataStructure;
 
 namespace TpmOrdinals
 {

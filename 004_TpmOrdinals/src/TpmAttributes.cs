@@ -38,6 +38,8 @@ namespace TpmOrdinals
    {
       public int FixedSize=0;
       public string VariableSize;
+      public SizeAttribute() { }
+      public SizeAttribute(string variableSize) { VariableSize = variableSize; }
    }
 
    [AttributeUsage(AttributeTargets.Field)]
@@ -51,6 +53,8 @@ namespace TpmOrdinals
       /// renumbering.
       /// </summary>
       public double Order;
+      public OrderAttribute() { }
+      public OrderAttribute(double order) { Order = order; }
    }
 
    /// <summary>

@@ -48,7 +48,7 @@ namespace TpmOrdinals.DataInternal
 
             // The constructor is private, so instances come only from GetInstance and every caller
             // shares the same flags.
-            _tag = Constant.TPM_TAG_STCLEAR_FLAGS;
+            _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_STCLEAR_FLAGS;
             _deactivated = 0x00;
             _disableForceClear = 0x00;
             _physicalPresence = 0x00;

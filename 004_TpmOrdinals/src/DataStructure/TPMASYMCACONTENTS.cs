@@ -3,7 +3,6 @@ using System.Runtime.InteropServices.ComTypes;
 using System.Linq;
 using System.Runtime.InteropServices;
 
-using TpmOrdinals.UtilClass;
 
 namespace TpmOrdinals.DataStructure
 {

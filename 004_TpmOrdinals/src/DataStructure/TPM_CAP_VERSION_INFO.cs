@@ -3,7 +3,6 @@ using System.Linq;
 using System.Text;
 using TpmOrdinals.DataType;
 using TpmOrdinals.Utils;
-using TpmOrdinals.Attributes;
 using System.Runtime.InteropServices;
 
 

@@ -23,7 +23,7 @@ namespace TpmOrdinals.DataStructure
         /// </summary>
         public TPM_CMK_MA_APPROVAL()
         {
-            _tag = Constants.TPM_TAG_CMK_MA_APPROVAL;
+            _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_CMK_MA_APPROVAL;
             _migrationAuthorityDigest = new TPM_DIGEST();
         }
 

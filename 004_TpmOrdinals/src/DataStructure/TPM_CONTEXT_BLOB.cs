@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using TpmOrdinals.DataAttribute;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.DataStructure

@@ -22,7 +22,7 @@ namespace TpmOrdinals.DataStructure
         
 		public TPM_COUNTER_VALUE()
 		{
-            _tag = (ushort) TPM_STRUCTURE.TPM_TAG_COUNTER_VALUE;
+            _tag = (ushort) DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_COUNTER_VALUE;
 			_label = new byte[4];
 			_counter = 0;
 		}
@@ -38,7 +38,7 @@ namespace TpmOrdinals.DataStructure
 
         public TPM_COUNTER_VALUE(byte[] label, uint counter)
         {
-            _tag = (ushort)TPM_STRUCTURE.TPM_TAG_COUNTER_VALUE;
+            _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_COUNTER_VALUE;
             _label = label;
             _counter = counter;
         }

@@ -11,7 +11,7 @@ namespace TpmOrdinals.DataStructure
         /// Initializing the tag at the declaration means every constructor gets it without setting
         /// it.
         /// </summary>
-        private UInt16 _tag = DATA_TYPE.TPM_TAG_DAA_CONTEXT;
+        private UInt16 _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_DAA_CONTEXT;
         
         private TPM_DIGEST _DAA_digestContext;
         private TPM_DIGEST _DAA_digest;

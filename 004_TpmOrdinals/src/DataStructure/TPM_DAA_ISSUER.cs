@@ -54,7 +54,7 @@ namespace TpmOrdinals.DataStructure
         public TPM_DAA_ISSUER()
         {
             // The tag must be TPM_TAG_DAA_ISSUER for the structure to be recognized.
-            _tag = Constant.TPM_TAG_DAA_ISSUER;
+            _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_DAA_ISSUER;
             _DAA_digest_R0 = new TPM_DIGEST();
             _DAA_digest_R1 = new TPM_DIGEST();
             _DAA_digest_S0 = new TPM_DIGEST();

@@ -29,7 +29,7 @@ namespace TpmOrdinals.DataStructure
         #region Download
         public TPM_DELEGATE_OWNER_BLOB()
         {
-            _tag = DATA_TYPE.TPM_TAG_DELEGATE_OWNER_BLOB;
+            _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_DELEGATE_OWNER_BLOB;
             _pub = new TPM_DELEGATE_PUBLIC();
             _integrityDigest = new TPM_DIGEST();
             _additionalSize = 0;
@@ -49,7 +49,7 @@ namespace TpmOrdinals.DataStructure
             uint additionalSize, Byte[] additionalArea, 
             uint sensitiveSize, Byte[] sensitiveArea)
         {
-            _tag = DATA_TYPE.TPM_TAG_DELEGATE_OWNER_BLOB;
+            _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_DELEGATE_OWNER_BLOB;
             _pub = pub;
             _integrityDigest = integrityDigest;
             _additionalSize = additionalSize;

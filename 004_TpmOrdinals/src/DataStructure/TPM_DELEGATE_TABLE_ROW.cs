@@ -24,7 +24,7 @@ namespace TpmOrdinals.DataStructure
       {
          // The tag identifies the structure as a delegate table row; the other two parts start
          // empty.
-         _tag = Constants.TPM_TAG_DELEGATE_TABLE_ROW;
+         _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_DELEGATE_TABLE_ROW;
          this._pub = new TPM_DELEGATE_PUBLIC();
          this._authValue = new TPM_AUTHDATA();
       }

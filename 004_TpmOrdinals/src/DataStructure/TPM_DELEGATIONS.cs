@@ -60,7 +60,7 @@ namespace TpmOrdinals.DataStructure
         {
             // Tag value 0x1A is written as a raw number here rather than taken from TPM_STRUCTURE.
             _tag = 0x1A;
-            _delegateType = (uint) TPM_DELEGATE.TPM_DEL_OWNER_BITS;
+            _delegateType = (uint) DataEnum.TPM_CONSTANT.TPM_DEL_OWNER_BITS;
             _per1 = 0;
             _per2 = 0;
 

@@ -132,17 +132,17 @@ namespace TpmOrdinals.DataStructure
                     // Identity keys clear every flag and sign with PKCS#1 v1.5 SHA-1 with no
                     // encryption scheme.
                     _keyFlags = 0x000000;
-                    _algorithmParms.SigScheme = (ushort)TPM_SIG_SCHEME._TPM_SIG_SCHEME.TPM_SS_RSASSAPKCS1v15_SHA1;
-                    _algorithmParms.EncScheme = (ushort)TPM_ENC_SCHEME._TPM_ES_ENCODING.ES_None;
+                    _algorithmParms.SigScheme = (ushort)TPM_KEY_USAGE._TPM_SIG_SCHEME.TPM_SS_RSASSAPKCS1v15_SHA1;
+                    _algorithmParms.EncScheme = (ushort)TPM_KEY_USAGE._TPM_ENC_SCHEME.TPM_ES_NONE;
                     break;
                 case TPM_KEY_USAGE._TPM_KEY_USAGE.TPM_KEY_LEGACY:
                     // Legacy keys change only the signature scheme and keep the default encryption
                     // scheme.
-                    _algorithmParms.SigScheme = (ushort)TPM_SIG_SCHEME._TPM_SIG_SCHEME.TPM_SS_RSASSAPKCS1v15_SHA1;
+                    _algorithmParms.SigScheme = (ushort)TPM_KEY_USAGE._TPM_SIG_SCHEME.TPM_SS_RSASSAPKCS1v15_SHA1;
                     break;
                 case TPM_KEY_USAGE._TPM_KEY_USAGE.TPM_KEY_SIGNING:
-                    _algorithmParms.SigScheme = (ushort)TPM_SIG_SCHEME._TPM_SIG_SCHEME.TPM_SS_RSASSAPKCS1v15_SHA1;
-                    _algorithmParms.EncScheme = (ushort)TPM_ENC_SCHEME._TPM_ES_ENCODING.ES_None;
+                    _algorithmParms.SigScheme = (ushort)TPM_KEY_USAGE._TPM_SIG_SCHEME.TPM_SS_RSASSAPKCS1v15_SHA1;
+                    _algorithmParms.EncScheme = (ushort)TPM_KEY_USAGE._TPM_ENC_SCHEME.TPM_ES_NONE;
                     break;
                 case TPM_KEY_USAGE._TPM_KEY_USAGE.TPM_KEY_AUTHCHANGE:
                     // Authchange keys use flag value 0x4 and never require authorisation.

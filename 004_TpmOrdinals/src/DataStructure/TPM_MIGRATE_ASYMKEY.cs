@@ -26,7 +26,7 @@ namespace TpmOrdinals.DataStructure
         {
             // The default payload type is CMK migrate, and the key portion starts out empty with a
             // length of 0.
-            _payload = (byte)TPM_PAYLOAD_TYPE._TPM_PT_CMK_MIGRATE;
+            _payload = (byte)TPM_PAYLOAD_TYPE._TPM_PAYLOAD_TYPE.TPM_PT_CMK_MIGRATE;
             _usageAuth = new TPM_AUTHDATA();
             _pubDataDigest = new TPM_DIGEST();
             _partPrivKeyLen = 0;

@@ -1,5 +1,4 @@
 //uint32, migAuthDigest - array [1 – MSAlist]  
-using TpmOrdinals.Enum;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataEnum;
 

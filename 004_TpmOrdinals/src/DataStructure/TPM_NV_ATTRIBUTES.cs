@@ -17,7 +17,7 @@ namespace TpmOrdinals.DataStructure
 
       public TPM_NV_ATTRIBUTES()
       {
-         _tag = (UInt16)TPM_STRUCTURE_TAG._TPM_TAG_NV_ATTRIBUTES;
+         _tag = (UInt16)TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_NV_ATTRIBUTES;
          _attributes = 0x00000000;
       }
       public TPM_NV_ATTRIBUTES(UInt16 tag, UInt32 attributes)
@@ -29,7 +29,7 @@ namespace TpmOrdinals.DataStructure
       /// Uses the NV_ATTRIBUTES structure tag, so callers only supply the bits.
       /// </summary>
       public TPM_NV_ATTRIBUTES(UInt32 attributes)
-         : this((UInt16)TPM_STRUCTURE_TAG._TPM_TAG_NV_ATTRIBUTES, attributes)
+         : this((UInt16)TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_NV_ATTRIBUTES, attributes)
       {
       }
       public override string ToString()

@@ -2,6 +2,7 @@ using System;
 using System.Runtime.InteropServices;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataType;
+using TpmOrdinals.DataEnum;
 
 namespace TpmOrdinals.DataStructure
 {

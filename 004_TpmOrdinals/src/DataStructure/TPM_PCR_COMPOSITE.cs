@@ -102,14 +102,14 @@ namespace TpmOrdinals.DataStructure
 			{
 				// Any trailing bytes short of a whole digest are dropped. For example, with a hash
 				// size of 20, a 45-byte buffer gives 2 digests.
-				int n = (_pcrValue == null) ? 0: _pcrValue.Length / TPM_DIGEST.hashsize;
+				int n = (_pcrValue == null) ? 0: _pcrValue.Length / DataEnum.TPM_CONSTANT.DIGEST_SIZE;
 				TPM_DIGEST[] digest = new TPM_DIGEST[n];
 
 				for( int i=0; i<n; i++ )
 				{
 					digest[i] = new TPM_DIGEST();
 
-					Buffer.BlockCopy( _pcrValue, i * TPM_DIGEST.hashsize, digest[i].Digest, 0, TPM_DIGEST.hashsize );
+					Buffer.BlockCopy( _pcrValue, i * DataEnum.TPM_CONSTANT.DIGEST_SIZE, digest[i].Digest, 0, DataEnum.TPM_CONSTANT.DIGEST_SIZE );
 				}
 
 				return digest;
@@ -118,12 +118,12 @@ namespace TpmOrdinals.DataStructure
 			{
 				// Throws if value is null. A null entry or a null Digest leaves its slot as zero
 				// bytes, so each entry always takes a full hashsize slot.
-				_pcrValue = new byte[ value.Length * TPM_DIGEST.hashsize ];
+				_pcrValue = new byte[ value.Length * DataEnum.TPM_CONSTANT.DIGEST_SIZE ];
 
 				for( int i=0; i<value.Length; i++ )
 				{
 					if ((value[i] != null) && (value[i].Digest != null))
-						Buffer.BlockCopy( value[i].Digest, 0, _pcrValue, i * TPM_DIGEST.hashsize, TPM_DIGEST.hashsize );
+						Buffer.BlockCopy( value[i].Digest, 0, _pcrValue, i * DataEnum.TPM_CONSTANT.DIGEST_SIZE, DataEnum.TPM_CONSTANT.DIGEST_SIZE );
 				}
 			}
 		}

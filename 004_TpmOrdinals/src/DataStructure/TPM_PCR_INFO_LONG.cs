@@ -1,6 +1,8 @@
 using System;
 using System.Runtime.InteropServices;
 using TpmOrdinals.Utils;
+using TpmOrdinals.DataEnum;
+using TpmOrdinals.DataType;
 
 namespace TpmOrdinals.DataStructure
 {
@@ -22,11 +24,11 @@ namespace TpmOrdinals.DataStructure
 
         public TPM_PCR_INFO_LONG()
         {
-            _tag = (ushort)TPM_STRUCTURE_TAG.TPM_TAG_PCR_INFO_LONG;
+            _tag = (ushort)TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_PCR_INFO_LONG;
             // By default creation may happen at any locality, while release is limited to locality
             // zero.
-            _localityAtCreation = (byte)TPM_LOCALITY_SELECTION.TPM_LOC_ALL;
-            _localityAtRelease = (byte)TPM_LOCALITY_SELECTION.TPM_LOC_ZERO;
+            _localityAtCreation = (byte)TPM_LOCALITY_SELECTION._TPM_LOCALITY_SELECTION.TPM_LOC_ALL;
+            _localityAtRelease = (byte)TPM_LOCALITY_SELECTION._TPM_LOCALITY_SELECTION.TPM_LOC_ZERO;
             _creationPCRSelection = new TPM_PCR_SELECTION();
             _releasePCRSelection = new TPM_PCR_SELECTION();
             _digestAtCreation = new TPM_DIGEST();
@@ -41,7 +43,7 @@ namespace TpmOrdinals.DataStructure
             TPM_PCR_SELECTION releasePCRSelection, TPM_DIGEST digestAtRelease, TPM_DIGEST digestAtCreation)
         {
             // The tag is always fixed here and is not taken from the caller.
-            _tag = (ushort)TPM_STRUCTURE_TAG.TPM_TAG_PCR_INFO_LONG;
+            _tag = (ushort)TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_PCR_INFO_LONG;
             _localityAtCreation = localityAtCreation;
             _localityAtRelease = localityAtRelease;
             _creationPCRSelection = creationPCRSelection;

@@ -1,5 +1,6 @@
 using System;
 using TpmOrdinals.Utils;
+using TpmOrdinals.DataEnum;
 
 namespace TpmOrdinals.DataStructure
 {
@@ -38,7 +39,7 @@ namespace TpmOrdinals.DataStructure
 		/// </summary>
 		public TPM_PERMANENT_FLAGS()
 		{
-			this._tag = (UInt16)TPM_STRUCTURE_TAG.TPM_TAG_PERMANENT_FLAGS;
+			this._tag = (UInt16)TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_PERMANENT_FLAGS;
 			this._disable = 0x00;
 			this._ownership = 0x01;
 			this._deactivated = 0x00;

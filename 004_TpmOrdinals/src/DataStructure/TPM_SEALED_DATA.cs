@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using TpmOrdinals.Attributes;
 using TpmOrdinals.DataEnum;
 using TpmOrdinals.Utils;
 
@@ -32,7 +31,7 @@ namespace TpmOrdinals.DataStructure
 
         public TPM_SEALED_DATA()
         {
-            _payload = (byte)TpmConsts._TPM_PAYLOAD_TYPE.TPM_PT_SEAL;
+            _payload = (byte)DataType.TPM_PAYLOAD_TYPE._TPM_PAYLOAD_TYPE.TPM_PT_SEAL;
             _authData = new TPM_AUTHDATA();
             _tpmProof = new TPM_NONCE();
             _storedDigest = new TPM_DIGEST();
@@ -46,7 +45,7 @@ namespace TpmOrdinals.DataStructure
         /// </summary>
         public TPM_SEALED_DATA(TPM_AUTHDATA authdata, TPM_NONCE tpmProof, TPM_DIGEST storedDigest, byte[] data)
         {
-            _payload = (byte)TpmConsts._TPM_PAYLOAD_TYPE.TPM_PT_SEAL;
+            _payload = (byte)DataType.TPM_PAYLOAD_TYPE._TPM_PAYLOAD_TYPE.TPM_PT_SEAL;
             _authData = authdata;
             _tpmProof = tpmProof;
             _storedDigest = storedDigest;

@@ -21,7 +21,7 @@ public class TPM_SIGN_INFO
 
 	public TPM_SIGN_INFO()
 	{
-		this._tag = (ushort) TPM_TAG.TPM_TAG_SIGNINFO;
+		this._tag = (ushort) DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_SIGNINFO;
 		this._fixed = new byte[4];
 		this._replay = new TPM_NONCE();
 		this._dataLen = 0;

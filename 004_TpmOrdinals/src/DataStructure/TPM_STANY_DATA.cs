@@ -20,7 +20,7 @@ namespace TpmOrdinals.DataStructure
 		
 		public TPM_STANY_DATA()
 		{
-			_tag = (ushort)TPM_TAG.TPM_TAG_STANY_DATA;
+			_tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_STANY_DATA;
 			_contextNonceSession = new TPM_NONCE();
 			_auditDigest = new TPM_DIGEST();
 			_currentTicks = new TPM_CURRENT_TICKS();

@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using TpmOrdinals.Attributes;
 using TpmOrdinals.DataEnum;
 using TpmOrdinals.Utils;
 

@@ -51,7 +51,7 @@ namespace TpmOrdinals.DataStructure
         public TPM_TRANSPORT_INTERNAL()
         {
             // The tag identifies the structure type and defaults to TPM_TAG_TRANSPORT_INTERNAL.
-            _tag = Constant.TPM_TAG_TRANSPORT_INTERNAL;
+            _tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_TRANSPORT_INTERNAL;
             _authData = new TPM_AUTHDATA();
             _transPublic = new TPM_TRANSPORT_PUBLIC();
             // Handle 0 means no transport session has been recorded yet.

@@ -17,7 +17,7 @@ namespace TpmOrdinals.DataStructure
 		
 		public TPM_TRANSPORT_LOG_IN()
 		{
-			_tag = (ushort)TPM_TAG.TPM_TAG_TRANSPORT_LOG_IN;
+			_tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_TRANSPORT_LOG_IN;
 			_parameters = new TPM_DIGEST();
 			_pubKeyHash = new TPM_DIGEST();
 		}

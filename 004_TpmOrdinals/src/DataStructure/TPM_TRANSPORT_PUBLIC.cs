@@ -18,7 +18,7 @@ namespace TpmOrdinals.DataStructure
 		
 		public TPM_TRANSPORT_PUBLIC()
 		{
-			_tag = (ushort)TPM_TAG.TPM_TAG_TRANSPORT_PUBLIC;
+			_tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_TRANSPORT_PUBLIC;
 			_transAttributes = 0;
 			_algId = 0;
 			// The encryption scheme starts at 4 while the attributes and algorithm start at zero.

@@ -1,7 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
 using TpmOrdinals.Utils;
-using TpmOrdinals.Attributes;
 
 namespace TpmOrdinals.DataStructure
 {

@@ -16,6 +16,7 @@ namespace TpmOrdinals.DataType
             TPM_LOC_TWO = 0x04,
             TPM_LOC_ONE = 0x02,
             TPM_LOC_ZERO = 0x01,
+            TPM_LOC_ALL = 0x1F,
         }
     }
 }

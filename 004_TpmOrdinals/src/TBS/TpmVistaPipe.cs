@@ -4,8 +4,6 @@ using System.Runtime.InteropServices;
 using System.Threading;
 
 using TpmOrdinals.Tddl;
-using TpmOrdinals.Tddl.DataType;
-using TpmOrdinals.Tddl.DataEnum;
 using TpmOrdinals.TBS.DataType;
 using TpmOrdinals.TBS.DataStructure;
 

@@ -158,6 +158,20 @@ namespace TpmOrdinals.Tddl
             return _close(handle);
         }
 
+        /// <summary>
+        /// Sends an ordinal on an open connection. The reply is written into output and handed back
+        /// through response too, as a remote caller gets its arrays by value. Returns the number of
+        /// valid bytes in the reply.
+        /// </summary>
+        public unsafe uint sendOrd(uint handle, Byte[] input, Byte[] output, out Byte[] response)
+        {
+            response = output;
+            fixed (byte* pIn = input, pOut = output)
+            {
+                return _sendOrd(handle, pIn, (uint)input.Length, pOut, (uint)output.Length);
+            }
+        }
+
         //stop actions
         public bool cancel(uint handle)
         {
@@ -345,7 +359,7 @@ namespace TpmOrdinals.Tddl
             uint ret = _dd.Close(_handle);
             // The handle is cleared only on SUCCESS. After a failed close the handle stays set, so
             // Dispose calls Close again.
-            if (ret == TpmOrdinals.TddlTpm.SUCCESS)
+            if (ret == (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS)
             {
                 _handle = DriverDirectSingleton.INVALID_HANDLE;
             }

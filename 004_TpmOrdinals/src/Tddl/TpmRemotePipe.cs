@@ -1,7 +1,6 @@
 using System;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataEnum;
-using TpmOrdinals.Exception;
 
 namespace TpmOrdinals.Tddl
 {

@@ -3,8 +3,6 @@ using System.IO;
 using System.Security.Cryptography;
 using System.Reflection;
 using TpmOrdinals.DataStructure;
-using TpmOrdinals.Attribute;
-using TpmOrdinals.Auth;
 
 namespace TpmOrdinals.Utils
 {

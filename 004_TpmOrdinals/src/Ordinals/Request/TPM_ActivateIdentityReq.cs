@@ -1,5 +1,4 @@
 using System;
-using TpmOrdinals.Attributes;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -31,14 +30,14 @@ namespace TpmOrdinals.Ordinals.Request
         /// Chains to the header constructor so that both paths set the same ordinal and defaults.
         /// </summary>
         public TPM_ActivateIdentityReq()
-            :this(new TPM_HEADER(Constants.TPM_TAG_RQU_AUTH2_COMMAND, 0))
+            :this(new TPM_HEADER((ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH2_COMMAND, 0))
         {
             
         }
         public TPM_ActivateIdentityReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_ActivateIdentity;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ActivateIdentity;
             _idKeyHandle = 0;
             _blobSize = 0;
             // _blob stays null until it is set; BlobSize must match its length before packing.

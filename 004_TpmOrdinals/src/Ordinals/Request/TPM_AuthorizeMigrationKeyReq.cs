@@ -23,7 +23,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_AuthorizeMigrationKeyReq()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_AuthorizeMigrationKey;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_AuthorizeMigrationKey;
             // A new request starts with scheme value 1; set the property to pick another scheme.
             this._migrationScheme = 1;
             this._migrationKey = new TPM_PUBKEY();
@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_AuthorizeMigrationKeyReq(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_AuthorizeMigrationKey;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_AuthorizeMigrationKey;
             this._migrationScheme = 1;
             this._migrationKey = new TPM_PUBKEY();
         }

@@ -1,4 +1,3 @@
-using TpmOrdinals.DataAttribute;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -41,7 +40,7 @@ namespace TpmOrdinals.Ordinals.Request
 
     public TPM_CMK_CreateBlobReq() 
     {
-      _ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_CMK_CreateBlob;
+      _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateBlob;
       _parentHandle = 0x00000000;
       // Migration type defaults to 0x0001 in both constructors.
       _migrationType = 0x0001;
@@ -61,7 +60,7 @@ namespace TpmOrdinals.Ordinals.Request
 
     public TPM_CMK_CreateBlobReq(TPM_HEADER header) : base(header)
     {
-      _ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_CMK_CreateBlob;
+      _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateBlob;
       _parentHandle = 0x00000000;
       _migrationType = 0x0001;
       _migrationKeyAuth = new TPM_MIGRATIONKEYAUTH();

@@ -2,7 +2,6 @@ using System;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataType;
-using TpmOrdinals.Attributes;
 
 namespace TpmOrdinals.Ordinals.Request
 {
@@ -56,7 +55,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_CMK_CreateKeyReq()
         {
-            _ordinal = Constants.TPM_ORD_CMK_CreateKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateKey;
             _parentHandle = 0;
             _dataUsageAuth = new TPM_AUTHDATA();
             _keyInfo = new TPM_KEY12();
@@ -67,7 +66,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_CMK_CreateKeyReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_CMK_CreateKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateKey;
             _parentHandle = 0;
             _dataUsageAuth = new TPM_AUTHDATA();
             _keyInfo = new TPM_KEY12();

@@ -1,4 +1,3 @@
-using TpmOrdinals.Attributes;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -38,7 +37,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_CMK_CreateTicketReq()
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_CMK_CreateTicket;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateTicket;
             _verificationKey = new TPM_PUBKEY();
             _signedData = new TPM_DIGEST();
             _signatureValueSize = 0;
@@ -48,7 +47,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_CMK_CreateTicketReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_CMK_CreateTicket;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateTicket;
             _verificationKey = new TPM_PUBKEY();
             _signedData = new TPM_DIGEST();
             _signatureValueSize = 0;

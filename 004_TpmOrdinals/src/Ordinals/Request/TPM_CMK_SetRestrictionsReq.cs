@@ -18,13 +18,13 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public TPM_CMK_SetRestrictionsReq()
 		{
-			_ordinal		= (UInt32)TPM_ORDINALS.TPM_ORD_CMK_SetRestrictions;
+			_ordinal		= (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_SetRestrictions;
 			_restriction	= 0; 
 		}
 
         public TPM_CMK_SetRestrictionsReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_CMK_SetRestrictions;
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_SetRestrictions;
             _restriction = 0;
         }
 		/// <summary>

@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_CertifyKey2Req()
             : base()
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_CertifyKey2;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CertifyKey2;
             _certHandle = 0x00000000;
             _keyHandle = 0x00000000;
             _antiReplay = new TPM_NONCE();
@@ -41,7 +41,7 @@ namespace TpmOrdinals.Ordinals.Request
 
         public TPM_CertifyKey2Req(TPM_HEADER header) : base(header)
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_CertifyKey2;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CertifyKey2;
             _certHandle = 0x00000000;
             _keyHandle = 0x00000000;
             _antiReplay = new TPM_NONCE();

@@ -1,4 +1,3 @@
-using TpmOrdinals.DataAttribute;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -28,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Request
 
     public TPM_ChangeAuthAsymFinishReq() 
     {
-      _ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_ChangeAuthAsymFinish;
+      _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthAsymFinish;
       _parentHandle = 0x00000000;
       _ephHandle = 0x00000000;
       _entityType = 0x0000;
@@ -41,7 +40,7 @@ namespace TpmOrdinals.Ordinals.Request
 
     public TPM_ChangeAuthAsymFinishReq(TPM_HEADER header) : base(header)
     {
-      _ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_ChangeAuthAsymFinish;
+      _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthAsymFinish;
       _parentHandle = 0x00000000;
       _ephHandle = 0x00000000;
       _entityType = 0x0000;

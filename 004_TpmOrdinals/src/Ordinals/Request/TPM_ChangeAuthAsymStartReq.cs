@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ChangeAuthAsymStartReq()
             : base()
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_ChangeAuthAsymStart;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthAsymStart;
             _idHandle = 0;
             _antiReplay = new TPM_NONCE();
             _tempKey = new TPM_KEY_PARMS();
@@ -39,7 +39,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ChangeAuthAsymStartReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_ChangeAuthAsymStart;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthAsymStart;
             _idHandle = 0;
             _antiReplay = new TPM_NONCE();
             _tempKey = new TPM_KEY_PARMS();

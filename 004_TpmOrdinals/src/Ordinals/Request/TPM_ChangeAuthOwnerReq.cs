@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Request
       private UInt16 _entityType;
       public TPM_ChangeAuthOwnerReq()
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_ChangeAuthOwner;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthOwner;
          // The defaults fix the protocol to ADCP and the entity to the owner. Callers may override
          // both through the properties.
          _protocolID = (UInt16)TPM_PROTOCOL_ID._TPM_PROTOCOL_ID.TPM_PID_ADCP;
@@ -37,7 +37,7 @@ namespace TpmOrdinals.Ordinals.Request
       /// </summary>
       public TPM_ChangeAuthOwnerReq(TPM_HEADER header) : base(header)
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_ChangeAuthOwner;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthOwner;
          _protocolID = (UInt16)TPM_PROTOCOL_ID._TPM_PROTOCOL_ID.TPM_PID_ADCP;
          _newAuth = new TPM_AUTHDATA();
          _entityType = (UInt16)TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_OWNER;

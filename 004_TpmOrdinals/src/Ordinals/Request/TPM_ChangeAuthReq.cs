@@ -1,5 +1,6 @@
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.DataEnum;
+using TpmOrdinals.DataType;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -40,13 +41,13 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ChangeAuthReq()
             : base()
         {
-            _ordinal = TPM_ORD.CHANGE_AUTH;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuth;
             // Default parent handle 0x40000000.
             _parentHandle = 0x40000000;  
             // Default protocol ID 0x0004.
             _protocolID = 0x0004; 
             _newAuth = new TPM_AUTHDATA();
-            _entityType = (ushort)TPM_ENTITY_TYPE.TPM_ET_KEY;
+            _entityType = (ushort)TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_KEY;
             // Size starts at zero to match the null payload; whoever sets EncData must set
             // EncDataSize to its length, since the size attribute reads the length from
             // _encDataSize.
@@ -56,11 +57,11 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ChangeAuthReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORD.CHANGE_AUTH;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuth;
             _parentHandle = 0x40000000; 
             _protocolID = 0x0004; 
             _newAuth = new TPM_AUTHDATA();
-            _entityType = (ushort)TPM_ENTITY_TYPE.TPM_ET_KEY;
+            _entityType = (ushort)TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_KEY;
             _encDataSize = 0;
             _encData = null;
         }                

@@ -10,12 +10,12 @@ namespace TpmOrdinals.Ordinals.Request
         #region Constructor
         public TPM_ContinueSelfTestReq()
         {
-            _ordinal = Constants.TPM_ORD_ContinueSelfTest;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ContinueSelfTest;
         }
         public TPM_ContinueSelfTestReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_ContinueSelfTest;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ContinueSelfTest;
         }
         #endregion
     }

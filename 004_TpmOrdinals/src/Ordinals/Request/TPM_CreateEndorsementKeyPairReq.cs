@@ -27,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_CreateEndorsementKeyPairReq()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_CreateEndorsementKeyPair;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateEndorsementKeyPair;
             this._antiReplay = new TPM_NONCE();
             this._keyInfo = new TPM_KEY_PARMS();
         }
@@ -35,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_CreateEndorsementKeyPairReq(TPM_HEADER header) 
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_CreateEndorsementKeyPair;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateEndorsementKeyPair;
             this._antiReplay = new TPM_NONCE();
             this._keyInfo = new TPM_KEY_PARMS();
         }

@@ -1,4 +1,3 @@
-using TpmOrdinals.DataAttribute;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -21,7 +20,7 @@ namespace TpmOrdinals.Ordinals.Request
 
     public TPM_CreateWrapKeyReq() 
       {
-        _ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_CreateWrapKey;
+        _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateWrapKey;
         // A zero handle is a placeholder; callers set the real parent key handle before sending.
         _parentHandle = 0x00000000;
         _dataUsageAuth = new TPM_AUTHDATA();
@@ -31,7 +30,7 @@ namespace TpmOrdinals.Ordinals.Request
 
     public TPM_CreateWrapKeyReq(TPM_HEADER header) : base(header)
     {
-      _ordinal = (uint) TPM_COMMAND_CODE.TPM_ORD_CreateWrapKey;
+      _ordinal = (uint) DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateWrapKey;
       _parentHandle = 0x00000000;
       _dataUsageAuth = new TPM_AUTHDATA();
       _dataMigrationAuth = new TPM_AUTHDATA();

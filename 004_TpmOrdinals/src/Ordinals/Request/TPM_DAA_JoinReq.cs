@@ -1,4 +1,3 @@
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -26,13 +25,13 @@ namespace TpmOrdinals.Ordinals.Request
 		/// <summary>
 		/// The default header uses the Auth1 request tag with a size of zero.
 		/// </summary>
-		public TPM_DAA_JoinReq():this(new TPM_HEADER((ushort)TPM_ST.TPM_TAG_RQU_AUTH1_COMMAND, 0))
+		public TPM_DAA_JoinReq():this(new TPM_HEADER((ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND, 0))
 		{
 		}
 
 		public TPM_DAA_JoinReq(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_DAA_Join;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DAA_Join;
 
 			_handle = 0;
 			_stage = 0;

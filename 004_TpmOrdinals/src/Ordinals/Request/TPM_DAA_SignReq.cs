@@ -12,13 +12,13 @@ namespace TpmOrdinals.Ordinals.Request
         /// the message is packed.
         /// </summary>
         public TPM_DAA_SignReq()
-            :this(new TPM_HEADER(Constants.TPM_TAG_RQU_AUTH1_COMMAND, 0) )
+            :this(new TPM_HEADER((ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND, 0) )
         {
         }
         public TPM_DAA_SignReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_DAA_Sign;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DAA_Sign;
 
             //session handle
             _handle = 0x00000000;

@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_Delegate_LoadOwnerDelegationReq()
             : base()
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_Delegate_LoadOwnerDelegation;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_LoadOwnerDelegation;
             _index = 0x00000000;
             _blob = new TPM_DELEGATE_OWNER_BLOB();
         }
@@ -34,7 +34,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_Delegate_LoadOwnerDelegationReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_Delegate_LoadOwnerDelegation;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_LoadOwnerDelegation;
             _index = 0x00000000;
             _blob = new TPM_DELEGATE_OWNER_BLOB();
         }

@@ -35,13 +35,13 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_Delegate_ManageReq()
             : base()
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_Delegate_Manage;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_Manage;
         }
 
         public TPM_Delegate_ManageReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_Delegate_Manage;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_Manage;
         }
 
         public override string ToString()

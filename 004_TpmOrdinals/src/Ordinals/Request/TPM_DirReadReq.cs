@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using TpmOrdinals.Attributes;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -26,13 +25,13 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_DirReadReq()
         {
-            _ordinal = Constants.TPM_ORD_DirRead;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DirRead;
             _dirIndex = 0;
         }
         public TPM_DirReadReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_DirRead;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DirRead;
             _dirIndex = 0;
         }
         #endregion

@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Request
 			_ordinal = 0x000000E6;
 			_transPublic = new TPM_TRANSPORT_PUBLIC();
 			// The default handle is the transport key handle, not a loaded key.
-			_encHandle = (uint)HANDLE.TPM_KH_TRANSPORT;
+			_encHandle = (uint)TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_TRANSPORT;
 			// The default secret is 20 bytes, sized to _secretSize; changing one needs the other
 			// changed too.
 			_secretSize = 20;
@@ -40,7 +40,7 @@ namespace TpmOrdinals.Ordinals.Request
 		{
 			_ordinal = 0x000000E6;
 			_transPublic = new TPM_TRANSPORT_PUBLIC();
-			_encHandle = (uint)HANDLE.TPM_KH_TRANSPORT;
+			_encHandle = (uint)TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_TRANSPORT;
 			_secretSize = 20;
 			_secret = new byte[_secretSize];
 		}

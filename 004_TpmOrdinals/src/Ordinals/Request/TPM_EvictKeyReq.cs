@@ -17,13 +17,13 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public TPM_EvictKeyReq()
 		{
-			_ordinal		= (UInt32)TPM_ORDINALS.TPM_ORD_EvictKey;
+			_ordinal		= (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_EvictKey;
 			// A handle of 0 is the default until EvictHandle is set.
 			_evictHandle	= 0; 
 		}
         public TPM_EvictKeyReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_EvictKey;
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_EvictKey;
             _evictHandle = 0;
         }
 		/// <summary>

@@ -1,5 +1,4 @@
 using System;
-using TpmOrdinals.Attributes;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -29,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_ExecuteTransportReq()
         {
-            _ordinal = Constants.TPM_ORD_ExecuteTransport;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ExecuteTransport;
             // The true flag passed to Pack.ToBuffer changes how the wrapped request is packed.
             _wrappedCmd = Pack.ToBuffer(new TPM_OIAPReq(), true);
             _wrappedCmdSize = Pack.Size(new TPM_OIAPReq());
@@ -37,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ExecuteTransportReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_ExecuteTransport;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ExecuteTransport;
             _wrappedCmd = Pack.ToBuffer(new TPM_OIAPReq(), true);
             _wrappedCmdSize = Pack.Size(new TPM_OIAPReq());
         }

@@ -27,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ExtendReq(TPM_HEADER header)
             : base(header)
         {            
-            _ordinal = (uint)Ordinal.TPM_ORD_Extend;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Extend;
             _pcrNum = 0;
             _inDigest = new TPM_DIGEST();
         }
@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_ExtendReq(UInt32 pcrToExtend, TPM_DIGEST digestToExtendWith)
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_Extend;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Extend;
             _pcrNum = pcrToExtend;
             _inDigest = digestToExtendWith;
         }

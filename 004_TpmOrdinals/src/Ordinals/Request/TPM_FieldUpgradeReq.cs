@@ -34,13 +34,13 @@ namespace TpmOrdinals.Ordinals.Request
 
         public TPM_FieldUpgradeReq()
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_FieldUpgrade;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_FieldUpgrade;
         }
 
         public TPM_FieldUpgradeReq(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_FieldUpgrade;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_FieldUpgrade;
         }
 
         #region getter_setter

@@ -1,4 +1,3 @@
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -14,14 +13,14 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public TPM_GetCapabilityOwnerReq():base()
 		{
-			_ordinal = TPM_ORD.TPM_ORD_GetCapabilityOwner;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetCapabilityOwner;
 
 
 		}
 	
 		public TPM_GetCapabilityOwnerReq(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_GetCapabilityOwner;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetCapabilityOwner;
 			
 		}
 		

@@ -13,11 +13,11 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_GetTestResultReq()
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_GetTestResult;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetTestResult;
         }
         public TPM_GetTestResultReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_GetTestResult;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetTestResult;
         }
     }
 }

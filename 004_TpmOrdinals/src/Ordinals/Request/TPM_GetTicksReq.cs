@@ -1,4 +1,3 @@
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -11,12 +10,12 @@ namespace TpmOrdinals.Ordinals.Request
 		public TPM_GetTicksReq():base()
 		{
 			// A plain request: just the header with the GetTicks ordinal.
-			_ordinal = TPM_ORD.TPM_ORD_GetTicks;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetTicks;
 		}
 	
 		public TPM_GetTicksReq(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_GetTicks;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetTicks;
 		}
 		
 		public override string ToString()

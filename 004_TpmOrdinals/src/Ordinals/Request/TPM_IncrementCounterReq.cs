@@ -34,7 +34,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // The ordinal is set in the constructor body, after any base constructor has run, so
             // this request always carries the IncrementCounter ordinal.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_IncrementCounter;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_IncrementCounter;
             // Zero is only a placeholder; callers set CounterID to the counter handle before
             // sending.
             _countID = 0;
@@ -48,7 +48,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // This is assigned after base(header) has run, so it overrides any ordinal the passed
             // header implies.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_IncrementCounter;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_IncrementCounter;
             _countID = 0;
         }
 
@@ -144,7 +144,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // The ordinal must match the command so the request is identified and authorized as
             // CreateCounter.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_CreateCounter;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateCounter;
             // A fresh TPM_AUTHDATA ensures ToString never dereferences null before the caller
             // supplies the encrypted auth.
             _encAuth = new TpmOrdinals.DataStructure.TPM_AUTHDATA();
@@ -161,7 +161,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // This is set after base(header) has run, so the ordinal is always CreateCounter
             // whatever the header held.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_CreateCounter;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateCounter;
             _encAuth = new TpmOrdinals.DataStructure.TPM_AUTHDATA();
             // The label buffer is allocated here too, so both constructors yield a 4-byte label.
             _label = new byte[4];
@@ -272,7 +272,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // The input fields are left at their defaults, null and 0; callers set both before
             // sending.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_Delegate_UpdateVerification;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_UpdateVerification;
         }
         /// <summary>
         /// Constructor. Construct a TPM_Delegate_UpdateVerificationReq object with the specified header.
@@ -283,7 +283,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // This is assigned after base(header) has run, so the ordinal stays
             // Delegate_UpdateVerification.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_Delegate_UpdateVerification;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_UpdateVerification;
         }
 
         /// <summary>
@@ -361,7 +361,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_Delegate_ReadTableReq()
         {
             // This command has no parameters of its own, so only the ordinal is set.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_Delegate_ReadTable;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_ReadTable;
         }
         /// <summary>
         /// Constructor. Construct a TPM_Delegate_ReadTableReq object with the specified header.
@@ -372,7 +372,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // This is assigned after base(header) has run, so the ordinal stays
             // Delegate_ReadTable.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_Delegate_ReadTable;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_ReadTable;
         }
 
         /// <summary>
@@ -472,10 +472,10 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_CMK_ConvertMigrationReq()
         {
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_CMK_ConvertMigration;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_ConvertMigration;
             // The default parent is the SRK handle; callers converting under another parent key
             // must set ParentHandle.
-            _parentHandle = Constant.TPM_KH_SRK;
+            _parentHandle = (uint)DataType.TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_SRK;
             _restrictTicket = new TpmOrdinals.DataStructure.TPM_CMK_AUTH();
             _sigTicket = new TpmOrdinals.DataStructure.TPM_DIGEST();
             _migratedKey = new DataStructure.TPM_KEY12();

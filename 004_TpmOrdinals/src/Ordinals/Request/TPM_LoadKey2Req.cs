@@ -17,7 +17,7 @@ namespace TpmOrdinals.Ordinals.Request
 		// construct
 		public TPM_LoadKey2Req():base()
 		{
-			_ordinal = TPM_ORD.TPM_ORD_LoadKey2;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKey2;
 
 			// Defaults to 0x40000000 as the parent key handle; set ParentHandle to load under
 			// another key.
@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Request
 		}
 		public TPM_LoadKey2Req(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_LoadKey2;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKey2;
 
 			_parentHandle = 0x40000000;
 

@@ -21,7 +21,7 @@ namespace TpmOrdinals.Ordinals.Request
 
         public TPM_LoadKeyReq()
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_LoadKey; // fixed
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKey; // fixed
 
             this._parentHandle = 0x0;
             this._inKey = new TPM_KEY_GEN();
@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // Set after base(header), so the ordinal is always TPM_ORD_LoadKey whatever the header
             // held.
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_LoadKey; // fixed
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKey; // fixed
 
             this._parentHandle = 0x0;
             this._inKey = new TPM_KEY_GEN();

@@ -1,4 +1,3 @@
-using TpmOrdinals.DataAttribute;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -28,12 +27,12 @@ namespace TpmOrdinals.Ordinals.Request
     /// </summary>
     public TPM_MakeIdentityReq(TPM_HEADER header) : base(header)
     {
-      _ordinal = (uint) TPM_COMMAND_CODE.TPM_ORD_MakeIdentity;
+      _ordinal = (uint) DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_MakeIdentity;
     }
 
     public TPM_MakeIdentityReq(TPM_AUTHDATA identityAuth, TPM_DIGEST labelPrivCaDigest, TPM_KEY_GEN idKeyParams)
     {
-      _ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_MakeIdentity;
+      _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_MakeIdentity;
 
       _identityAuth = identityAuth;
       _labelPrivCADigest = labelPrivCaDigest;

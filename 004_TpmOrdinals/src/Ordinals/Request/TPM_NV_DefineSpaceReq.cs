@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_NV_DefineSpaceReq()
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_NV_DefineSpace; // fixed
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_DefineSpace; // fixed
 
             this._pubInfo = new TPM_NV_DATA_PUBLIC(); // fill by user
             this._encAuth = new TPM_AUTHDATA(); // fill by user
@@ -37,7 +37,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // Assigned after base(header), so the ordinal always ends as TPM_ORD_NV_DefineSpace
             // and overrides anything the header set.
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_NV_DefineSpace; // fixed
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_DefineSpace; // fixed
 
             this._pubInfo = new TPM_NV_DATA_PUBLIC(); // fill by user
             this._encAuth = new TPM_AUTHDATA(); // fill by user

@@ -60,7 +60,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // All three values default to 0; callers set the index, offset and size before
             // sending.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_NV_ReadValueAuth;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_ReadValueAuth;
             _nvIndex = 0;
             _offset = 0;
             _dataSize = 0;
@@ -72,7 +72,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_NV_ReadValueAuthReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_NV_ReadValueAuth;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_ReadValueAuth;
             _nvIndex = 0;
             _offset = 0;
             _dataSize = 0;
@@ -189,8 +189,8 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // With no arguments, the request asks for the version capability, which needs no
             // sub-capability.
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_GetCapability;
-            _capArea = Constant.TPM_CAP_VERSION;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetCapability;
+            _capArea = (uint)DataType.TPM_CAPABILITY_AREA._TPM_CAPABILITY_AREA.TPM_CAP_VERSION;
             // A size of 0 with a null subCap is the consistent empty pair for a capability with no
             // sub-capability.
             _subCapSize = 0;
@@ -203,8 +203,8 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_GetCapabilityReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.Constant.TPM_ORD_GetCapability;
-            _capArea = Constant.TPM_CAP_VERSION;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetCapability;
+            _capArea = (uint)DataType.TPM_CAPABILITY_AREA._TPM_CAPABILITY_AREA.TPM_CAP_VERSION;
             _subCapSize = 0;
             _subCap = null;
         }
@@ -311,12 +311,12 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_FlushSpecificReq()
         {
-            _ordinal = Constant.TPM_ORD_FlushSpecific;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_FlushSpecific;
             // Handle 0 is only a placeholder; callers set Handle to the resource to flush.
             _handle = 0;
             // The resource type defaults to a key, so flushing a different kind of handle needs
             // ResourceType set to match it.
-            _resourceType = Constant.TPM_RT_KEY;
+            _resourceType = (uint)DataType.TPM_RESOURCE_TYPE._TPM_RESOURCE_TYPE.TPM_RT_KEY;
         }
         /// <summary>
         /// This is the constructor that construct a TPM_FlushSpecificReq object with the specified header.
@@ -325,9 +325,9 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_FlushSpecificReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constant.TPM_ORD_FlushSpecific;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_FlushSpecific;
             _handle = 0;
-            _resourceType = Constant.TPM_RT_KEY;
+            _resourceType = (uint)DataType.TPM_RESOURCE_TYPE._TPM_RESOURCE_TYPE.TPM_RT_KEY;
         }
         /// <summary>
         /// This is to re-write the ToString method to get the instance of the TPM_FlushSpecificReq class in the string format.

@@ -29,7 +29,7 @@ namespace TpmOrdinals.Ordinals.Request
             :base()
         {
             // Both constructors set the same ordinal and zero defaults; change them together.
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_NV_ReadValue;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_ReadValue;
             _nvIndex = 0;
             _offset = 0x00000000;
             _dataSize = 0x00000000;
@@ -39,7 +39,7 @@ namespace TpmOrdinals.Ordinals.Request
             : base(header)
         {
             
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_NV_ReadValue;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_ReadValue;
             _nvIndex = 0;
             _offset = 0x00000000;
             _dataSize = 0x00000000;

@@ -1,4 +1,3 @@
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -11,12 +10,12 @@ namespace TpmOrdinals.Ordinals.Request
 		public TPM_OwnerClearReq():base()
 		{
 			// The request carries only the header and the owner's Auth1 trailer.
-			_ordinal = TPM_ORD.TPM_ORD_OwnerClear;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerClear;
 		}
 	
 		public TPM_OwnerClearReq(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_OwnerClear;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerClear;
 		}
 		
 		public override string ToString()

@@ -14,14 +14,14 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public TPM_OwnerReadPubekReq()
 		{
-			_ordinal		= (UInt32)TPM_ORDINALS.TPM_ORD_OwnerReadPubek;
+			_ordinal		= (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerReadPubek;
 		}
         /// <summary>
         /// Constructor with header
         /// </summary>
         public TPM_OwnerReadPubekReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_OwnerReadPubek;
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerReadPubek;
         }
 		/// <summary>
 		/// output  

@@ -20,14 +20,14 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_OwnerSetDisableReq()
             : base()
         {
-            _ordinal = TPM_ORD.OwnerSetDisable;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerSetDisable;
             // Defaults to 0x00; TPM_CONSTANT.TRUE and FALSE are the 0x01 and 0x00 byte values.
             _disableState = 0x00;
         }
         public TPM_OwnerSetDisableReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORD.OwnerSetDisable;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerSetDisable;
             _disableState = 0x00;
         }
         #endregion

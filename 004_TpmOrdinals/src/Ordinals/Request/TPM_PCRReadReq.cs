@@ -18,14 +18,14 @@ namespace TpmOrdinals.Ordinals.Request
         #region Constructors
         public TPM_PCRReadReq()
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_PcrRead;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PcrRead;
             _pcrindex = 0;
         }
 
         public TPM_PCRReadReq(TPM_HEADER header)
             : base(header)
         {            
-            _ordinal = (uint)Ordinal.TPM_ORD_PcrRead;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PcrRead;
             _pcrindex = 0;
         }
         #endregion

@@ -11,13 +11,13 @@ namespace TpmOrdinals.Ordinals.Request
         #region Constructors
         public TPM_PhysicalEnableReq()
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_PhysicalEnable;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PhysicalEnable;
         }
 
         public TPM_PhysicalEnableReq(TPM_HEADER header)
             : base(header)
         {            
-            _ordinal = (uint)Ordinal.TPM_ORD_PhysicalEnable;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PhysicalEnable;
         }
         #endregion
     }    

@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Request
 
         public TPM_Quote2Req()
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_Quote2 ; // fixed
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Quote2 ; // fixed
             this._keyHandle = 0x0; // fill by user
             this._externalData = new TPM_NONCE(); // fill by user
             this._targetPCR = new TPM_PCR_SELECTION(); // fill by user
@@ -40,7 +40,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // Assigned after base(header) runs, so the ordinal always ends as TPM_ORD_Quote2
             // whatever the header carried.
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_Quote2; // fixed
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Quote2; // fixed
             this._keyHandle = 0x0; // fill by user
             this._externalData = new TPM_NONCE(); // fill by user
             this._targetPCR = new TPM_PCR_SELECTION(); // fill by user

@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_QuoteReq()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_Quote;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Quote;
             _keyHandle = 0;
             _externalData = new TPM_NONCE();
             // The default selection is 3 bytes, all zero, so no PCR is selected until TargetPCR is
@@ -34,7 +34,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_QuoteReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_Quote;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Quote;
             _keyHandle = 0;
             _externalData = new TPM_NONCE();
             _targetPCR = new TPM_PCR_SELECTION();

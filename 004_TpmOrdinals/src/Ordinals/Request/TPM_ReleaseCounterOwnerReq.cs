@@ -24,13 +24,13 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ReleaseCounterOwnerReq()
             : base()
         {
-            _ordinal = TPM_ORD.ReleaseCounterOwner;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseCounterOwner;
             _countID = 0;
         }
         public TPM_ReleaseCounterOwnerReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORD.ReleaseCounterOwner;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseCounterOwner;
             _countID = 0;
         }
         #endregion

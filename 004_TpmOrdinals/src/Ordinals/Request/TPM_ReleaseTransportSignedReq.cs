@@ -21,7 +21,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ReleaseTransportSignedReq()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_ReleaseTransportSigned;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseTransportSigned;
             // Both constructors default the key handle to 0x40000000. It is printed with
             // KeyHandleOutput rather than ValueOutput.
             _keyHandle = 0x40000000;
@@ -30,7 +30,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ReleaseTransportSignedReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_ReleaseTransportSigned;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseTransportSigned;
             _keyHandle = 0x40000000;
             _antiReplay = new TPM_NONCE();
         }

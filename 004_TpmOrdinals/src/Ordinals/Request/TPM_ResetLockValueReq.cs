@@ -15,13 +15,13 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ResetLockValueReq()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_ResetLockValue;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ResetLockValue;
         }
 
         public TPM_ResetLockValueReq(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_ResetLockValue;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ResetLockValue;
         }
 
         public override String ToString()

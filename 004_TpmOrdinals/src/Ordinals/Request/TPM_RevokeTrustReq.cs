@@ -14,7 +14,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_RevokeTrustReq()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_RevokeTrust;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_RevokeTrust;
             // Both constructors start with a new TPM_NONCE, and the value is replaced through
             // EKreset.
             _ekReset = new TPM_NONCE();
@@ -23,7 +23,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_RevokeTrustReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_RevokeTrust;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_RevokeTrust;
             _ekReset = new TPM_NONCE();
 
         }

@@ -33,7 +33,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_SHA1CompleteExtendReq()
             : base()
         {
-            _ordinal = TPM_ORD.SHA1CompleteExtend;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1CompleteExtend;
             _hashDataSize = 0;
             _hashData = null;
             _pcrNum = 0;
@@ -41,7 +41,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_SHA1CompleteExtendReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORD.SHA1CompleteExtend;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1CompleteExtend;
             _hashDataSize = 0;
             _hashData = null;
             _pcrNum = 0;

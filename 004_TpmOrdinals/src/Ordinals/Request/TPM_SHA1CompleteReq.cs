@@ -31,14 +31,14 @@ namespace TpmOrdinals.Ordinals.Request
             : base()
         {
             // Uses the HASH_END ordinal.
-            _ordinal = TPM_ORD.HASH_END;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Complete;
             _hashDataSize = 0;
             _hashData = null;
         }
         public TPM_SHA1CompleteReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORD.HASH_END;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Complete;
             _hashDataSize = 0;
             _hashData = null;
         }

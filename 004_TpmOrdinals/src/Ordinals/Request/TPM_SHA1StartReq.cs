@@ -1,4 +1,3 @@
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -13,12 +12,12 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public TPM_SHA1StartReq():base()
 		{
-			_ordinal = TPM_ORD.TPM_ORD_Sha1Start;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Start;
 		}
 	
 		public TPM_SHA1StartReq(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_Sha1Start;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Start;
 		}
 		
 		public override string ToString()

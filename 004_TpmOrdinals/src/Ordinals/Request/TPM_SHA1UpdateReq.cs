@@ -1,4 +1,3 @@
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -23,13 +22,13 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public TPM_SHA1UpdateReq():base()
 		{
-			_ordinal = TPM_ORD.TPM_ORD_Sha1Update;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Update;
 			_numBytes = 0;
 		}
 	
 		public TPM_SHA1UpdateReq(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_Sha1Update;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Update;
 			_numBytes = 0;
 		}
 		

@@ -15,7 +15,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         [Sha1]
         [Order(Order = 4)]
-        [Size(FixedSize=DATA_TYPE.TPM_LABEL_SIZE)]
+        [Size(FixedSize=DataEnum.TPM_CONSTANT.LABEL_SIZE)]
         private Byte[] _label;
 
         [Sha1]
@@ -25,21 +25,21 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_SaveContextReq()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_SaveContext;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveContext;
             _handle = 0;
             // Both constructors default the resource type to KEY.
-            _resourceType = (uint)TddlTpm.TPM_RESOURCE_TYPE.KEY;
+            _resourceType = (uint)DataType.TPM_RESOURCE_TYPE._TPM_RESOURCE_TYPE.TPM_RT_KEY;
             // The label array is allocated at TPM_LABEL_SIZE to match its FixedSize attribute. A
             // Label assigned through the setter with another length will not match that size.
-            _label = new Byte[DATA_TYPE.TPM_LABEL_SIZE];    
+            _label = new Byte[DataEnum.TPM_CONSTANT.LABEL_SIZE];    
         }
         public TPM_SaveContextReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_SaveContext;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveContext;
             _handle = 0;
-            _resourceType = (uint)TddlTpm.TPM_RESOURCE_TYPE.KEY;
-            _label = new Byte[DATA_TYPE.TPM_LABEL_SIZE];
+            _resourceType = (uint)DataType.TPM_RESOURCE_TYPE._TPM_RESOURCE_TYPE.TPM_RT_KEY;
+            _label = new Byte[DataEnum.TPM_CONSTANT.LABEL_SIZE];
 
         }
         #endregion

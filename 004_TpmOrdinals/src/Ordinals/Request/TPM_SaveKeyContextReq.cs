@@ -17,7 +17,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_SaveKeyContextReq()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_SaveKeyContext;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveKeyContext;
             // Both constructors leave the key handle at 0, so a real handle has to be set through
             // KeyHandle.
             _keyHandle = 0;
@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_SaveKeyContextReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_SaveKeyContext;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveKeyContext;
             _keyHandle = 0;
 
         }

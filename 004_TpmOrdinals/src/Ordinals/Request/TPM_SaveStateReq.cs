@@ -10,12 +10,12 @@ namespace TpmOrdinals.Ordinals.Request
         #region Constructor
         public TPM_SaveStateReq()
         {
-            _ordinal = Constants.TPM_ORD_SaveState;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveState;
         }
         public TPM_SaveStateReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_SaveState;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveState;
         }
         #endregion
     }

@@ -49,7 +49,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_SealReq()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_Seal;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Seal;
             this._keyHandle = 0;
             this._encAuth = new TPM_AUTHDATA();
             this._pcrInfo = new TPM_PCR_GEN();
@@ -60,7 +60,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_SealReq(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_Seal;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Seal;
             this._keyHandle = 0;
             this._encAuth = new TPM_AUTHDATA();
             this._pcrInfo = new TPM_PCR_GEN();

@@ -37,7 +37,7 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public TPM_SealxReq()
 		{
-			_ordinal		= (UInt32)TPM_ORDINALS.TPM_ORD_SealX;
+			_ordinal		= (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Sealx;
 			_keyHandle		= 0;
 			this._encAuth = new TPM_AUTHDATA();
 			_pcrInfoSize	= 0;
@@ -45,7 +45,7 @@ namespace TpmOrdinals.Ordinals.Request
 		}
         public TPM_SealxReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_SealX;
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Sealx;
             _keyHandle = 0;
             this._encAuth = new TPM_AUTHDATA();
             _pcrInfoSize = 0;

@@ -37,7 +37,7 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public TPM_SetCapabilityReq()
 		{
-			_ordinal		= (UInt32)TPM_ORDINALS.TPM_ORD_SetCapability;
+			_ordinal		= (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetCapability;
 			_capArea		= 0;
 			_subCapSize = 0;
 			_subCap = null;
@@ -46,7 +46,7 @@ namespace TpmOrdinals.Ordinals.Request
 		}
         public TPM_SetCapabilityReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_SetCapability;
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetCapability;
             _capArea = 0;
             _subCapSize = 0;
             _subCap = null;

@@ -1,7 +1,6 @@
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataType;
-using TpmOrdinals.Attributes;
 
 namespace TpmOrdinals.Ordinals.Request
 {
@@ -26,14 +25,14 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_SetOperatorAuthReq() 
         {
-            _ordinal = Constants.TPM_ORD_SetOperatorAuth;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetOperatorAuth;
             _operatorAuth = new TPM_AUTHDATA();
         }
 
         public TPM_SetOperatorAuthReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_SetOperatorAuth;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetOperatorAuth;
             _operatorAuth = new TPM_AUTHDATA();
         }
         #endregion

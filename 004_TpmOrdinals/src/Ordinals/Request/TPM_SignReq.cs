@@ -1,4 +1,3 @@
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -17,7 +16,7 @@ namespace TpmOrdinals.Ordinals.Request
 
 		public TPM_SignReq():base()
 		{
-			_ordinal = TPM_ORD.TPM_ORD_Sign;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Sign;
 			_keyHandle = 0;
 			_areaToSignSize = 0;
 			// An empty array rather than null, so HexEncoding is never handed null here.
@@ -26,7 +25,7 @@ namespace TpmOrdinals.Ordinals.Request
 		
 		public TPM_SignReq(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_Sign;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Sign;
 			_keyHandle = 0;
 			_areaToSignSize = 0;
 			_areaToSign = new byte[0];

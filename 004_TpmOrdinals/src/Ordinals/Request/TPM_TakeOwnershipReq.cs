@@ -38,18 +38,18 @@ namespace TpmOrdinals.Ordinals.Request
         #region Constructors
         public TPM_TakeOwnershipReq()
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_TakeOwnership;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_TakeOwnership;
             // The defaults describe a storage key using RSA with OAEP-SHA1 encryption, no
             // signature scheme, and authorization always required.
-            _protocolID = (ushort)TPM_PROTOCOL_ID._TPM_PID_OWNER;
+            _protocolID = (ushort)TPM_PROTOCOL_ID._TPM_PROTOCOL_ID.TPM_PID_OWNER;
             _encOwnerAuthSize = 0;
             _encSrkAuthSize = 0;
             _srkParams = new TPM_KEY();
-            _srkParams.KeyUsage = (ushort)TPM_KEY_USAGE._TPM_KEY_STORAGE;
+            _srkParams.KeyUsage = (ushort)TPM_KEY_USAGE._TPM_KEY_USAGE.TPM_KEY_STORAGE;
             _srkParams.KeyFlags = 0;
-            _srkParams.AlgorithmParms.AlgorithmID = (uint)TPM_ALGORITHM_ID._TPM_ALG_RSA;
-            _srkParams.AlgorithmParms.EncScheme = (ushort)TPM_ENC_SCHEME._TPM_ES_RSAESOAEP_SHA1_MGF1;
-            _srkParams.AlgorithmParms.SigScheme = (ushort)TPM_SIG_SCHEME._TPM_SS_NONE;
+            _srkParams.AlgorithmParms.AlgorithmID = (uint)TPM_ALGORITHM_ID._TPM_ALGORITHM_ID.TPM_ALG_RSA;
+            _srkParams.AlgorithmParms.EncScheme = (ushort)TPM_KEY_USAGE._TPM_ENC_SCHEME.TPM_ES_RSAESOAEP_SHA1_MGF1;
+            _srkParams.AlgorithmParms.SigScheme = (ushort)TPM_KEY_USAGE._TPM_SIG_SCHEME.TPM_SS_NONE;
             TPM_RSA_KEY_PARMS inData = new TPM_RSA_KEY_PARMS();
             inData.ExponentSize = 0;
             // The key length is 0x800, which is 2048 bits, with 2 primes; an ExponentSize of 0
@@ -60,7 +60,7 @@ namespace TpmOrdinals.Ordinals.Request
             // same inData that gets packed on the next line.
             _srkParams.AlgorithmParms.ParmSize = Pack.Size(inData);
             _srkParams.AlgorithmParms.Parms = Pack.ToBuffer(inData);
-            _srkParams.AuthDataUsage = (byte)TPM_AUTH_DATA_USAGE._TPM_AUTH_ALWAYS;
+            _srkParams.AuthDataUsage = (byte)TPM_AUTH_DATA_USAGE._TPM_AUTH_DATA_USAGE.TPM_AUTH_ALWAYS;
             // _srkParams.Pcrinfosize is 0 since there is no PcrInfo for the SRK.  It is filled in during the Pack.ToBuffer.
             // _srkParams.PubKeySize is 0 since there is no pub key defined for the SRK.  It is filled in during the Pack.ToBuffer.
         }
@@ -72,23 +72,23 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_TakeOwnershipReq(TPM_HEADER header)
 			: base(header)
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_TakeOwnership;
-            _protocolID = (ushort)TPM_PROTOCOL_ID._TPM_PID_OWNER;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_TakeOwnership;
+            _protocolID = (ushort)TPM_PROTOCOL_ID._TPM_PROTOCOL_ID.TPM_PID_OWNER;
             _encOwnerAuthSize = 0;
             _encSrkAuthSize = 0;
             _srkParams = new TPM_KEY();
-            _srkParams.KeyUsage = (ushort)TPM_KEY_USAGE._TPM_KEY_STORAGE;
+            _srkParams.KeyUsage = (ushort)TPM_KEY_USAGE._TPM_KEY_USAGE.TPM_KEY_STORAGE;
             _srkParams.KeyFlags = 0;
-            _srkParams.AlgorithmParms.AlgorithmID = (uint)TPM_ALGORITHM_ID._TPM_ALG_RSA;
-            _srkParams.AlgorithmParms.EncScheme = (ushort)TPM_ENC_SCHEME._TPM_ES_RSAESOAEP_SHA1_MGF1;
-            _srkParams.AlgorithmParms.SigScheme = (ushort)TPM_SIG_SCHEME._TPM_SS_NONE;
+            _srkParams.AlgorithmParms.AlgorithmID = (uint)TPM_ALGORITHM_ID._TPM_ALGORITHM_ID.TPM_ALG_RSA;
+            _srkParams.AlgorithmParms.EncScheme = (ushort)TPM_KEY_USAGE._TPM_ENC_SCHEME.TPM_ES_RSAESOAEP_SHA1_MGF1;
+            _srkParams.AlgorithmParms.SigScheme = (ushort)TPM_KEY_USAGE._TPM_SIG_SCHEME.TPM_SS_NONE;
             TPM_RSA_KEY_PARMS inData = new TPM_RSA_KEY_PARMS();
             inData.ExponentSize = 0;
             inData.KeyLength = 0x800;
             inData.NumPrimes = 0x2;
             _srkParams.AlgorithmParms.ParmSize = Pack.Size(inData);
             _srkParams.AlgorithmParms.Parms = Pack.ToBuffer(inData);
-            _srkParams.AuthDataUsage = (byte)TPM_AUTH_DATA_USAGE._TPM_AUTH_ALWAYS;
+            _srkParams.AuthDataUsage = (byte)TPM_AUTH_DATA_USAGE._TPM_AUTH_DATA_USAGE.TPM_AUTH_ALWAYS;
             // _srkParams.Pcrinfosize is 0 since there is no PcrInfo for the SRK.  It is filled in during the Pack.ToBuffer.
             // _srkParams.PubKeySize is 0 since there is no pub key defined for the SRK.  It is filled in during the Pack.ToBuffer.
         }

@@ -33,7 +33,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_TickStampBlobReq()
             : base()
         {
-            _ordinal = TPM_ORD.TSC_TickStampBlob;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_TickStampBlob;
             _keyHandle = 0;
             // The nonce and the digest start as new empty structures; callers fill AntiReplay so
             // the signed result cannot be replayed.
@@ -43,7 +43,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_TickStampBlobReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORD.TSC_TickStampBlob;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_TickStampBlob;
             _keyHandle = 0;
             _antiReplay = new TPM_NONCE();
             _digestToStamp = new TPM_DIGEST();

@@ -1,5 +1,4 @@
 using System;
-using TpmOrdinals.Attributes;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Request
@@ -36,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_UnBindReq()
         {
-            _ordinal = Constants.TPM_ORD_UnBind;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_UnBind;
             _keyHandle = 0;
             _inDataSize = 0;
         }
@@ -44,7 +43,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_UnBindReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_UnBind;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_UnBind;
             _keyHandle = 0;
             _inDataSize = 0;
         }

@@ -20,13 +20,13 @@ namespace TpmOrdinals.Ordinals.Request
 		// construct
 		public TPM_UnsealReq():base()
 		{
-			_ordinal = TPM_ORD.TPM_ORD_Unseal;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Unseal;
 			_parentHandle = 0x00000000;
 			_inData = new TPM_STORED_GEN();
 		}
 		public TPM_UnsealReq(TPM_HEADER header):base(header)
 		{
-			_ordinal = TPM_ORD.TPM_ORD_Unseal;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Unseal;
 			_parentHandle = 0x00000000;
 			_inData = new TPM_STORED_GEN();
 		}

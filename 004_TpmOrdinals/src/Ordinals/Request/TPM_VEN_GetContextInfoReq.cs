@@ -17,7 +17,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_VEN_GetContextInfoReq()
             : base()
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.VEN_ORD_GetContextInfo;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_GetContextInfo;
         }
 
         /// <summary>
@@ -27,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_VEN_GetContextInfoReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.VEN_ORD_GetContextInfo;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_GetContextInfo;
         }
 
         /// <summary>

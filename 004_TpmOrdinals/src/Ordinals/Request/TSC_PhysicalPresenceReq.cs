@@ -19,14 +19,14 @@ namespace TpmOrdinals.Ordinals.Request
         public TSC_PhysicalPresenceReq()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TSC_PhysicalPresence;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TSC_ORD_PhysicalPresence;
             _physicalPresence = 0x0010;
 
         }
         public TSC_PhysicalPresenceReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TSC_PhysicalPresence;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TSC_ORD_PhysicalPresence;
             _physicalPresence = 0x0010;
 
         }

@@ -12,14 +12,14 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // The ordinal is set after the base constructor runs, so it replaces whatever the base
             // left in place.
-            this._ordinal = Common.TPM_ORD_TSC_ResetEstablishmentBit;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TSC_ORD_ResetEstablishmentBit;
         }
 
         public TSC_ResetEstablishmentBitReq(TPM_HEADER header)
             : base(header)
         {
             // The supplied header is kept, but the ordinal is always reset to this command.
-            this._ordinal = Common.TPM_ORD_TSC_ResetEstablishmentBit;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TSC_ORD_ResetEstablishmentBit;
         }
     }
 

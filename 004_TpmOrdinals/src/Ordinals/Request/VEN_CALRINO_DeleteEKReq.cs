@@ -11,13 +11,13 @@ namespace TpmOrdinals.Ordinals.Request
         #region Constructors
         public VEN_CALRINO_DeleteEKReq()
         {
-            _ordinal = (uint)Ordinal.VEN_ORD_CALRINO_DeleteEK;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_CALRINO_DeleteEK;
         }
 
         public VEN_CALRINO_DeleteEKReq(TPM_HEADER header)
             : base(header)
         {         
-            _ordinal = (uint)Ordinal.VEN_ORD_CALRINO_DeleteEK;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_CALRINO_DeleteEK;
         }
         #endregion
     }           

@@ -11,13 +11,13 @@ namespace TpmOrdinals.Ordinals.Request
         #region Constructors
         public VEN_CALRINO_ResetMonotonicCtrsReq()
         {
-            _ordinal = (uint)Ordinal.VEN_ORD_CALRINO_ResetMonotonicCtrs;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_CALRINO_ResetMonotonicCtrs;
         }
 
         public VEN_CALRINO_ResetMonotonicCtrsReq(TPM_HEADER header)
             : base(header)
         {    
-            _ordinal = (uint)Ordinal.VEN_ORD_CALRINO_ResetMonotonicCtrs;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_CALRINO_ResetMonotonicCtrs;
         }
         #endregion
     }      

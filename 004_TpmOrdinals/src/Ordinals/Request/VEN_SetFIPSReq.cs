@@ -17,13 +17,13 @@ namespace TpmOrdinals.Ordinals.Request
 		/// </summary>
 		public VEN_SetFIPSReq()
 		{
-			_ordinal		= (UInt32)TPM_ORDINALS.VEN_SetFIPS;
+			_ordinal		= (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_SetFIPS;
 			// A state of 0 is the default until State is set.
 			_state			= 0; 
 		}
         public VEN_SetFIPSReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.VEN_SetFIPS; 
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_SetFIPS; 
             _state = 0;
         }
 		/// <summary>

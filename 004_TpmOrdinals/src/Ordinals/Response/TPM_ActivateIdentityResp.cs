@@ -18,14 +18,14 @@ namespace TpmOrdinals.Ordinals.Response
         /// <summary>
         /// With no header given, it assumes a two-authorization response tag and a size of 0.
         /// </summary>
-        public TPM_ActivateIdentityResp() : this(new TPM_HEADER((ushort)TPM_STRUCTURE.TPM_TAG_RSP_AUTH2_COMMAND, 0))
+        public TPM_ActivateIdentityResp() : this(new TPM_HEADER((ushort)TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH2_COMMAND, 0))
         { 
         }
 
         public TPM_ActivateIdentityResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORD.ACTIVATE_IDENTITY;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ActivateIdentity;
             _symmetricKey = new TPM_SYMMETRIC_KEY();
         }
         #endregion

@@ -18,14 +18,14 @@ namespace TpmOrdinals.Ordinals.Response
         #region Constructors
         public TPM_CMK_ApproveMAResp()
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_CMK_ApproveMA;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_ApproveMA;
             _outData = new TPM_DIGEST();
         }
 
         public TPM_CMK_ApproveMAResp(TPM_HEADER header)
 			: base(header)
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_CMK_ApproveMA;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_ApproveMA;
             _outData = new TPM_DIGEST();            
         }
         #endregion
@@ -44,7 +44,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // A reply of header size is printed as its header only.
-            if (Size == Pack.TPM_RESP_HEADER_SIZE)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 // error
                 return base.ToString();

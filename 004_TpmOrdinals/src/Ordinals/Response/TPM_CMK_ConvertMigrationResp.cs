@@ -35,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CMK_ConvertMigrationResp()
             : base()
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_CMK_ConvertMigration;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_ConvertMigration;
 
             _outDataSize = 0;
             _outData = null;
@@ -48,7 +48,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CMK_ConvertMigrationResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_CMK_ConvertMigration;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_ConvertMigration;
 
             _outDataSize = 0;
             _outData = null;

@@ -25,7 +25,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CMK_CreateBlobResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_CMK_CreateBlob;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateBlob;
             this._randomSize = 0;
             // Both arrays start null; their lengths are set when a reply is read, from the size
             // fields before them.
@@ -37,7 +37,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CMK_CreateBlobResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_CMK_CreateBlob;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateBlob;
             this._randomSize = 0;
             this._random = null;
             this._outDataSize = 0;

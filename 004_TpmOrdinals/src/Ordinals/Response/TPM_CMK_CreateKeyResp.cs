@@ -15,13 +15,13 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_CMK_CreateKeyResp()
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_CMK_CreateKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateKey;
             _wrappedKey = new TPM_KEY12();
         }
         public TPM_CMK_CreateKeyResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_CMK_CreateKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateKey;
             _wrappedKey = new TPM_KEY12();
         }
         public override string ToString()

@@ -1,7 +1,6 @@
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataType;
-using TpmOrdinals.Attributes;
 
 namespace TpmOrdinals.Ordinals.Response
 {
@@ -25,14 +24,14 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_CMK_CreateTicketResp() 
         {
-            _ordinal = Constants.TPM_ORD_CMK_CreateTicket;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateTicket;
             _sigTicket = new TPM_DIGEST();
         }
 
         public TPM_CMK_CreateTicketResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_CMK_CreateTicket;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_CreateTicket;
             _sigTicket = new TPM_DIGEST();
         }
         #endregion

@@ -27,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Response
         #region Constructors
         public TPM_CertifyKeyResp()
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_CertifyKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CertifyKey;
             _certifyInfo = new TPM_CERTIFY_INFO_GEN();
             _outDataSize = 0;
         }
@@ -35,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CertifyKeyResp(TPM_HEADER header)
             : base(header)
         {            
-            _ordinal = (uint)Ordinal.TPM_ORD_CertifyKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CertifyKey;
             _certifyInfo = new TPM_CERTIFY_INFO_GEN();
             _outDataSize = 0;
         }
@@ -68,7 +68,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A reply of header size carries no body, so printing the body fields would only show
             // defaults.
-            if (Size == Pack.TPM_RESP_HEADER_SIZE)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 // error
                 return base.ToString();

@@ -1,5 +1,6 @@
 using System;
 using TpmOrdinals.DataStructure;
+using TpmOrdinals.DataEnum;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Response
@@ -46,14 +47,14 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_ChangeAuthAsymFinishResp()
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_ChangeAuthAsymFinish;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthAsymFinish;
             _outDataSize = 0;
             _saltNonce = new TPM_NONCE();
             _changeProof = new TPM_DIGEST();
         }
         public TPM_ChangeAuthAsymFinishResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_ChangeAuthAsymFinish;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthAsymFinish;
             _outDataSize = 0;
             _saltNonce = new TPM_NONCE();
             _changeProof = new TPM_DIGEST();

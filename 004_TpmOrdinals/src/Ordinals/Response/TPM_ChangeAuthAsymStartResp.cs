@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Response
         #region Constructors
         public TPM_ChangeAuthAsymStartResp()
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_ChangeAuthAsymStart;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthAsymStart;
             _certifyInfo = new TPM_CERTIFY_INFO();
             _sigSize = 0;
             _ephHandle = 0;
@@ -46,7 +46,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ChangeAuthAsymStartResp(TPM_HEADER header)
 			: base(header)
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_ChangeAuthAsymStart;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthAsymStart;
             _certifyInfo = new TPM_CERTIFY_INFO();
             _sigSize = 0;
             _ephHandle = 0;
@@ -93,7 +93,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A response that is only a header has no output parameters, typically because it is
             // an error reply, so only the header is printed.
-            if (Size == Pack.TPM_RESP_HEADER_SIZE)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 // error
                 return base.ToString();

@@ -11,7 +11,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_ChangeAuthOwnerResp()
         {
-            _ordinal = Constant.TPM_ORD_ChangeAuthOwner;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthOwner;
         }
         /// <summary>
         /// This is the constructor that construct a TPM_ChangeAuthOwnerResp object with the specified header.
@@ -20,7 +20,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ChangeAuthOwnerResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constant.TPM_ORD_ChangeAuthOwner;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuthOwner;
         }
         /// <summary>
         /// This is to re-write the ToString method to get the data of the instance of the TPM_ChangeAuthOwnerResp class in the string format.

@@ -23,7 +23,7 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_ChangeAuthResp()
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_ChangeAuth;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuth;
             this._outDataSize = 0;
             this._outData = null;
         }
@@ -31,7 +31,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ChangeAuthResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_ChangeAuth;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuth;
             this._outDataSize = 0;
             this._outData = null;
         }

@@ -13,12 +13,12 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // Both constructors must set the ordinal so the base class knows which command this
             // response belongs to.
-            _ordinal = TpmOrdinals.TPM_ORD.CONTINUE_SELF_TEST;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ContinueSelfTest;
         }
         public TPM_ContinueSelfTestResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TPM_ORD.CONTINUE_SELF_TEST;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ContinueSelfTest;
         }
         #endregion
     }

@@ -25,7 +25,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CreateCounterResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_CreateCounter;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateCounter;
             this._countID = 0;
             this._counterValue = new TPM_COUNTER_VALUE();
         }
@@ -33,7 +33,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CreateCounterResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_CreateCounter;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateCounter;
             this._countID = 0;
             this._counterValue = new TPM_COUNTER_VALUE();
         }

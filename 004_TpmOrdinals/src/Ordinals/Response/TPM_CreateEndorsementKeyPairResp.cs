@@ -1,4 +1,3 @@
-using TpmOrdinals.Attributes;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -20,7 +19,7 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_CreateEndorsementKeyPairResp()
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_CreateEndorsementKeyPair;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateEndorsementKeyPair;
             _pubEndorsementKey = new TPM_PUBKEY();
             _cheksum = new TPM_DIGEST();
         }
@@ -28,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CreateEndorsementKeyPairResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_CreateEndorsementKeyPair;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateEndorsementKeyPair;
             _pubEndorsementKey = new TPM_PUBKEY();
             _cheksum = new TPM_DIGEST();
         }

@@ -29,7 +29,7 @@ namespace TpmOrdinals.Ordinals.Response
 
 		public TPM_CreateMigrationBlobResp()
 		{
-			_ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_CreateMigrationBlob;
+			_ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateMigrationBlob;
 
 			_randomSize = 0;
 			// The arrays start out null. HexEncoding.ToString gets them as they are if the object
@@ -41,7 +41,7 @@ namespace TpmOrdinals.Ordinals.Response
 		}
         public TPM_CreateMigrationBlobResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_CreateMigrationBlob;
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateMigrationBlob;
             _randomSize = 0;
             _random = null;
             _outDataSize = 0;

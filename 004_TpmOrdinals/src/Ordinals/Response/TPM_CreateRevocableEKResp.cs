@@ -22,14 +22,14 @@ namespace TpmOrdinals.Ordinals.Response
       public TPM_CreateRevocableEKResp()
          : base()
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_CreateRevocableEK;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateRevocableEK;
          _pubEndorsementKey = new TPM_PUBKEY();
          _checksum = new TPM_DIGEST();
          _outputEKreset = new TPM_NONCE();
       }
       public TPM_CreateRevocableEKResp(TPM_HEADER header) : base(header)
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_CreateRevocableEK;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateRevocableEK;
          _pubEndorsementKey = new TPM_PUBKEY();
          _checksum = new TPM_DIGEST();
          _outputEKreset = new TPM_NONCE();
@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Response
       {
          // A response the size of the header alone is an error reply, so only the header and
          // return code are printed.
-         if (Size == Common.RESPONSE_HEADER_SIZE)
+         if (Size == TPM_CONSTANT.TPM_HEADER_SIZE)
          {
             return base.ToString();
          }

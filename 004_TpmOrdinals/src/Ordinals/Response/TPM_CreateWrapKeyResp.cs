@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CreateWrapKeyResp()
             : base()
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_CreateWrapKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateWrapKey;
 
             _wrappedKey = new TPM_KEY_GEN(); ;
         }
@@ -40,7 +40,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CreateWrapKeyResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_CreateWrapKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateWrapKey;
 
             _wrappedKey = new TPM_KEY_GEN();
         }

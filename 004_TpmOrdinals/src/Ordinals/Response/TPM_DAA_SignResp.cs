@@ -26,13 +26,13 @@ namespace TpmOrdinals.Ordinals.Response
         /// goes through the header constructor.
         /// </summary>
         public TPM_DAA_SignResp()
-            : this(new TPM_HEADER((ushort)TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_RSP_AUTH1_COMMAND, 0)) 
+            : this(new TPM_HEADER((ushort)TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH1_COMMAND, 0)) 
         {
         }
         public TPM_DAA_SignResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_DAA_Sign;
+            _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DAA_Sign;
             _outputSize = 0;
             _outputData = null;
         }

@@ -2,7 +2,6 @@ using System;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataType;
-using TpmOrdinals.Attributes;
 
 namespace TpmOrdinals.Ordinals.Response
 {
@@ -35,7 +34,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_Delegate_CreateKeyDelegationResp()
         {
-            _ordinal = Constants.TPM_ORD_Delegate_CreateKeyDelegation;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_CreateKeyDelegation;
             _blobSize = 0;
             _blob = new TpmOrdinals.DataStructure.TPM_DELEGATE_KEY_BLOB();
         }
@@ -43,7 +42,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_Delegate_CreateKeyDelegationResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_Delegate_CreateKeyDelegation;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_CreateKeyDelegation;
             _blobSize = 0;
             _blob = new TpmOrdinals.DataStructure.TPM_DELEGATE_KEY_BLOB();
         }

@@ -9,11 +9,11 @@ namespace TpmOrdinals.Ordinals.Response
     {
         public TPM_Delegate_LoadOwnerDelegationResp()
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_Delegate_LoadOwnerDelegation;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_LoadOwnerDelegation;
         }
         public TPM_Delegate_LoadOwnerDelegationResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_Delegate_LoadOwnerDelegation;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_LoadOwnerDelegation;
         }
 
         /// <summary>

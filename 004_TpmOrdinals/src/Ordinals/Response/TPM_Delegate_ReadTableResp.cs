@@ -1,5 +1,4 @@
 using System;
-using TpmOrdinals.DataAttribute;
 using TpmOrdinals.DataType;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataStructure;
@@ -29,14 +28,14 @@ namespace TpmOrdinals.Ordinals.Response
 
     public TPM_Delegate_ReadTableResp()
     {
-      _ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_Delegate_ReadTable;
+      _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_ReadTable;
     }
 
     /// <summary>Initializes a new instance of the TPM_Delegate_ReadTableResp class.</summary>
     /// <param name="header">The response header.</param>
     public TPM_Delegate_ReadTableResp(TPM_HEADER header) : base(header)
     {
-      _ordinal = (uint) TPM_COMMAND_CODE.TPM_ORD_Delegate_ReadTable;
+      _ordinal = (uint) DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_ReadTable;
     }
 
     public override string ToString()

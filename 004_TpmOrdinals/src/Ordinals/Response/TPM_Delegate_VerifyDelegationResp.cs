@@ -11,13 +11,13 @@ namespace TpmOrdinals.Ordinals.Response
         #region Constructors
         public TPM_Delegate_VerifyDelegationResp()
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_Delegate_VerifyDelegation;            
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_VerifyDelegation;            
         }
 
         public TPM_Delegate_VerifyDelegationResp(TPM_HEADER header)
             : base(header)
         {          
-            _ordinal = (uint)Ordinal.TPM_ORD_Delegate_VerifyDelegation;            
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_VerifyDelegation;            
         }
         #endregion
 

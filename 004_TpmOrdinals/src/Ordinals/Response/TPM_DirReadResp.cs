@@ -1,7 +1,6 @@
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataType;
-using TpmOrdinals.Attributes;
 
 namespace TpmOrdinals.Ordinals.Response
 {
@@ -28,14 +27,14 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_DirReadResp() 
         {
-            _ordinal = Constants.TPM_ORD_DirRead;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DirRead;
             _dirContents = new TPM_DIGEST();
         }
 
         public TPM_DirReadResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_DirRead;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DirRead;
             _dirContents = new TPM_DIGEST();
         }
         #endregion

@@ -9,13 +9,13 @@ namespace TpmOrdinals.Ordinals.Response
          public TPM_DirWriteAuthResp()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_DirWriteAuth;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DirWriteAuth;
 
         }
         public TPM_DirWriteAuthResp(TPM_HEADER  header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_DirWriteAuth;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DirWriteAuth;
 
         }
         public override string ToString()

@@ -1,6 +1,4 @@
 using TpmOrdinals.DataEnum;
-using ecd = TpmOrdinals.ErrCode.TPM_Result;
-using TpmOrdinals.ErrCode;
 using TpmOrdinals.Ordinals;
 using TpmOrdinals.Utils;
 

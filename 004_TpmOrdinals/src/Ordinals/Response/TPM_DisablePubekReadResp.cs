@@ -15,13 +15,13 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_DisablePubekReadResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_DisablePubekRead;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisablePubekRead;
         }
 
         public TPM_DisablePubekReadResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_DisablePubekRead;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisablePubekRead;
         }
 
         public override String ToString()

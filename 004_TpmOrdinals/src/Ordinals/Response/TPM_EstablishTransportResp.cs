@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Response
       public TPM_EstablishTransportResp()
       : base()
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_EstablishTransport;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_EstablishTransport;
          _transHandle = 0;
          _locality = 0;
          _currentTicks = new TPM_CURRENT_TICKS();
@@ -34,7 +34,7 @@ namespace TpmOrdinals.Ordinals.Response
       }
       public TPM_EstablishTransportResp(TPM_HEADER header) : base (header)
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_EstablishTransport;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_EstablishTransport;
          _transHandle = 0;
          _locality = 0;
          _currentTicks = new TPM_CURRENT_TICKS();
@@ -44,7 +44,7 @@ namespace TpmOrdinals.Ordinals.Response
       {
          // When the response is only a header, the body fields still hold their zero defaults, so
          // they are not printed.
-         if (Size == Common.RESPONSE_HEADER_SIZE)
+         if (Size == TPM_CONSTANT.TPM_HEADER_SIZE)
          {
             return base.ToString();
          }

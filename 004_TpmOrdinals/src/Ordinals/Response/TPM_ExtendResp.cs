@@ -16,7 +16,7 @@ namespace TpmOrdinals.Ordinals.Response
             // Both constructors allocate an empty digest, so OutDigest is never null right after
             // construction.
             _outDigest = new TPM_DIGEST();
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_Extend;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Extend;
 
         }
 
@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Response
             : base(header)
         {
             _outDigest = new TPM_DIGEST();
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_Extend;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Extend;
 
         }
 

@@ -15,15 +15,15 @@ namespace TpmOrdinals.Ordinals.Response
       public TPM_FieldUpgradeResp()
       : base()
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_FieldUpgrade;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_FieldUpgrade;
 		}
       public TPM_FieldUpgradeResp(TPM_HEADER header) : base (header)
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_FieldUpgrade;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_FieldUpgrade;
 		}
       public override string ToString()
       {
-         if (Size == Common.RESPONSE_HEADER_SIZE)
+         if (Size == TPM_CONSTANT.TPM_HEADER_SIZE)
          {
             return base.ToString();
          }

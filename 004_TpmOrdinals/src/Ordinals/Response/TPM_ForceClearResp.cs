@@ -16,7 +16,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // This response has no body fields. The ordinal is the only thing the constructors
             // set.
-            this._ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_ForceClear;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ForceClear;
         }
 
         /// <summary>
@@ -25,7 +25,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ForceClearResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_ForceClear;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ForceClear;
         }
     }
 }

@@ -25,7 +25,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_GetCapabilityOwnerResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_GetCapabilityOwner;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetCapabilityOwner;
             this._version = new TPM_VERSION();
             this._non_volatile_flags = 0;
             this._volatile_flags = 0;
@@ -34,7 +34,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_GetCapabilityOwnerResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_GetCapabilityOwner;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetCapabilityOwner;
             this._version = new TPM_VERSION();
             this._non_volatile_flags = 0;
             this._volatile_flags = 0;

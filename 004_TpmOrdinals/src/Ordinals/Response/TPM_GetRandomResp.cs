@@ -1,4 +1,3 @@
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Response
@@ -18,14 +17,14 @@ namespace TpmOrdinals.Ordinals.Response
 		public TPM_GetRandomResp()
 			: base()
 		{
-			_ordinal=(uint)TPM_ORD.TPM_ORD_GetRandom;
+			_ordinal=(uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetRandom;
 			_randomBytesSize = 0;
 		}
 	
 		public TPM_GetRandomResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = (uint)TPM_ORD.TPM_ORD_GetRandom;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetRandom;
 			_randomBytesSize = 0;
 		}
 		

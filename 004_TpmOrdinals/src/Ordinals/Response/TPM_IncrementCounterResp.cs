@@ -15,19 +15,19 @@ namespace TpmOrdinals.Ordinals.Response
       public TPM_IncrementCounterResp()
          : base()
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_IncrementCounter;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_IncrementCounter;
          _count = new TPM_COUNTER_VALUE();
 		}
       public TPM_IncrementCounterResp(TPM_HEADER header) : base (header)
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_IncrementCounter;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_IncrementCounter;
          _count = new TPM_COUNTER_VALUE();
 		}
       public override string ToString()
       {
          // A response the size of the header alone prints only the header, because the counter and
          // trailer hold defaults.
-         if (Size == Common.RESPONSE_HEADER_SIZE)
+         if (Size == TPM_CONSTANT.TPM_HEADER_SIZE)
          {
             return base.ToString();
          }

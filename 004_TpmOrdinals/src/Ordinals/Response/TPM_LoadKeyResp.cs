@@ -1,4 +1,3 @@
-using TpmOrdinals.Attributes;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Response
@@ -15,14 +14,14 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_LoadKeyResp()
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_LoadKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKey;
             _inKeyHandle = 0;
         }
 
         public TPM_LoadKeyResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_LoadKey;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKey;
             _inKeyHandle = 0;
         }
 

@@ -1,4 +1,3 @@
-using TpmOrdinals.DataAttribute;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -20,13 +19,13 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_MakeIdentityResp() 
         {
-      _ordinal = (uint) TPM_COMMAND_CODE.TPM_ORD_MakeIdentity ;
+      _ordinal = (uint) DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_MakeIdentity ;
             _idKey = new TPM_KEY_GEN();
         }
 
         public TPM_MakeIdentityResp(TPM_HEADER header) : base(header) 
         {
-      _ordinal = (uint) TPM_COMMAND_CODE.TPM_ORD_MakeIdentity ;
+      _ordinal = (uint) DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_MakeIdentity ;
             _idKey = new TPM_KEY_GEN();
         }
 

@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_MigrateKeyResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_MigrateKey;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_MigrateKey;
             this._outDataSize = 0;
             this._outData = null;
         }
@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_MigrateKeyResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_MigrateKey;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_MigrateKey;
             this._outDataSize = 0;
             this._outData = null;
         }

@@ -11,11 +11,11 @@ namespace TpmOrdinals.Ordinals.Response
     {
         public TPM_NV_DefineSpaceResp()
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_NV_DefineSpace;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_DefineSpace;
         }
         public TPM_NV_DefineSpaceResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_NV_DefineSpace;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_DefineSpace;
         }
 
         public override String ToString()

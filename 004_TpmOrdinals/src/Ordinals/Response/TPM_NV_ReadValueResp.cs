@@ -1,4 +1,3 @@
-using TpmOrdinals.Attributes;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Response
@@ -23,14 +22,14 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_NV_ReadValueResp()
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_NV_ReadValue;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_ReadValue;
             _dataSize = 0;
         }
 
         public TPM_NV_ReadValueResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_NV_ReadValue;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_ReadValue;
             _dataSize = 0;
         }
 

@@ -11,17 +11,17 @@ namespace TpmOrdinals.Ordinals.Response
       public TPM_NV_WriteValueResp()
 			:base()
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_NV_WriteValue;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_WriteValue;
 		}
       public TPM_NV_WriteValueResp(TPM_HEADER header) : base (header)
 		{
-			_ordinal = (uint)DataEnum.TPM_ORD._TPM_ORD_TPM_NV_WriteValue;
+			_ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_WriteValue;
 		}
       public override string ToString()
       {
          // A size equal to the bare response header means the response is only the header, with no
          // trailer, so only the header is printed.
-         if (Size == Common.RESPONSE_HEADER_SIZE)
+         if (Size == TPM_CONSTANT.TPM_HEADER_SIZE)
          {
             return base.ToString();
          }

@@ -1,5 +1,4 @@
 using System;
-using TpmOrdinals.Exceptions;
 using TpmOrdinals.Utils;
 namespace TpmOrdinals.Ordinals.Response
 {
@@ -26,14 +25,14 @@ namespace TpmOrdinals.Ordinals.Response
 		// construct
 		public TPM_OIAPResp():base()
 		{
-			_ordinal = (uint)TPM_ORD.TPM_ORD_OIAP;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OIAP;
 			_authHandle = 0x00000000;
 			_nonceEven = new DataStructure.TPM_NONCE();
 		}
 		
 		public TPM_OIAPResp(TPM_HEADER header):base(header)
 		{
-			_ordinal = (uint)TPM_ORD.TPM_ORD_OIAP;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OIAP;
 			_authHandle = 0x00000000;
 			_nonceEven = new DataStructure.TPM_NONCE();
 		}

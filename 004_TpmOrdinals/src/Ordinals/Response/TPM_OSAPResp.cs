@@ -23,7 +23,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_OSAPResp()
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_OSAP;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OSAP;
             _authHandle = 0;
             _nonceEven = new TPM_NONCE();
             _nonceEvenOSAP = new TPM_NONCE();
@@ -31,7 +31,7 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_OSAPResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_OSAP;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OSAP;
             _authHandle = 0;
             _nonceEven = new TPM_NONCE();
             _nonceEvenOSAP = new TPM_NONCE();

@@ -9,14 +9,14 @@ namespace TpmOrdinals.Ordinals.Response
          public TPM_OwnerClearResp()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_OwnerClear;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerClear;
 
         }
 
          public TPM_OwnerClearResp(TPM_HEADER header)
              : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TPM_OwnerClear;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerClear;
 
         }
 

@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_OwnerReadPubekResp()
             : base()
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_OwnerReadPubek;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerReadPubek;
 
             _pubEndorsementKey = new TPM_PUBKEY();
         }
@@ -40,7 +40,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_OwnerReadPubekResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_OwnerReadPubek;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerReadPubek;
 
             _pubEndorsementKey = new TPM_PUBKEY();
         }

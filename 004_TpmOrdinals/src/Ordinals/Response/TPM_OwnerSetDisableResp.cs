@@ -16,7 +16,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // The ordinal is taken from the command-code enum and is set the same way in both
             // constructors.
-            this._ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_OwnerSetDisable;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerSetDisable;
         }
 
         /// <summary>
@@ -25,7 +25,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_OwnerSetDisableResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_OwnerSetDisable;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerSetDisable;
         }
 
         /// <summary>

@@ -1,4 +1,3 @@
-using TpmOrdinals.Attributes;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 
@@ -16,14 +15,14 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_PCRReadResp()
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_PcrRead;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PcrRead;
             _outDigest = new TPM_DIGEST();
         }
 
         public TPM_PCRReadResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TpmConsts._TPM_ORD.TPM_ORD_PcrRead;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PcrRead;
             _outDigest = new TPM_DIGEST();
         }
 

@@ -15,7 +15,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // The ordinal is taken from the command-code enum, so this response stays matched to
             // its command.
-            this._ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_PhysicalSetDeactivated;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PhysicalSetDeactivated;
         }
 
         /// <summary>
@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_PhysicalSetDeactivatedResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_PhysicalSetDeactivated;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PhysicalSetDeactivated;
         }
     }
 }

@@ -2,7 +2,6 @@ using System;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 using TpmOrdinals.DataType;
-using TpmOrdinals.Attributes;
 
 
 namespace TpmOrdinals.Ordinals.Response
@@ -58,7 +57,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_Quote2Resp()
         {
-            _ordinal = Constants.TPM_ORD_Quote2;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Quote2;
             _pcrData = new TPM_PCR_INFO_SHORT();
             // The size fields start at zero to match the empty arrays, since the packer reads
             // variable arrays by these sizes.
@@ -70,7 +69,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_Quote2Resp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_Quote2;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Quote2;
             _pcrData = new TPM_PCR_INFO_SHORT();
             _versionInfoSize = 0;
             _versionInfo = new byte[0];

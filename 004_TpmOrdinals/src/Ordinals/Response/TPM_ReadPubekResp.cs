@@ -19,7 +19,7 @@ namespace TpmOrdinals.Ordinals.Response
 	
 		public TPM_ReadPubekResp()
 		{
-			_ordinal			= (UInt32)TPM_ORDINALS.TPM_ORD_ReadPubek;
+			_ordinal			= (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReadPubek;
 
             // Both fields are allocated up front so that ToString can call them without a null
             // check.
@@ -29,7 +29,7 @@ namespace TpmOrdinals.Ordinals.Response
 		}
         public TPM_ReadPubekResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_ReadPubek;
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReadPubek;
             _pubEndorsementKey = new TPM_PUBKEY();
             _checksum = new TPM_DIGEST();
         }
@@ -39,7 +39,7 @@ namespace TpmOrdinals.Ordinals.Response
 
             // On a failed return code the key and checksum carry no data, so only the header is
             // printed.
-            if (_returnCode == (UInt32)TPM_ERRORS.TPM_SUCCESS)
+            if (_returnCode == (UInt32)DataEnum.TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
                 response += "PubEndorsementKey: " + PubEndorsementKey.ToString() +
                            "CheckSum: " + _checksum.ToString() + Common.NEW_LINE;

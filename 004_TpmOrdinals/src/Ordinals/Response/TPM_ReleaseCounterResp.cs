@@ -17,13 +17,13 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ReleaseCounterResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_ReleaseCounter;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseCounter;
         }
 
         public TPM_ReleaseCounterResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_ReleaseCounter;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseCounter;
         }
     }
 }

@@ -10,12 +10,12 @@ namespace TpmOrdinals.Ordinals.Response
         #region Constructors
         public TPM_ResetResp()
         {
-            _ordinal = Constants.TPM_ORD_Reset;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Reset;
         }
         public TPM_ResetResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_Reset;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Reset;
         }
         #endregion
     }

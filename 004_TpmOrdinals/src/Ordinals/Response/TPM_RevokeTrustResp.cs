@@ -14,13 +14,13 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_RevokeTrustResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_RevokeTrust;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_RevokeTrust;
         }
 
         public TPM_RevokeTrustResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_RevokeTrust;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_RevokeTrust;
         }
     }
 }

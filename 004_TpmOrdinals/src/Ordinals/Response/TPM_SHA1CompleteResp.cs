@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_SHA1CompleteResp()
             : base()
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_SHA1Complete;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Complete;
 
             _hashValue = new TPM_DIGEST();
         }
@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_SHA1CompleteResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_SHA1Complete;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Complete;
             _hashValue = new TPM_DIGEST();
         }
 

@@ -17,14 +17,14 @@ namespace TpmOrdinals.Ordinals.Response
         #region Constructors
         public TPM_SHA1StartResp()
         {
-            _ordinal = (uint)Ordinal.TPM_ORD_SHA1Start;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Start;
             _maxNumBytes = 0;
         }
 
         public TPM_SHA1StartResp(TPM_HEADER header)
             : base(header)
         {            
-            _ordinal = (uint)Ordinal.TPM_ORD_SHA1Start;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1Start;
             _maxNumBytes = 0;
         }
         #endregion
@@ -43,7 +43,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // A reply that is only a header has no MaxNumBytes to show.
-            if (Size == Pack.TPM_RESP_HEADER_SIZE)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 // error
                 return base.ToString();

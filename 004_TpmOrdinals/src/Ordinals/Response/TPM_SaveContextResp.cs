@@ -33,7 +33,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_SaveContextResp()
             : base()
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_SaveContext;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveContext;
 
             _contextSize = 0;
             _contextBlob = new TPM_CONTEXT_BLOB();
@@ -46,7 +46,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_SaveContextResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_SaveContext;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveContext;
 
             _contextSize = 0;
             _contextBlob = new TPM_CONTEXT_BLOB();

@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_SaveKeyContextResp()
         {
-            _ordinal = Constant.TPM_ORD_SaveKeyContext;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveKeyContext;
             // The size starts at 0 and the blob at null, which matches an empty context before
             // parsing.
             _keyContextSize = 0x00;
@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_SaveKeyContextResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constant.TPM_ORD_SaveKeyContext;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveKeyContext;
             _keyContextSize = 0x00;
         }
         /// <summary>
@@ -112,7 +112,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_OwnerReadInternalPubResp()
         {
-            _ordinal = Constant.TPM_ORD_OwnerReadInternalPub;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerReadInternalPub;
             // A default TPM_PUBKEY lets ToString run before a response has been parsed into this
             // object.
             _publicPortion = new DataStructure.TPM_PUBKEY();
@@ -124,7 +124,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_OwnerReadInternalPubResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constant.TPM_ORD_OwnerReadInternalPub;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerReadInternalPub;
             _publicPortion = new DataStructure.TPM_PUBKEY();
         }
         /// <summary>
@@ -185,7 +185,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_Delegate_UpdateVerificationResp()
         {
-            _ordinal = Constant.TPM_ORD_Delegate_UpdateVerification;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_UpdateVerification;
         }
         /// <summary>
         /// This is the constructor that construct a TPM_Delegate_UpdateVerificationResp object with the specified header.
@@ -194,7 +194,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_Delegate_UpdateVerificationResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constant.TPM_ORD_Delegate_UpdateVerification;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_UpdateVerification;
         }
         /// <summary>
         /// This is to re-write the ToString method to get the data of the instance of the TPM_Delegate_UpdateVerificationResp class in the string format.

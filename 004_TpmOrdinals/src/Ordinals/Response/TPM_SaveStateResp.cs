@@ -11,12 +11,12 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // Both constructors set the same ordinal, so a response built from a header still
             // reports SaveState.
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_SaveState;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveState;
         }
 
         public TPM_SaveStateResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = (uint)OrdinalType._TPM_ORD.TPM_ORD_SaveState;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SaveState;
         }
     }
 }

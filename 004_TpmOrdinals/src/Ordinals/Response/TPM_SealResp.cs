@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_SealResp()
             : base()
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_Seal;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Seal;
 
             _sealedData = new TPM_STORED_GEN();
         }
@@ -40,7 +40,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_SealResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.TPM_ORD_Seal;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Seal;
 
             _sealedData = new TPM_STORED_GEN();
         }

@@ -1,4 +1,3 @@
-using TpmOrdinals.Attributes;
 using TpmOrdinals.Utils;
 
 namespace TpmOrdinals.Ordinals.Response
@@ -27,14 +26,14 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_SealxResp() 
         {
-            _ordinal = Constants.TPM_ORD_SealX;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Sealx;
             _sealedData = new TpmOrdinals.DataStructure.TPM_STORED_DATA12();
         }
 
         public TPM_SealxResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = Constants.TPM_ORD_SealX;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Sealx;
             _sealedData = new TpmOrdinals.DataStructure.TPM_STORED_DATA12();
         }
 

@@ -11,13 +11,13 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_SelfTestFullResp()
             : base()
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_SelfTestFull;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SelfTestFull;
         }
 
         public TPM_SelfTestFullResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = (uint)TPM_ORDINAL.TPM_ORD_SelfTestFull;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SelfTestFull;
         }
     }
 }

@@ -1,5 +1,4 @@
 using TpmOrdinals.Utils;
-using TpmOrdinals.Exceptions;
 
 namespace TpmOrdinals.Ordinals.Response
 {
@@ -11,12 +10,12 @@ namespace TpmOrdinals.Ordinals.Response
 		public TPM_SetOwnerInstallResp():base()
 		{
 			// The reply has no fields past the header.
-			_ordinal=(uint)TPM_ORD.TPM_ORD_SetOwnerInstall;
+			_ordinal=(uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetOwnerInstall;
 		}
 	
 		public TPM_SetOwnerInstallResp(TPM_HEADER header):base(header)
 		{
-			_ordinal = (uint)TPM_ORD.TPM_ORD_SetOwnerInstall;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetOwnerInstall;
 		}
 	}
 }

@@ -11,13 +11,13 @@ namespace TpmOrdinals.Ordinals.Response
     {
         public TPM_SetTempDeactivatedResp()
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_SetTempDeactivated;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetTempDeactivated;
         }
 
         public TPM_SetTempDeactivatedResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = (uint)TpmOrdinals.DataType.TPM_COMMAND_CODE._TPM_COMMAND_CODE.TPM_ORD_SetTempDeactivated;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetTempDeactivated;
         }
 
         public override String ToString()

@@ -23,14 +23,14 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_TakeOwnershipResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_TakeOwnership;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_TakeOwnership;
             this._srkPub = new TPM_KEY_GEN();
         }
 
         public TPM_TakeOwnershipResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_TakeOwnership;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_TakeOwnership;
             this._srkPub = new TPM_KEY_GEN();
         }
 

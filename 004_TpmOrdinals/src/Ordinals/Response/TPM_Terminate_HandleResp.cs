@@ -15,13 +15,13 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_Terminate_HandleResp()
             : base()
         {
-            this._ordinal = Common.TPM_ORD_Terminate_Handle;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Terminate_Handle;
         }
 
         public TPM_Terminate_HandleResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = Common.TPM_ORD_Terminate_Handle;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Terminate_Handle;
         }
 
         public override String ToString()

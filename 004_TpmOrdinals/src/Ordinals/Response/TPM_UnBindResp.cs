@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Response
             : base()
         {
             // _outData stays null until a response body fills it, which matches the zero size.
-            this._ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_UnBind;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_UnBind;
             this._outDataSize = 0;
         }
 
@@ -42,7 +42,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_UnBindResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = (uint)TPM_COMMAND_CODE.TPM_ORD_UnBind;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_UnBind;
             this._outDataSize = 0;
         }
 

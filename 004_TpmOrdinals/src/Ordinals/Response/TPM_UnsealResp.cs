@@ -22,13 +22,13 @@ namespace TpmOrdinals.Ordinals.Response
 
 		public TPM_UnsealResp()
 		{
-			_ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_UnSeal;
+			_ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Unseal;
 
 			_secretSize = 0;
 		}
         public TPM_UnsealResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = (UInt32)TPM_ORDINALS.TPM_ORD_UnSeal;
+            _ordinal = (UInt32)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Unseal;
             _secretSize = 0;
         }
 		public override String ToString()

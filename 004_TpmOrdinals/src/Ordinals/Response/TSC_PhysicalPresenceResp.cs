@@ -13,14 +13,14 @@ namespace TpmOrdinals.Ordinals.Response
         public TSC_PhysicalPresenceResp()
             : base()
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TSC_PhysicalPresence;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TSC_ORD_PhysicalPresence;
 
         }
 
         public TSC_PhysicalPresenceResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TpmOrdinals.TddlTpm.ORD_TSC_PhysicalPresence;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TSC_ORD_PhysicalPresence;
 
         }
     }

@@ -13,12 +13,12 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // Both constructors must set the ordinal so the base class knows which command this
             // response belongs to.
-            _ordinal = TPM_ORD.TSC_ResetEstablishmentBit;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TSC_ORD_ResetEstablishmentBit;
         }
         public TSC_ResetEstablishmentBitResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORD.TSC_ResetEstablishmentBit;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TSC_ORD_ResetEstablishmentBit;
         }
         #endregion
     }

@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Response
         public VEN_GetTransportLogResp()
             : base()
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.VEN_ORD_GetTransportLog;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_GetTransportLog;
 
             _logDigest = new TPM_NONCE();
         }
@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Response
         public VEN_GetTransportLogResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = TPM_ORDINAL._TPM_ORDINAL.VEN_ORD_GetTransportLog;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_GetTransportLog;
 
             _logDigest = new TPM_NONCE();
         }

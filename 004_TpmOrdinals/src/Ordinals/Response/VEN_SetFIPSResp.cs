@@ -1,5 +1,4 @@
 using TpmOrdinals.Utils;
-using TpmOrdinals.Exceptions;
 
 namespace TpmOrdinals.Ordinals.Response
 {
