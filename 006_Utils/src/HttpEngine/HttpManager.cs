@@ -174,8 +174,13 @@ namespace Utils.HttpEngine
         private static System.Net.HttpWebRequest CreateRequest(Uri url, X509CertificateCollection certificates, ICredentials credentials, System.Text.Encoding encoding, string method, IDictionary<string, string> headers)
         {
             //This is done just in case the port we were connect to is down, so the right port will be choosen anyway
+            // Mono has no CustomTargetNameDictionary (NotImplementedException): the request goes without it.
+            try
+            {
             if(!AuthenticationManager.CustomTargetNameDictionary.ContainsKey(url.ToString()))
                 AuthenticationManager.CustomTargetNameDictionary.Add(url.ToString(), "HTTP/" + url.Host + ":" + url.Port);
+            }
+            catch (NotImplementedException) { }
 
             System.Net.HttpWebRequest request = (HttpWebRequest)HttpWebRequest.Create(url);
             // PreAuthenticate lets later requests to the same URI send credentials without waiting

@@ -89,7 +89,11 @@ namespace Utils.HttpEngine
 
             for ( int i = 0; i < parameters.Length; i++ )
             {
-                newXml.CreateElement( parmInfos[i].Name, methodAttr.RequestNamespace );
+                System.Xml.XmlElement param = newXml.CreateElement( parmInfos[i].Name, methodAttr.RequestNamespace );
+                System.Xml.XmlNode value = XMLObj.ObjToXML( parameters[i], methodAttr.RequestNamespace );
+                if ( value != null )
+                    param.InnerXml = value.FirstChild.InnerXml;
+                function.AppendChild( param );
             }
 
             _xml = newXml;
@@ -142,7 +146,7 @@ namespace Utils.HttpEngine
 					// through InnerException.
 					exc = new System.Reflection.TargetInvocationException(
 						new System.Web.Services.Protocols.SoapException( faultstring,
-						new System.Xml.XmlQualifiedName( faultcode.InnerText, faultcode.NamespaceURI ) ) );
+						new System.Xml.XmlQualifiedName( name, qName ) ) );
 				}
 				catch ( System.Exception ex )
                 {

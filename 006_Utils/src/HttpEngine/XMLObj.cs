@@ -165,7 +165,7 @@ namespace Utils.HttpEngine
                         if (indexSpace == -1)
                             indexSpace = System.Int32.MaxValue;
                         if (indexClosed == -1)
-                            indexSpace = System.Int32.MaxValue;
+                            indexClosed = System.Int32.MaxValue;
                         int indexToRemove = System.Math.Min(indexSpace, indexClosed);
                         indexToRemove -= index;
                         s = s.Remove(index, indexToRemove > 0 ? indexToRemove : 0);
@@ -182,7 +182,7 @@ namespace Utils.HttpEngine
                         if (indexSpace == -1)
                             indexSpace = System.Int32.MaxValue;
                         if (indexClosed == -1)
-                            indexSpace = System.Int32.MaxValue;
+                            indexClosed = System.Int32.MaxValue;
                         int indexToRemove = System.Math.Min(indexSpace, indexClosed);
                         indexToRemove -= index;
                         s = s.Remove(index, indexToRemove > 0 ? indexToRemove : 0);
