@@ -286,7 +286,8 @@ namespace Utils
 					m_Comport.Parity = PARITY;
 					m_Comport.PortName = PORT_NAME;
 					m_Comport.WriteBufferSize = WRITE_BUF_SIZE;
-					m_Comport.DiscardNull = DISCARD_NULL;
+					// Mono's SerialPort has no DiscardNull (NotImplementedException); it only drops received nulls.
+					try { m_Comport.DiscardNull = DISCARD_NULL; } catch (NotImplementedException) { }
 
 					try
 					{

@@ -12,7 +12,7 @@ namespace Security.Tests
 {
     public class SoapService : StubProcess
     {
-        public SoapService() : base("python3", Path.Combine(Stubs, "soap_service.py")) { }
+        public SoapService() : base("python3", Path.Combine(Stubs, "soap", "service.py")) { }
     }
 
     /// <summary>A web service proxy whose methods go through HttpEngine.</summary>

@@ -19,6 +19,14 @@ namespace Security.Tests
             FirstLine = _process.StandardOutput.ReadLine();
         }
 
+        /// <summary>The next line the stand-in printed; fails after 10 s.</summary>
+        public string ReadLine()
+        {
+            var line = _process.StandardOutput.ReadLineAsync();
+            if (!line.Wait(10000)) throw new TimeoutException("no line from " + _process.StartInfo.Arguments);
+            return line.Result;
+        }
+
         private static string FindStubs()
         {
             string dir = Directory.GetCurrentDirectory();

@@ -1,5 +1,5 @@
 # Stand-in for the SOAP web service that Utils.HttpEngine calls: a loopback HTTP server.
-# Usage: python3 stubs/soap_service.py [port]   (port 0 or none: a free one; the first line
+# Usage: python3 stubs/soap/service.py [port]   (port 0 or none: a free one; the first line
 # printed is the service URL, http://127.0.0.1:PORT/).
 # Every POSTed envelope is a call <Method xmlns=NS> with one element per argument. The answer is
 # <MethodResponse xmlns=NS> holding <MethodResult>, the sum of the arguments when all are numbers
