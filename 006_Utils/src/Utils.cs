@@ -73,6 +73,9 @@ namespace Utils
         {
             string currentProcessFilePath;
             currentProcessFilePath = Process.GetCurrentProcess().MainModule.FileName;
+            // Under Mono the process is the mono binary; the program is its first argument.
+            if (Type.GetType("Mono.Runtime") != null)
+                currentProcessFilePath = Environment.GetCommandLineArgs()[0];
 
             // A name like "Tool.vshost.exe" is mapped back to the program's own file name. The
             // match is case-sensitive.
@@ -185,8 +188,7 @@ namespace Utils
         }
 
         /// <summary>
-        /// Looks only in the folder of the running executable. The folder is cut at the last
-        /// backslash, so the path must be a Windows-style path.
+        /// Looks only in the folder of the running executable, cut at the last directory separator.
         /// </summary>
         public static void ListAllExportedTestCases()
         {
@@ -194,7 +196,7 @@ namespace Utils
             string circuitBreakerDll;
             
             string currentAssemblyFilePath = GetProcessPath();
-            currentAssemblyFilePath = currentAssemblyFilePath.Substring( 0, currentAssemblyFilePath.LastIndexOf( "\\" ) );
+            currentAssemblyFilePath = currentAssemblyFilePath.Substring( 0, currentAssemblyFilePath.LastIndexOf( Path.DirectorySeparatorChar ) );
 
 
             agentDll = currentAssemblyFilePath + "\\AgentPresence.dll";
