@@ -383,7 +383,7 @@ namespace TpmOrdinals.Tddl
             return "\"" + (value ?? string.Empty).Replace("\"", string.Empty) + "\"";
         }
 
-        private static string CommandDurationFormated(TimeSpan duration)
+        public static string CommandDurationFormated(TimeSpan duration)
         {
             string command = string.Empty;
 
@@ -393,7 +393,7 @@ namespace TpmOrdinals.Tddl
                 command = command + duration.Minutes + "min:";
             if (duration.Seconds != 0)
                 command = command + duration.Seconds + "sec:";
-            if (duration.Milliseconds != 0)
+            if (duration.Milliseconds != 0 || command == string.Empty)
                 command = command + duration.Milliseconds + "msec";
 
             return command;

@@ -215,7 +215,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
 
             // On OS major version 6 the pipe goes through TBS; on every other version it goes
             // through TDDL. TddlPath uses the same test to pick the file name.
-            TpmPipe._PIPETYPE pipeType = IsVista ? TpmPipe._PIPETYPE.TBS : TpmPipe._PIPETYPE.TDDL;
+            TpmPipe._PIPETYPE pipeType = IsVista ? TpmPipe._PIPETYPE.VISTA : TpmPipe._PIPETYPE.BASIC;
 
             pipe = TpmPipe.GetPipe(pipeType, TddlPath, _tpmConfig.ConfGeneral.ConfigRemote.Timeout);
 
@@ -233,10 +233,10 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             }
             else if (pipe.PreviousCommand == null)
             {
-                int res = pipe.Open();
+                uint res = pipe.Open();
                 // TDDL_E_ALREADY_OPENED counts as success, so a driver that is already open does
                 // not stop the tool.
-                if (res != TDDL_ERROR.TDDL_E_SUCCESS && res != TDDL_ERROR.TDDL_E_ALREADY_OPENED)
+                if (res != (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS && res != (uint)TDDL_ERROR._TDDL_ERROR.TDDL_E_ALREADY_OPENED)
                 {
                     ErrorHandler.DisplayMsgAndExit("Failed to open TPM Driver.", 1);
                 }
@@ -578,7 +578,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             string meStatus = "N/A";
             _status = _tpmAdmin.GetTestResult(out outDate);
             System.Console.WriteLine("TPM_GetTestResult: " + Common.ReturnCodeOutput(_status));
-            if (_status == TPM_STATUS.TPM_SUCCESS)
+            if (_status == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
                 if ((outDate != null) && (outDate.Length > 3) && (outDate[2] == (byte)ResultDataEnum.ME))
                 {
@@ -599,10 +599,10 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
         public static void PhysicalPresence()
         {
             System.Console.WriteLine("TSC_PhysicalPresence: TPM_PHYSICAL_PRESENCE_CMD_ENABLE");
-            _status = _tpmAdmin.PhysicalPresencePresent((ushort)TPM_PHYSICAL_PRESENCE.TPM_PHYSICAL_PRESENCE_CMD_ENABLE);
+            _status = _tpmAdmin.PhysicalPresencePresent((ushort)TPM_PHYSICAL_PRESENCE._TPM_PHYSICAL_PRESENCE.TPM_PHYSICAL_PRESENCE_CMD_ENABLE);
             System.Console.WriteLine("TSC_PhysicalPresence: " + Common.ReturnCodeOutput(_status));
             System.Console.WriteLine("TSC_PhysicalPresence: TPM_PHYSICAL_PRESENCE_PRESENT");
-            _status = _tpmAdmin.PhysicalPresencePresent((ushort)TPM_PHYSICAL_PRESENCE.TPM_PHYSICAL_PRESENCE_PRESENT);
+            _status = _tpmAdmin.PhysicalPresencePresent((ushort)TPM_PHYSICAL_PRESENCE._TPM_PHYSICAL_PRESENCE.TPM_PHYSICAL_PRESENCE_PRESENT);
             System.Console.WriteLine("TSC_PhysicalPresence: " + Common.ReturnCodeOutput(_status));
         }
 
@@ -610,7 +610,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
         {
             _status = _tpmAdmin.ForceClear(true);
             System.Console.WriteLine("TPM_ForceClear: " + Common.ReturnCodeOutput(_status));
-            if (_status == TPM_STATUS.TPM_SUCCESS)
+            if (_status == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
                 System.Console.WriteLine("TPM is cleared \n");
             }
@@ -641,7 +641,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             
             _status = _tpmAdmin.ResetLockValue();
             System.Console.WriteLine("TPM_ResetLockValue: " + Common.ReturnCodeOutput(_status));
-            if (_status == TPM_STATUS.TPM_SUCCESS)
+            if (_status == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
                 System.Console.WriteLine("DA Lock has been reset \n");
             }
@@ -713,7 +713,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
         public static void EnumerateResource(TPM_RESOURCE_TYPE._TPM_RESOURCE_TYPE resType)
         {
             byte[] outData;
-            _status = _tpmAdmin.GetCapability((uint)Capability_Area.TPM_CAP_HANDLE, (uint)resType, out outData);
+            _status = _tpmAdmin.GetCapability((uint)TPM_CAPABILITY_AREA._TPM_CAPABILITY_AREA.TPM_CAP_HANDLE, (uint)resType, out outData);
             if (_status != 0)
             {
                 System.Console.WriteLine("EnumerateResource Failed , returncode =  " + Common.ReturnCodeOutput(_status));
@@ -788,7 +788,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             TPM_KEY srk = new TPM_KEY();
             // The SRK template sets only storage usage and no flags; all other fields keep their
             // defaults.
-            srk.KeyUsage = (ushort)TPM_KEY_USAGE.TPM_KEY_STORAGE;
+            srk.KeyUsage = (ushort)TPM_KEY_USAGE._TPM_KEY_USAGE.TPM_KEY_STORAGE;
             srk.KeyFlags = 0;
             System.Console.WriteLine("Trying to TakeOwnership ... \n");
             TPM_KEY_GEN srkOut;
@@ -863,14 +863,14 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
         /// </summary>
         public static void GetStClearFlags()
         {
-            TPM_STCLEAR_FLAGS stClearFlags;
+            TpmOrdinals.DataStructure.TPM_STCLEAR_FLAGS stClearFlags;
             _status = _tpmAdmin.GetTPM_STCLEAR_FLAGS(out stClearFlags);
             System.Console.WriteLine("TPM_STCLEAR_FLAGS:\n " + stClearFlags);
         }
 
         public static void GetPermanentFlags()
         {
-            TPM_PERMANENT_FLAGS permFlgs;
+            TpmOrdinals.DataStructure.TPM_PERMANENT_FLAGS permFlgs;
             _status = _tpmAdmin.GetTPM_PERMANENT_FLAGS(out permFlgs);
             System.Console.WriteLine("GetTPM_PERMANENT_FLAGS:\n " + permFlgs);
         }
@@ -894,7 +894,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             TPM_DIGEST pcrValue;
 
             _status = _tpmReporting.ReadPCR(readPCR, out pcrValue);
-            if (_status == TPM_STATUS.TPM_SUCCESS)
+            if (_status == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
                 System.Console.WriteLine("PCR #" + readPCR + " = " + pcrValue.ToString());
             }
@@ -928,7 +928,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
 
             _status = _tpmReporting.ReadPCR(incrPCR, out pcrValue);
 
-            if (_status == TPM_STATUS.TPM_SUCCESS)
+            if (_status == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
                 System.Console.WriteLine("Before TPM_Extend, PCR #" + incrPCR + " = " + pcrValue.ToString());
             }
@@ -937,10 +937,10 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
 
             // The after-value is read only when the extend succeeded, so a failed extend never
             // shows an unchanged value as new.
-            if (extendStatus == TPM_STATUS.TPM_SUCCESS)
+            if (extendStatus == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
                 _status = _tpmReporting.ReadPCR(incrPCR, out pcrValue);
-                if (_status == TPM_STATUS.TPM_SUCCESS)
+                if (_status == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
                 {
                     System.Console.WriteLine("After TPM_Extend, PCR #" + incrPCR + " = " + pcrValue.ToString());
                 }
@@ -963,7 +963,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             _status = _tpmCrypto.GetRandom(bytesNum, out outData);
 
             System.Console.WriteLine("TPM_GetRandom: " + Common.ReturnCodeOutput(_status));
-            if (_status == TPM_STATUS.TPM_SUCCESS)
+            if (_status == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
                 System.Console.WriteLine(outData.Length + " random bytes: \n" + HexEncoding.ToString(outData));
             }
@@ -1018,8 +1018,8 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             // can change it.
             uint length = version.Size();
             byte[] outData = new byte[length];
-            uint ret =  pipe.GetCapability((uint)TDDL_CONSTANT.TDDL_CAP.TDDL_CAP_VERSION_VAL, (uint)TDDL_CONSTANT.TDDL_VERSION_TYPE.TDDL_VERSION_TYPE_TDDL, outData, ref length);
-            if (ret == TDDL_ERROR.TDDL_E_SUCCESS)
+            uint ret =  pipe.GetCapability((uint)TDDL_CAPABILITY_AREA._TDDL_CAPABILITY_AREA.TDDL_CAP_VERSION, (uint)TDDL_CAPABILITY_AREA._TDDL_SUBCAP.TDDL_CAP_VER_DRV, outData, ref length);
+            if (ret == (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS)
             {
                 version.ToObject(outData);
                 System.Console.WriteLine("Driver version : " + version);

@@ -1,0 +1,75 @@
+using System;
+using TPMConfig;
+using TpmOrdinals;
+using TpmOrdinals.DataEnum;
+using TpmOrdinals.Tddl;
+using TpmOrdinals.Utils;
+
+namespace TpmUtils
+{
+    /// <summary>
+    /// Sends one ordinal to the TPM: the request is packed with Pack, goes out on the pipe the
+    /// program opened (TpmPipe.GetPipe hands back the pipe stored under the driver path that
+    /// ConfGeneral records), and the answer is parsed into the response.
+    /// </summary>
+    public class TpmGeneral
+    {
+        /// <summary>
+        /// When false, an answer that says the TPM is in failure mode (TPM_FAILEDSELFTEST) throws;
+        /// when true it comes back in the response's return code like any other answer.
+        /// </summary>
+        public static bool FailureMode;
+
+        /// <summary>
+        /// When false, an answer that says the dictionary attack defence is running
+        /// (TPM_DEFEND_LOCK_RUNNING) throws; when true it comes back in the return code.
+        /// </summary>
+        public static bool DAMode;
+
+        private TpmGeneral()
+        {
+        }
+
+        /// <summary>
+        /// The pipe opened for the configured driver (ConfGeneral.DllPath, ConfGeneral.Vista).
+        /// </summary>
+        public static TpmPipe Pipe
+        {
+            get
+            {
+                TpmGeneralConfig conf = TpmConfig.GetInstance().ConfGeneral;
+                return TpmPipe.GetPipe(conf.Vista ? TpmPipe._PIPETYPE.VISTA : TpmPipe._PIPETYPE.BASIC,
+                    conf.DllPath, conf.ConfigRemote.Timeout);
+            }
+        }
+
+        /// <summary>
+        /// Packs req (its size set), sends it and fills resp from the answer.
+        /// </summary>
+        /// <returns>The TPM's return code, also in resp.ReturnCode.</returns>
+        public static uint SendTpmOrdinal(TPM_ORD_GEN_REQ req, TPM_ORD_GEN_RESP resp)
+        {
+            byte[] answer = Pipe.TransmitData(Pack.ToBuffer(req, true));
+            if (Pack.ToObject(answer, resp) != 0)
+            {
+                throw new Exception("Unexpected answer to " + Common.OrdinalCmdOutput(req.Ordinal) + ": " +
+                    HexEncoding.ToString(answer));
+            }
+
+            if ((!FailureMode && resp.ReturnCode == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_FAILEDSELFTEST) ||
+                (!DAMode && resp.ReturnCode == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_DEFEND_LOCK_RUNNING))
+            {
+                throw new Exception(Common.OrdinalCmdOutput(req.Ordinal) + ": " + Common.ReturnCodeOutput(resp.ReturnCode));
+            }
+            return resp.ReturnCode;
+        }
+
+        /// <summary>
+        /// A duration as the tool prints it, e.g. "1sec:250msec".
+        /// </summary>
+        public static string CommandDurationFormated(TimeSpan duration)
+        {
+            return RemoteAccess.CommandDurationFormated(duration);
+        }
+    }
+}
