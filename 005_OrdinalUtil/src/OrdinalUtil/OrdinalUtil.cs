@@ -171,7 +171,7 @@ TakeOwnership             - Takes ownership on TPM (need to provide a password)
 PhysicalPresence          - Enable Physical Presence 
 PhysicalEnable            - Enable TPM using Physical Presence 
 OwnerEnable               - Enable TPM (need to provide a password) 
-PhysicalDisable           - Enable TPM using Physical Presence 
+PhysicalDisable           - Disable TPM using Physical Presence 
 OwnerDisable              - Disable TPM (need to provide a password) 
 PhysicalSetDeactivated    - Deactivated TPM using Physical Presence (need to restart to take effect) 
 PhysicalSetActivated      - Activated TPM using Physical Presence (need to restart to take effect) 

@@ -33,7 +33,7 @@ namespace TpmUtils
         /// <summary>
         /// The pipe opened for the configured driver (ConfGeneral.DllPath, ConfGeneral.Vista).
         /// </summary>
-        public static TpmPipe Pipe
+        private static TpmPipe Pipe
         {
             get
             {
