@@ -15,15 +15,10 @@ namespace TpmUtils
     public class TpmGeneral
     {
         /// <summary>
-        /// When false, an answer that says the TPM is in failure mode (TPM_FAILEDSELFTEST) throws;
-        /// when true it comes back in the response's return code like any other answer.
+        /// Set by the program before it dispatches a command.
         /// </summary>
         public static bool FailureMode;
 
-        /// <summary>
-        /// When false, an answer that says the dictionary attack defence is running
-        /// (TPM_DEFEND_LOCK_RUNNING) throws; when true it comes back in the return code.
-        /// </summary>
         public static bool DAMode;
 
         private TpmGeneral()
@@ -54,12 +49,6 @@ namespace TpmUtils
             {
                 throw new Exception("Unexpected answer to " + Common.OrdinalCmdOutput(req.Ordinal) + ": " +
                     HexEncoding.ToString(answer));
-            }
-
-            if ((!FailureMode && resp.ReturnCode == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_FAILEDSELFTEST) ||
-                (!DAMode && resp.ReturnCode == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_DEFEND_LOCK_RUNNING))
-            {
-                throw new Exception(Common.OrdinalCmdOutput(req.Ordinal) + ": " + Common.ReturnCodeOutput(resp.ReturnCode));
             }
             return resp.ReturnCode;
         }
