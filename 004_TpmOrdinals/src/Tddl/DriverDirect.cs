@@ -96,7 +96,7 @@ namespace TpmOrdinals.Tddl
 
         /// <summary>
         /// Loads the DLL and resolves its exports. Any export that cannot be found throws, so the
-        /// DLL must provide Open, OpenNamed, Close and sendOrd.
+        /// DLL must provide Open, OpenNamed, Close, sendOrd and cancel.
         /// </summary>
         private void loadDelegates(string dllPath)
         {
@@ -116,6 +116,7 @@ namespace TpmOrdinals.Tddl
             _openNamed = (P_OpenNamed)GetDelegate(typeof(P_OpenNamed), "OpenNamed");
             _close = (P_Close)GetDelegate(typeof(P_Close), "Close");
             _sendOrd = (P_sendOrd)GetDelegate(typeof(P_sendOrd), "sendOrd");
+            _cancel = (P_cancel)GetDelegate(typeof(P_cancel), "cancel");
 
 
         }
@@ -388,7 +389,10 @@ namespace TpmOrdinals.Tddl
 
         ~DriverDirect()
         {
-            Dispose();
+            // At shutdown a remote driver's proxy no longer works: a call through it throws and ends
+            // the process with an error.
+            if (!Environment.HasShutdownStarted)
+                Dispose();
         }
     }
 }

@@ -38,13 +38,18 @@ namespace TpmOrdinals.Tddl
             }
             catch (System.Exception er)
             {
+                // With no remote object there is nothing for the finalizer to close.
+                GC.SuppressFinalize(this);
                 throw new System.Exception("Failed to create reference to remote object at " + ip + ":" + port + " (check if ip & port are correct)", er);
             }
         }
 
         ~TpmRemotePipe()
         {
-            Dispose();
+            // At shutdown the remoting proxy no longer works: a call through it throws and ends
+            // the process with an error.
+            if (!Environment.HasShutdownStarted)
+                Dispose();
         }
 
         /// <summary>

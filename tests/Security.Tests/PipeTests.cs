@@ -1,0 +1,138 @@
+using System;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Runtime.Remoting;
+using TpmOrdinals.Ordinals.Request;
+using TpmOrdinals.Ordinals.Response;
+using TpmOrdinals.Tddl;
+using TpmOrdinals.Utils;
+using Xunit;
+
+namespace Security.Tests
+{
+    /// <summary>
+    /// Each way TpmPipe reaches the TPM (swtpm behind the driver stand-in): TDDL, TBS, the direct
+    /// driver, and the remote pipe and remote direct driver through TpmRemoteHost, started in this
+    /// process on a free port of 127.0.0.1.
+    /// </summary>
+    public class PipeTests
+    {
+        private const string Tddl = @"\TDDL.dll", Host = "127.0.0.1";
+        private static readonly string Port = FreePort();
+
+        static PipeTests()
+        {
+            TpmRemoteHost.Program.Start(Port);
+            // swtpm starts as a chip after power-on: TPM_Startup(ST_CLEAR) first (a repeat is refused).
+            TPM_StartupReq startup = new TPM_StartupReq();
+            startup.StartupType = 1;
+            Basic().Open();
+            Basic().TransmitData(Pack.ToBuffer(startup, true));
+        }
+
+        private static string FreePort()
+        {
+            TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            string port = ((IPEndPoint)listener.LocalEndpoint).Port.ToString();
+            listener.Stop();
+            return port;
+        }
+
+        private static TpmPipe Basic() { return TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, Tddl, 0); }
+
+        private static TpmPipe Remote() { return TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, Port); }
+
+        private static byte[] GetRandom()
+        {
+            TPM_GetRandomReq request = new TPM_GetRandomReq();
+            request.bytesRequested = 8;
+            return Pack.ToBuffer(request, true);
+        }
+
+        /// <summary>Checks the TPM's answer to GetRandom: success and the 8 bytes asked for.</summary>
+        private static void AssertRandom(byte[] answer)
+        {
+            TPM_GetRandomResp response = new TPM_GetRandomResp();
+            Assert.Equal(0u, Pack.ToObject(answer, response));
+            Assert.Equal(0u, response.ReturnCode);
+            Assert.Equal(8, response.randomBytes.Length);
+        }
+
+        [Fact]
+        public void TddlPipe_CarriesCommand()
+        {
+            AssertRandom(Basic().TransmitData(GetRandom()));
+        }
+
+        [Fact]
+        public void TbsPipe_CarriesCommand()
+        {
+            TpmPipe pipe = TpmPipe.GetPipe(TpmPipe._PIPETYPE.VISTA, "tbs.dll", 0);
+            Assert.Equal(0u, pipe.Open());
+            AssertRandom(pipe.TransmitData(GetRandom()));
+        }
+
+        [Fact]
+        public void DirectPipe_CarriesCommandAndCancel()
+        {
+            TpmPipe pipe = TpmPipe.GetDirectPipe(DriverDirect.DRIVER_INTERFACE.TDDL, new string[] { null, null });
+            Assert.Equal(0u, pipe.Open());
+            AssertRandom(pipe.TransmitData(GetRandom()));
+            // The driver's cancel is reached; swtpm refuses it, which the pipe reports as 0x1087.
+            Assert.Equal(0x1087u, pipe.Cancel());
+        }
+
+        [Fact]
+        public void RemotePipe_CommandIsCarriedByHostsRemoteAccess()
+        {
+            TextWriter console = Console.Out;
+            StringWriter hostOutput = new StringWriter();
+            Console.SetOut(hostOutput);
+            try
+            {
+                Remote().Open();
+                AssertRandom(Remote().TransmitData(GetRandom()));
+            }
+            finally
+            {
+                Console.SetOut(console);
+            }
+            Assert.Contains("Transmiting to TDD : " + HexEncoding.ToString(GetRandom()), hostOutput.ToString());
+        }
+
+        [Fact]
+        public void RemoteDirectDriver_CarriesCommand()
+        {
+            DriverDirectSingleton driver = DriverDirectSingleton.GetRemoteObject(Host, int.Parse(Port));
+            Assert.True(RemotingServices.IsTransparentProxy(driver));
+            uint handle = driver.OpenNamed(DriverDirect.FILENAME_TDDL);
+            byte[] answer;
+            uint length = driver.sendOrd(handle, GetRandom(), new byte[TpmPipe.MAX_MESSAGE_SIZE], out answer);
+            Array.Resize(ref answer, (int)length);
+            AssertRandom(answer);
+            Assert.Equal(0u, driver.Close(handle));
+        }
+
+        [Fact]
+        public void Registers_WrittenThroughOnePipe_ReadBackThroughTheOther()
+        {
+            Assert.True(Basic().WriteDword(0x100, 0x12345678));
+            Assert.Equal(0x12345678u, Remote().ReadDword(0x100));
+            Assert.True(Remote().WriteWord(0x104, 0xBEEF));
+            Assert.Equal((ushort)0xBEEF, Basic().ReadWord(0x104));
+            Assert.Equal((byte)0x56, Remote().ReadByte(0x101));
+        }
+
+        [Fact]
+        public void RemotePipe_WithNothingListening_FailsWithItsMessage()
+        {
+            string port = FreePort();
+            Exception e = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, port));
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
+            Assert.Equal("Failed to create reference to remote object at " + Host + ":" + port + " (check if ip & port are correct)", e.Message);
+        }
+    }
+}
