@@ -324,36 +324,89 @@ namespace TpmUtils
 
         #endregion
 
-        #region Owner commands (issue 5: they need authorisation sessions)
+        #region Owner commands
+
+        /// <summary>
+        /// TPM_ReadPubek, then TPM_TakeOwnership over an OIAP session keyed with the new owner auth:
+        /// both secrets go to the TPM encrypted under the endorsement key. Once the TPM takes them,
+        /// they are kept as ConfAdmin.OwnerAuthData and SrkAuthData, the SRK's public key as SrkPub.
+        /// </summary>
+        /// <returns>The TPM's return code; TPM_ReadPubek's when it refuses to give the key.</returns>
+        public uint TakeOwnership(byte[] ownerAuth, byte[] srkAuth, TPM_KEY srkParams, out TPM_KEY_GEN srk)
+        {
+            TPM_ReadPubekReq readPubek = new TPM_ReadPubekReq();
+            TPM_ReadPubekResp pubek = new TPM_ReadPubekResp();
+            readPubek.AntiReplay = _config.ConfReporting.EKReset;
+            srk = null;
+            uint status = TpmGeneral.SendTpmOrdinal(readPubek, pubek);
+            if (status != 0)
+            {
+                return status;
+            }
+
+            TPM_TakeOwnershipReq req = new TPM_TakeOwnershipReq();
+            TPM_TakeOwnershipResp resp = new TPM_TakeOwnershipResp();
+            req.EncOwnerAuth = RsaOaep.Encrypt(pubek.PubEndorsementKey, ownerAuth);
+            req.EncOwnerAuthSize = (uint)req.EncOwnerAuth.Length;
+            req.EncSrkAuth = RsaOaep.Encrypt(pubek.PubEndorsementKey, srkAuth);
+            req.EncSrkAuthSize = (uint)req.EncSrkAuth.Length;
+            req.SrkParams = srkParams;
+            status = TpmSession.GetInstance().CreateOIAP(ownerAuth).Send(req, resp);
+            if (status == 0)
+            {
+                srk = resp.SrkPub;
+                _config.ConfAdmin.OwnerAuthData = ownerAuth;
+                _config.ConfAdmin.SrkAuthData = srkAuth;
+                _config.ConfAdmin.SrkPub = srk.PubKey;
+            }
+            return status;
+        }
 
         public uint ResetLockValue()
         {
-            throw new NotImplementedException("TPM_ResetLockValue needs an owner authorisation session (issue 5)");
+            return OwnerCommand(new TPM_ResetLockValueReq(), new TPM_ResetLockValueResp());
         }
 
         public uint OwnerClear()
         {
-            throw new NotImplementedException("TPM_OwnerClear needs an owner authorisation session (issue 5)");
+            return OwnerCommand(new TPM_OwnerClearReq(), new TPM_OwnerClearResp());
         }
 
         public uint DisableOwnerClear()
         {
-            throw new NotImplementedException("TPM_DisableOwnerClear needs an owner authorisation session (issue 5)");
-        }
-
-        public uint TakeOwnership(byte[] ownerAuth, byte[] srkAuth, TPM_KEY srkParams, out TPM_KEY_GEN srk)
-        {
-            throw new NotImplementedException("TPM_TakeOwnership needs an authorisation session (issue 5)");
+            return OwnerCommand(new TPM_DisableOwnerClearReq(), new TPM_DisableOwnerClearResp());
         }
 
         public uint TPMEnableUsingSetCapabilityWithAuth()
         {
-            throw new NotImplementedException("TPM_SetCapability needs an owner authorisation session (issue 5)");
+            return SetDisable(0);
         }
 
         public uint TPMDisableUsingSetCapabilityWithAuth()
         {
-            throw new NotImplementedException("TPM_SetCapability needs an owner authorisation session (issue 5)");
+            return SetDisable(1);
+        }
+
+        /// <summary>
+        /// TPM_SetCapability of the permanent flag disable, authorised by the owner.
+        /// </summary>
+        private uint SetDisable(byte disable)
+        {
+            TPM_SetCapabilityReq req = new TPM_SetCapabilityReq();
+            req.CapArea = (uint)TPM_CAPABILITY_AREA._TPM_SET_CAPABILITY_AREA.TPM_SET_PERM_FLAGS;
+            req.SubCap = Pack.ToBuffer((uint)TpmOrdinals.DataType.TPM_PERMANENT_FLAGS._TPM_PERMANENT_FLAGS.TPM_PF_DISABLE);
+            req.SubCapSize = (uint)req.SubCap.Length;
+            req.SetValue = new byte[] { disable };
+            req.SetValueSize = 1;
+            return OwnerCommand(req, new TPM_SetCapabilityResp());
+        }
+
+        /// <summary>
+        /// An owner command over an OIAP session keyed with ConfAdmin.OwnerAuthData.
+        /// </summary>
+        private uint OwnerCommand(TpmOrdinals.TPM_ORD_REQ_AUTH1 req, TpmOrdinals.TPM_ORD_RESP_AUTH1 resp)
+        {
+            return TpmSession.GetInstance().CreateOIAP(_config.ConfAdmin.OwnerAuthData).Send(req, resp);
         }
 
         #endregion

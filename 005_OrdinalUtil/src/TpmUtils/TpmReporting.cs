@@ -109,21 +109,39 @@ namespace TpmUtils
             }
         }
 
-        #region Endorsement key commands (issue 5)
+        #region Endorsement key commands
 
+        /// <summary>
+        /// TPM_CreateEndorsementKeyPair: a 2048-bit RSA endorsement key that can't be revoked. The
+        /// anti-replay nonce is ConfReporting.EKReset.
+        /// </summary>
         public uint CreateEndorsementKeyPair()
         {
-            throw new NotImplementedException("TPM_CreateEndorsementKeyPair belongs to issue 5");
+            TPM_CreateEndorsementKeyPairReq req = new TPM_CreateEndorsementKeyPairReq();
+            req.AntiReplay = _config.ConfReporting.EKReset;
+            return TpmGeneral.SendTpmOrdinal(req, new TPM_CreateEndorsementKeyPairResp());
         }
 
+        /// <summary>
+        /// TPM_CreateRevocableEK: an endorsement key that TPM_RevokeTrust with ekResetAuth removes.
+        /// </summary>
         public uint CreateRevocableEK(TPM_NONCE ekResetAuth)
         {
-            throw new NotImplementedException("TPM_CreateRevocableEK belongs to issue 5");
+            TPM_CreateRevocableEKReq req = new TPM_CreateRevocableEKReq();
+            req.AntiReplay = _config.ConfReporting.EKReset;
+            req.InputEKreset = ekResetAuth;
+            return TpmGeneral.SendTpmOrdinal(req, new TPM_CreateRevocableEKResp());
         }
 
+        /// <summary>
+        /// TPM_RevokeTrust: removes a revocable endorsement key and clears the TPM; needs physical
+        /// presence and the key's EK-reset value.
+        /// </summary>
         public uint RevokeTrust(TPM_NONCE ekResetAuth)
         {
-            throw new NotImplementedException("TPM_RevokeTrust belongs to issue 5");
+            TPM_RevokeTrustReq req = new TPM_RevokeTrustReq();
+            req.EKreset = ekResetAuth;
+            return TpmGeneral.SendTpmOrdinal(req, new TPM_RevokeTrustResp());
         }
 
         #endregion

@@ -1,11 +1,17 @@
 using System;
+using System.Linq;
+using System.Security.Cryptography;
+using TpmOrdinals.DataType;
+using TpmOrdinals.Ordinals.Request;
 using TpmOrdinals.Ordinals.Response;
+using TpmOrdinals.Utils;
 using Utils;
 
 namespace TpmUtils
 {
     /// <summary>
-    /// Authorisation sessions (OIAP, OSAP). Issue 5 writes them; until then CreateOSAPSrk throws.
+    /// Authorisation sessions (OIAP, OSAP), each for one command (see AuthSession). Opening one
+    /// throws when the TPM refuses it.
     /// </summary>
     public class TpmSession
     {
@@ -19,11 +25,38 @@ namespace TpmUtils
         }
 
         /// <summary>
-        /// An OSAP session on the SRK, keyed with the SRK's auth digest (issue 5).
+        /// An OIAP session keyed with the auth data of the entity the command uses.
         /// </summary>
-        public TPM_OSAPResp CreateOSAPSrk(byte[] srkAuth)
+        public AuthSession CreateOIAP(byte[] auth)
         {
-            throw new NotImplementedException("OSAP sessions belong to issue 5");
+            TPM_OIAPResp resp = new TPM_OIAPResp();
+            Check("TPM_OIAP", TpmGeneral.SendTpmOrdinal(new TPM_OIAPReq(), resp));
+            return new AuthSession(resp.AuthHandle, resp.NonceEven, auth);
+        }
+
+        /// <summary>
+        /// An OSAP session on the SRK, keyed with the shared secret HMAC-SHA1(srkAuth,
+        /// nonceEvenOSAP || nonceOddOSAP).
+        /// </summary>
+        public AuthSession CreateOSAPSrk(byte[] srkAuth)
+        {
+            TPM_OSAPReq req = new TPM_OSAPReq();
+            TPM_OSAPResp resp = new TPM_OSAPResp();
+            req.EntityType = (ushort)TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_KEYHANDLE;
+            req.EntityValue = (uint)TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_SRK;
+            req.NonceOddOSAP = AuthSession.Nonce();
+            Check("TPM_OSAP", TpmGeneral.SendTpmOrdinal(req, resp));
+
+            byte[] secret = new HMACSHA1(srkAuth).ComputeHash(resp.NonceEvenOSAP.Nonce.Concat(req.NonceOddOSAP.Nonce).ToArray());
+            return new AuthSession(resp.AuthHandle, resp.NonceEven, secret);
+        }
+
+        private static void Check(string ordinal, uint status)
+        {
+            if (status != 0)
+            {
+                throw new Exception(ordinal + ": " + Common.ReturnCodeOutput(status));
+            }
         }
     }
 }

@@ -1,12 +1,12 @@
-using System;
 using TpmOrdinals.DataStructure;
+using TpmOrdinals.Ordinals.Request;
 using TpmOrdinals.Ordinals.Response;
 using Utils;
 
 namespace TpmUtils
 {
     /// <summary>
-    /// Key storage commands. Issue 5 writes them; until then CreateWrapKey throws.
+    /// Key storage commands.
     /// </summary>
     public class TpmStorage
     {
@@ -20,12 +20,19 @@ namespace TpmUtils
         }
 
         /// <summary>
-        /// TPM_CreateWrapKey under parentHandle, authorised by the OSAP session (issue 5).
+        /// TPM_CreateWrapKey under parentHandle, authorised by an OSAP session on the parent. The new
+        /// key's auth values go to the TPM encrypted with the session (ADIP): the usage auth with
+        /// the even nonce, the migration auth with the odd one.
         /// </summary>
         public uint CreateWrapKey(uint parentHandle, TPM_AUTHDATA dataUsageAuth, TPM_AUTHDATA dataMigrationAuth,
-            TPM_KEY12 keyInfo, TPM_OSAPResp osapSession)
+            TPM_KEY12 keyInfo, AuthSession osapSession)
         {
-            throw new NotImplementedException("TPM_CreateWrapKey belongs to issue 5");
+            TPM_CreateWrapKeyReq req = new TPM_CreateWrapKeyReq();
+            req.ParentHandle = parentHandle;
+            req.DataUsageAuth = osapSession.EncryptAuth(dataUsageAuth, osapSession.NonceEven);
+            req.DataMigrationAuth = osapSession.EncryptAuth(dataMigrationAuth, osapSession.NonceOdd);
+            req.KeyInfo = keyInfo;
+            return osapSession.Send(req, new TPM_CreateWrapKeyResp());
         }
     }
 }
