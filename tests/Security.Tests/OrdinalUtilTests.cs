@@ -17,7 +17,7 @@ namespace Security.Tests
             return dir;
         }
 
-        static string Exec(string file, string args, string dir, string input, out int exitCode)
+        internal static string Exec(string file, string args, string dir, string input, out int exitCode)
         {
             ProcessStartInfo info = new ProcessStartInfo(file, args);
             info.WorkingDirectory = dir;
@@ -35,7 +35,7 @@ namespace Security.Tests
             }
         }
 
-        static string Run(string command, string input = "")
+        internal static string Run(string command, string input = "")
         {
             int exitCode;
             string output = Exec("mono", "OrdinalUtil.exe " + command, AppDomain.CurrentDomain.BaseDirectory, input, out exitCode);
@@ -44,7 +44,7 @@ namespace Security.Tests
         }
 
         // swtpm on a fresh state, started; with startup false it waits for TPM_Startup.
-        static void FreshTpm(bool startup = true)
+        internal static void FreshTpm(bool startup = true)
         {
             int exitCode;
             Assert.True(Exec("bash", "stubs/tpm/start", Root(), "", out exitCode) == "" && exitCode == 0);
@@ -52,7 +52,7 @@ namespace Security.Tests
         }
 
         // TPM_Init (a power cycle), then TPM_Startup(ST_CLEAR).
-        static void RestartTpm()
+        internal static void RestartTpm()
         {
             int exitCode;
             string ctrl = Environment.GetEnvironmentVariable("TPM_CTRL_PORT") ?? "2322";
