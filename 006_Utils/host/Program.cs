@@ -16,14 +16,18 @@ namespace RemotingHost
     {
         public static void Main(string[] args)
         {
-            Start(args);
-            Console.WriteLine("Remoting services up on port(s) " + string.Join(", ", args.Length > 0 ? args : new string[] { "8081" }));
+            Console.WriteLine("Remoting services up on port(s) " + string.Join(", ", Start(args)));
             Thread.Sleep(Timeout.Infinite);
         }
 
-        public static void Start(string[] ports)
+        /// <returns>The ports it listens on.</returns>
+        public static string[] Start(string[] ports)
         {
-            foreach (string port in ports.Length > 0 ? ports : new string[] { "8081" })
+            if (ports.Length == 0)
+            {
+                ports = new string[] { "8081" };
+            }
+            foreach (string port in ports)
             {
                 IDictionary properties = new Hashtable();
                 properties["name"] = "tcp" + port;
@@ -33,6 +37,7 @@ namespace RemotingHost
             RemotingConfiguration.RegisterWellKnownServiceType(typeof(DHCPRemotingConf), "DHCPRemotingConf", WellKnownObjectMode.Singleton);
             RemotingConfiguration.RegisterWellKnownServiceType(typeof(DNSRemotingConf), "DNSRemotingConf", WellKnownObjectMode.Singleton);
             RemotingConfiguration.RegisterWellKnownServiceType(typeof(LANRemotingConf), "LANRemotingConf", WellKnownObjectMode.Singleton);
+            return ports;
         }
     }
 }

@@ -10,13 +10,6 @@ namespace Security.Tests
     // against swtpm on TPM_PORT/TPM_CTRL_PORT; each test starts from a fresh TPM.
     public class OrdinalUtilTests
     {
-        static string Root()
-        {
-            string dir = AppDomain.CurrentDomain.BaseDirectory;
-            while (!File.Exists(Path.Combine(dir, "stubs/tpm/start"))) dir = Path.GetDirectoryName(dir);
-            return dir;
-        }
-
         internal static string Exec(string file, string args, string dir, string input, out int exitCode)
         {
             ProcessStartInfo info = new ProcessStartInfo(file, args);
@@ -47,7 +40,7 @@ namespace Security.Tests
         internal static void FreshTpm(bool startup = true)
         {
             int exitCode;
-            Assert.True(Exec("bash", "stubs/tpm/start", Root(), "", out exitCode) == "" && exitCode == 0);
+            Assert.True(Exec("bash", Path.Combine(StubProcess.Stubs, "tpm", "start"), ".", "", out exitCode) == "" && exitCode == 0);
             if (startup) Assert.Contains("TPM_Startup: TPM_SUCCESS", Run("startup"));
         }
 

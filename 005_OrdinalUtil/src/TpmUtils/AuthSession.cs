@@ -6,6 +6,7 @@ using System.Security.Cryptography;
 using TpmOrdinals;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
+using Utils;
 
 namespace TpmUtils
 {
@@ -37,9 +38,7 @@ namespace TpmUtils
         /// </summary>
         public static TPM_NONCE Nonce()
         {
-            byte[] nonce = new byte[20];
-            new RNGCryptoServiceProvider().GetBytes(nonce);
-            return new TPM_NONCE(nonce);
+            return new TPM_NONCE(new Rng().getRandomByteBuffer(20));
         }
 
         public TPM_NONCE NonceEven

@@ -54,25 +54,31 @@ namespace TpmUtils
         }
 
         /// <summary>
+        /// The capability's answer parsed into obj when the TPM gives it; throws when it can't be parsed.
+        /// </summary>
+        private uint GetCapability(uint capArea, byte[] subCap, object obj)
+        {
+            byte[] outData;
+            uint status = GetCapability(capArea, subCap, out outData);
+            if (status == 0 && obj.ToObject(outData) != 0)
+            {
+                throw new Exception("Unexpected capability data: " + HexEncoding.ToString(outData));
+            }
+            return status;
+        }
+
+        /// <summary>
         /// The capability's answer parsed into obj; throws when the TPM refuses the query.
         /// </summary>
         private T Query<T>(uint capArea, byte[] subCap, T obj)
         {
-            byte[] outData;
-            Check(GetCapability(capArea, subCap, out outData));
-            if (obj.ToObject(outData) != 0)
-            {
-                throw new Exception("Unexpected capability data: " + HexEncoding.ToString(outData));
-            }
+            Check(GetCapability(capArea, subCap, (object)obj));
             return obj;
         }
 
         private static void Check(uint status)
         {
-            if (status != 0)
-            {
-                throw new Exception("TPM_GetCapability: " + Common.ReturnCodeOutput(status));
-            }
+            TpmGeneral.Check("TPM_GetCapability", status);
         }
 
         /// <summary>
@@ -93,14 +99,8 @@ namespace TpmUtils
 
         public uint GetTPMVersionInfo(out TPM_CAP_VERSION_INFO versionInfo)
         {
-            byte[] outData;
             versionInfo = new TPM_CAP_VERSION_INFO();
-            uint status = GetCapability((uint)TPM_CAPABILITY_AREA._TPM_CAPABILITY_AREA.TPM_CAP_VERSION_VAL, new byte[0], out outData);
-            if (status == 0 && versionInfo.ToObject(outData) != 0)
-            {
-                throw new Exception("Unexpected version data: " + HexEncoding.ToString(outData));
-            }
-            return status;
+            return GetCapability((uint)TPM_CAPABILITY_AREA._TPM_CAPABILITY_AREA.TPM_CAP_VERSION_VAL, new byte[0], versionInfo);
         }
 
         public uint GetTPM_PERMANENT_FLAGS(out TPM_PERMANENT_FLAGS flags)
@@ -117,13 +117,7 @@ namespace TpmUtils
 
         private uint GetFlags(TPM_CAPABILITY_AREA._TPM_CAP_FLAG which, object flags)
         {
-            byte[] outData;
-            uint status = GetCapability((uint)TPM_CAPABILITY_AREA._TPM_CAPABILITY_AREA.TPM_CAP_FLAG, (uint)which, out outData);
-            if (status == 0 && flags.ToObject(outData) != 0)
-            {
-                throw new Exception("Unexpected flags data: " + HexEncoding.ToString(outData));
-            }
-            return status;
+            return GetCapability((uint)TPM_CAPABILITY_AREA._TPM_CAPABILITY_AREA.TPM_CAP_FLAG, Pack.ToBuffer((uint)which), flags);
         }
 
         /// <summary>

@@ -1,5 +1,4 @@
 using System;
-using System.Security.Cryptography;
 using TpmOrdinals.Ordinals.Request;
 using TpmOrdinals.Ordinals.Response;
 using Utils;
@@ -40,8 +39,7 @@ namespace TpmUtils
         /// </summary>
         public uint StirRandom(uint dataSize, byte[] inData)
         {
-            byte[] data = new byte[dataSize];
-            new RNGCryptoServiceProvider().GetBytes(data);
+            byte[] data = new Rng().getRandomByteBuffer(dataSize);
             Array.Copy(inData, data, Math.Min(inData.Length, data.Length));
 
             TPM_StirRandomReq req = new TPM_StirRandomReq();

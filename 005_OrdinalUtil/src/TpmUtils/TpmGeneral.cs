@@ -54,6 +54,17 @@ namespace TpmUtils
         }
 
         /// <summary>
+        /// Throws with the ordinal's name and the TPM's return code unless status is TPM_SUCCESS.
+        /// </summary>
+        internal static void Check(string ordinal, uint status)
+        {
+            if (status != 0)
+            {
+                throw new Exception(ordinal + ": " + Common.ReturnCodeOutput(status));
+            }
+        }
+
+        /// <summary>
         /// A duration as the tool prints it, e.g. "1sec:250msec".
         /// </summary>
         public static string CommandDurationFormated(TimeSpan duration)

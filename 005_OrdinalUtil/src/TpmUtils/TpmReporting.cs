@@ -1,5 +1,4 @@
 using System;
-using System.Security.Cryptography;
 using TPMConfig;
 using TpmOrdinals.DataEnum;
 using TpmOrdinals.DataStructure;
@@ -63,11 +62,7 @@ namespace TpmUtils
             TPM_DIGEST pcrValue;
             for (uint i = 0; i < _config.ConfReporting.PcrValues.Length; i++)
             {
-                uint status = ReadPCR(i, out pcrValue);
-                if (status != 0)
-                {
-                    throw new Exception("TPM_PCRRead (PCR #" + i + "): " + Common.ReturnCodeOutput(status));
-                }
+                TpmGeneral.Check("TPM_PCRRead (PCR #" + i + ")", ReadPCR(i, out pcrValue));
             }
         }
 
@@ -76,11 +71,9 @@ namespace TpmUtils
         /// </summary>
         public uint ExtendRandomly(uint pcrIndex)
         {
-            byte[] random = new byte[20];
-            new RNGCryptoServiceProvider().GetBytes(random);
             TPM_ExtendResp resp = new TPM_ExtendResp();
 
-            uint status = TpmGeneral.SendTpmOrdinal(new TPM_ExtendReq(pcrIndex, new TPM_DIGEST(random)), resp);
+            uint status = TpmGeneral.SendTpmOrdinal(new TPM_ExtendReq(pcrIndex, new TPM_DIGEST(new Rng().getRandomByteBuffer(20))), resp);
             Keep(status, pcrIndex, resp.OutDigest);
             return status;
         }

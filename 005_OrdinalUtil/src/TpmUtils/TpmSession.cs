@@ -4,7 +4,6 @@ using System.Security.Cryptography;
 using TpmOrdinals.DataType;
 using TpmOrdinals.Ordinals.Request;
 using TpmOrdinals.Ordinals.Response;
-using TpmOrdinals.Utils;
 using Utils;
 
 namespace TpmUtils
@@ -30,7 +29,7 @@ namespace TpmUtils
         public AuthSession CreateOIAP(byte[] auth)
         {
             TPM_OIAPResp resp = new TPM_OIAPResp();
-            Check("TPM_OIAP", TpmGeneral.SendTpmOrdinal(new TPM_OIAPReq(), resp));
+            TpmGeneral.Check("TPM_OIAP", TpmGeneral.SendTpmOrdinal(new TPM_OIAPReq(), resp));
             return new AuthSession(resp.AuthHandle, resp.NonceEven, auth);
         }
 
@@ -45,18 +44,10 @@ namespace TpmUtils
             req.EntityType = (ushort)TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_KEYHANDLE;
             req.EntityValue = (uint)TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_SRK;
             req.NonceOddOSAP = AuthSession.Nonce();
-            Check("TPM_OSAP", TpmGeneral.SendTpmOrdinal(req, resp));
+            TpmGeneral.Check("TPM_OSAP", TpmGeneral.SendTpmOrdinal(req, resp));
 
             byte[] secret = new HMACSHA1(srkAuth).ComputeHash(resp.NonceEvenOSAP.Nonce.Concat(req.NonceOddOSAP.Nonce).ToArray());
             return new AuthSession(resp.AuthHandle, resp.NonceEven, secret);
-        }
-
-        private static void Check(string ordinal, uint status)
-        {
-            if (status != 0)
-            {
-                throw new Exception(ordinal + ": " + Common.ReturnCodeOutput(status));
-            }
         }
     }
 }
