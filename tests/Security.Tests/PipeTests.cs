@@ -24,7 +24,9 @@ namespace Security.Tests
         static PipeTests()
         {
             TpmRemoteHost.Program.Start(Port);
-            // swtpm starts as a chip after power-on: TPM_Startup(ST_CLEAR) first (a repeat is refused).
+            // A fresh swtpm (other tests leave it disabled or owned) starts as a chip after
+            // power-on: TPM_Startup(ST_CLEAR) first.
+            OrdinalUtilTests.FreshTpm(false);
             TPM_StartupReq startup = new TPM_StartupReq();
             startup.StartupType = 1;
             Basic().Open();
