@@ -33,6 +33,11 @@ namespace Security.Tests
         {
             new HttpEngine().InvokeEngine("Fault", new object[] { reason }, this);
         }
+
+        public int Mean(int a)
+        {
+            return (int)new HttpEngine().InvokeEngine("Mean", new object[] { a }, this)[0];
+        }
     }
 
     /// <summary>A service wrapper as the program's own APIs derive them.</summary>
@@ -59,12 +64,25 @@ namespace Security.Tests
         }
 
         [Fact]
-        public void CallSendsItsArgumentsAndReadsResultAndRefValueBack()
+        public void CallsSendTheirArgumentsAndReadResultAndRefValueBack()
         {
-            int b = 3;
-            Assert.Equal(5, _proxy.Add(2, ref b));
-            Assert.Equal(3, b);
+            // Each call gives its connection back: more calls than the two connections per host.
+            for (int a = 0; a < 4; a++)
+            {
+                int b = 3;
+                Assert.Equal(a + 3, _proxy.Add(a, ref b));
+                Assert.Equal(3, b);
+            }
             Assert.Equal(new object[] { 5, 2, 3 }, new HttpEngine().InvokeEngine("Add", new object[] { 2, 3 }, _proxy));
+        }
+
+        [Fact]
+        public void HttpManagerWithoutCertificatesSendsEnvelope()
+        {
+            string reply = new HttpManager(_proxy.Url).Send(
+                "<s:Envelope xmlns:s='http://schemas.xmlsoap.org/soap/envelope/'><s:Body>" +
+                "<Add xmlns='urn:calc'><a>1</a><b>2</b></Add></s:Body></s:Envelope>", "urn:calc/Add");
+            Assert.Contains("AddResult>3</", reply);
         }
 
         [Fact]
@@ -77,10 +95,12 @@ namespace Security.Tests
         }
 
         [Fact]
-        public void UnknownMethodIsRefused()
+        public void UnknownMethodOrOneWithoutSoapActionIsRefused()
         {
             Assert.Contains("does not exist", Assert.Throws<ArgumentException>(
                 () => new HttpEngine().InvokeEngine("Subtract", new object[0], _proxy)).Message);
+            Assert.Contains("does not contain SOAPAction", Assert.Throws<ArgumentException>(
+                () => _proxy.Mean(1)).Message);
         }
     }
 }

@@ -38,8 +38,6 @@ namespace Utils.HttpEngine
                     );
                 }
 
-                s.CreateFunctionCall(service.GetType().GetMethod(methodName), parameters);
-
                 Uri requestUri = new Uri(service.Url);
 
                 HttpManager h = new HttpManager(requestUri, service.ClientCertificates, service.Credentials);
@@ -61,6 +59,8 @@ namespace Utils.HttpEngine
                 {
                     throw new System.ArgumentException("Method does not contain SOAPAction information: " + methodName, methodName);
                 }
+
+                s.CreateFunctionCall(service.GetType().GetMethod(methodName), parameters);
 
                 // The request is sent using the proxy's Url, client certificates and credentials,
                 // but without going through SoapHttpClientProtocol itself.

@@ -161,10 +161,11 @@ namespace Utils.HttpEngine
         public static string Send(string message, Uri url, X509CertificateCollection certificates, ICredentials credentials, System.Text.Encoding encoding, string method, IDictionary<string,string> headers)
         {
             System.Net.HttpWebRequest request = CreateRequest(url, certificates, credentials, encoding, method, headers);
-            System.Net.WebResponse response = SendRequest(request, message);
-
-            System.IO.StreamReader SR = new System.IO.StreamReader(response.GetResponseStream());
-            return SR.ReadToEnd();
+            using (System.Net.WebResponse response = SendRequest(request, message))
+            using (System.IO.StreamReader SR = new System.IO.StreamReader(response.GetResponseStream()))
+            {
+                return SR.ReadToEnd();
+            }
         }
 
         #endregion
@@ -186,7 +187,8 @@ namespace Utils.HttpEngine
             // PreAuthenticate lets later requests to the same URI send credentials without waiting
             // for a 401 challenge.
             request.PreAuthenticate = true;
-            request.ClientCertificates = certificates;
+            if (certificates != null)
+                request.ClientCertificates = certificates;
             request.Credentials = credentials;
             request.Method = method;
             // The charset is declared twice, as its own header and inside Content-Type. Both come
