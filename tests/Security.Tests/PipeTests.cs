@@ -128,13 +128,16 @@ namespace Security.Tests
         }
 
         [Fact]
-        public void RemotePipe_WithNothingListening_FailsWithItsMessage()
+        public void Pipes_ToMissingDriverOrNothingListening_FailWithTheirMessages()
         {
             string port = FreePort();
             Exception e = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, port));
+            Exception missing = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, @"\NoSuchTddl.dll", 0));
+            // The half-built pipes are finalized without ending the process.
             GC.Collect();
             GC.WaitForPendingFinalizers();
             Assert.Equal("Failed to create reference to remote object at " + Host + ":" + port + " (check if ip & port are correct)", e.Message);
+            Assert.Equal(@"\NoSuchTddl.dll file not found", missing.Message);
         }
     }
 }

@@ -63,6 +63,8 @@ namespace TpmOrdinals.Tddl
             }
             else if (!File.Exists(dllPath))
             {
+                // With no driver loaded there is nothing for the finalizer to close.
+                GC.SuppressFinalize(this);
                 throw new Exception(dllPath + " file not found");
             }
 

@@ -284,7 +284,7 @@ namespace TpmUtils
 
         /// <summary>
         /// TPM_ForceClear; with gotClear, a successful clear also resets the counters and ticks
-        /// the settings keep (ConfCrypto.GotClear).
+        /// (ConfCrypto.GotClear) and drops the key handles (ConfStorage.GotClear) the settings keep.
         /// </summary>
         public uint ForceClear(bool gotClear)
         {
@@ -292,6 +292,7 @@ namespace TpmUtils
             if (status == 0 && gotClear)
             {
                 _config.ConfCrypto.GotClear();
+                _config.ConfStorage.GotClear();
             }
             return status;
         }
