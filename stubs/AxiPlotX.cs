@@ -43,7 +43,6 @@ namespace AxiPlotLibrary
         public void EndInit() { }
 
         public bool ZoomBox { get; internal set; }
-        public int ChannelCount { get { return channels.Count; } }
         public PlotChannel Channel(int index) { return channels[index]; }
         public iPlotLibrary.iPlotToolBarX ToolBar(int index) { return toolBar; }
         public PlotAxis XAxis(int index) { return xAxis; }

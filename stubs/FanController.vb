@@ -37,12 +37,6 @@ Public Class FanController
         End Get
     End Property
 
-    Public ReadOnly Property IsAuto(ByVal fan As Integer) As Boolean
-        Get
-            Return fanAuto(fan)
-        End Get
-    End Property
-
     Public ReadOnly Property Rpm(ByVal fan As Integer) As Single
         Get
             Return fanRpm(fan)

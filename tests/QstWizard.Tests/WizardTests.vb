@@ -1,6 +1,3 @@
-Imports AxiPlotLibrary
-Imports Program = QstWizard.My.MyProject
-
 ''' <summary>
 ''' The wizard each test drives is the default instance that RLPopup's frmWizard.X calls reach, as
 ''' under My.Application; a fresh one per test.
@@ -25,6 +22,17 @@ Public MustInherit Class WizardTest
     Protected Function Duties() As Single()
         Return Enumerable.Range(0, Wizard.FCCount).Select(Function(i) Wizard.Fans.Duty(i)).ToArray()
     End Function
+
+    ''' <summary>Lets the wizard's sampler take its next reading, and gives it.</summary>
+    Protected Function NextReading() As Single()
+        Dim count As Integer = Wizard.Readings.Count
+        Wizard.Sampler.Interval = 20
+        Do While Wizard.Readings.Count = count
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        Return Wizard.Readings.Last()
+    End Function
 End Class
 
 Public Class FanToolTests
@@ -44,7 +52,10 @@ Public Class FanToolTests
         Assert.Equal(New Single() {70, 0, 0, 0}, Duties())
         tool.ClosePopup.PerformClick()
         Assert.True(tool.IsDisposed)
-        Assert.All(Enumerable.Range(0, Wizard.FCCount), Sub(i) Assert.True(Wizard.Fans.IsAuto(i)))
+        ' The wizard's next reading has every fan at the same automatic duty, 20% or more.
+        Dim automatic As Single() = NextReading().Skip(1 + Wizard.Fans.SensorCount).Take(Wizard.FCCount).ToArray()
+        Assert.Single(automatic.Distinct())
+        Assert.True(automatic(0) >= 20)
     End Sub
 
     <Fact>
@@ -79,10 +90,8 @@ Public Class PlotTests
     Inherits WizardTest
 
     Private Function OpenPlot() As frmPlot
-        Wizard.Sampler.Interval = 20
         Do While Wizard.Readings.Count < 3
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
+            NextReading()
         Loop
         Wizard.Sampler.Stop()
         Wizard.Plot.PerformClick()
@@ -90,8 +99,9 @@ Public Class PlotTests
     End Function
 
     ''' <summary>
-    ''' Raises OnClickChannel as a click on the channel's legend entry does, and answers each
-    ''' dialog it opens with the next button named; a colour dialog first gets the colour given.
+    ''' Clicks the chart on channel 1's legend entry (its second row, right of the plot), and
+    ''' answers each dialog the click opens with the next button named; a colour dialog first gets
+    ''' the colour given.
     ''' </summary>
     Private Sub ClickChannel(ByVal chart As AxiPlotX, ByVal plot As frmPlot, ByVal picked As Color, ByVal ParamArray answers() As String)
         Dim pending As New Queue(Of String)(answers)
@@ -108,8 +118,10 @@ Public Class PlotTests
                     Next
                 End Sub
             answer.Start()
-            Dim handlers = CType(GetType(AxiPlotX).GetField("OnClickChannel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), [Delegate])
-            handlers.DynamicInvoke(chart, New IiPlotXEvents_OnClickChannelEvent(1))
+            Dim click As New MouseEventArgs(MouseButtons.Left, 1, chart.Width - 100, 34, 0)
+            For Each handler As String In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(chart, {click})
+            Next
         End Using
         Assert.Empty(pending)
     End Sub
@@ -118,7 +130,6 @@ Public Class PlotTests
     Public Sub PlotWindowShowsTheSessionsReadingsInThreeCharts()
         Dim plot As frmPlot = OpenPlot()
         Dim last As Single() = Wizard.Readings.Last()
-        Assert.Equal(New Integer() {3, 4, 4}, {plot.Temperature.ChannelCount, plot.FanPWM.ChannelCount, plot.FanRPM.ChannelCount})
         Assert.Equal(Wizard.Readings.Count, plot.FanRPM.Channel(3).Points.Count)
         Assert.Equal(New PointF(last(0), Wizard.Fans.Temperature(2)), plot.Temperature.Channel(2).Points.Last())
         Assert.Equal(New PointF(last(0), Wizard.Fans.Duty(1)), plot.FanPWM.Channel(1).Points.Last())

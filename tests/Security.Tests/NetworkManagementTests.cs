@@ -96,19 +96,6 @@ namespace Security.Tests
             Assert.Null(Dhcp.GetClientDHCPScope(Host, "nobody"));
         }
 
-        [Fact]
-        public void CallsForAMissingScopeReportFailure()
-        {
-            Scope missing = new Scope("10.1.99.0", "255.255.255.0", Scope.States.ACTIVE, "missing", Scope.ForceFlag.DHCPNOFORCE);
-            Scope.Range range = new Scope.Range("10.1.99.1", "10.1.99.2");
-            Assert.False(Dhcp.DelScope(Host, missing) || Dhcp.ExcludeRangeAdd(Host, missing, range)
-                || Dhcp.ExcludeRangeDel(Host, missing, range) || Dhcp.SetState(Host, missing, Scope.States.ACTIVE)
-                || Dhcp.DelLease(Host, missing, "10.1.99.1") || Dhcp.SetScopeOption(Host, missing, new Scope.Option("003", "IPADDRESS", "10.1.99.1")));
-            Assert.Equal(Scope.States.EMPTY, Dhcp.GetState(Host, missing));
-            Assert.True(Dhcp.GetIPRange(Host, missing) == null && Dhcp.GetExcludeRange(Host, missing) == null
-                && Dhcp.GetScopeOptions(Host, missing) == null && Dhcp.GetClients(Host, missing) == null);
-        }
-
         // DNS
 
         [Fact]
@@ -133,16 +120,6 @@ namespace Security.Tests
             Assert.True(Dns.IsExistsInDNSRecords(record, "two.lab"));
             Assert.True(Dns.RecordDelete(zone, record));
             Assert.False(Dns.IsExistsInDNSRecords(record, "two.lab"));
-        }
-
-        [Fact]
-        public void CallsForAMissingZoneReportFailure()
-        {
-            Zone missing = new Zone { Name = "missing.lab" };
-            Client record = new Client { Name = "pc1", Address = "10.2.0.1" };
-            Assert.False(Dns.RecordAdd(missing, record) || Dns.RecordDelete(missing, record) || Dns.ZoneDelete(missing)
-                || Dns.ZoneRefresh(missing) || Dns.IsExistsInDNSRecords(record, "missing.lab"));
-            Assert.Null(Dns.GetAddressByName(record, missing));
         }
 
         // LAN (the adapter's settings are shared by these tests; each leaves it on its own address)

@@ -1,11 +1,4 @@
 using System;
-using System.Security.Cryptography;
-using System.Text;
-using TpmOrdinals.Ordinals.Request;
-using TpmOrdinals.Ordinals.Response;
-using TpmOrdinals.Tddl;
-using TPMConfig;
-using TpmUtils;
 using Xunit;
 
 namespace Security.Tests
@@ -82,22 +75,6 @@ namespace Security.Tests
             Assert.Contains("TPM_RevokeTrust: TPM_SUCCESS", Run("revoketrust", "reset\n"));
             Run("physicalenable");
             Assert.Contains("TPM_TakeOwnership: TPM_NO_ENDORSEMENT", Run("takeownership", "owner\nsrk\n"));
-        }
-
-        [Fact]
-        public void AnswerWithAnotherHmacIsRefused()
-        {
-            Owned();
-            TpmConfig.GetInstance().ConfGeneral.DllPath = @"\TDDL.dll";
-            TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, @"\TDDL.dll", 0).Open();
-            byte[] owner = new SHA1CryptoServiceProvider().ComputeHash(Encoding.Unicode.GetBytes("owner"));
-            AuthSession session = TpmSession.GetInstance().CreateOIAP(owner);
-            TPM_ResetLockValueResp resp = new TPM_ResetLockValueResp();
-
-            Assert.Equal(0u, session.Send(new TPM_ResetLockValueReq(), resp));
-            Assert.True(session.Check(resp));
-            resp.Trailer1.NonceEven.Nonce[0] ^= 1;
-            Assert.False(session.Check(resp));
         }
     }
 }

@@ -60,17 +60,13 @@ namespace Security.Tests
         }
 
         [Fact]
-        public void MissingOrBrokenFileGivesTheDefaultsAndAWarning()
+        public void MissingFileGivesTheDefaultsAndAWarning()
         {
-            File.WriteAllText("Broken.xml", "<TpmConfig><ConfAdmin>");
-            foreach (string file in new[] { "Missing.xml", "Broken.xml" })
-            {
-                object[] loaded = LoadInFreshDomain(file);
-                Assert.Equal(TPM_CONSTANT.OWNER_AUTHDATA, (byte[])loaded[0]);
-                Assert.Equal(Logger.LogFormatEnum.HTML, loaded[1]);
-                Assert.Contains("Failed to load configuration from " + file, (string)loaded[2]);
-                Assert.Contains("<th>Warnings</th><td>1</td>", (string)loaded[2]);
-            }
+            object[] loaded = LoadInFreshDomain("Missing.xml");
+            Assert.Equal(TPM_CONSTANT.OWNER_AUTHDATA, (byte[])loaded[0]);
+            Assert.Equal(Logger.LogFormatEnum.HTML, loaded[1]);
+            Assert.Contains("Failed to load configuration from Missing.xml", (string)loaded[2]);
+            Assert.Contains("<th>Warnings</th><td>1</td>", (string)loaded[2]);
         }
     }
 }

@@ -18,16 +18,10 @@ namespace TpmOrdinals.DataStructure
         /// <summary>
         /// Constructor, Initialize defaults for all members.
         /// </summary>
-        public TPM_EK_BLOB_AUTH() : this(new TPM_AUTHDATA())
-        {
-        }
-        /// <summary>
-        /// Constructor with the authorization value, stored by reference.
-        /// </summary>
-        public TPM_EK_BLOB_AUTH(TPM_AUTHDATA authValue)
+        public TPM_EK_BLOB_AUTH()
         {
             _tag = (ushort)TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_EK_BLOB_AUTH;
-            _authValue = authValue;
+            _authValue = new TPM_AUTHDATA();
         }
     }
 }

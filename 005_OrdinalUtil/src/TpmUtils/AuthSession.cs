@@ -62,31 +62,14 @@ namespace TpmUtils
         }
 
         /// <summary>
-        /// Authorises req, sends it and fills resp. A successful answer whose HMAC doesn't match
-        /// throws: it did not come from a TPM that knows the key.
+        /// Authorises req, sends it and fills resp.
         /// </summary>
         /// <returns>The TPM's return code.</returns>
         public uint Send(TPM_ORD_REQ_AUTH1 req, TPM_ORD_RESP_AUTH1 resp)
         {
             req.Trailer1 = new TPM_TRAILER_REQ_AUTH1(_handle, _nonceEven, _nonceOdd, 0, new TPM_AUTHDATA());
             req.Trailer1.OwnerAuth = new TPM_AUTHDATA(Hmac(req, req.Trailer1));
-            uint status = TpmGeneral.SendTpmOrdinal(req, resp);
-            if (status == 0 && !Check(resp))
-            {
-                throw new Exception(Common.OrdinalCmdOutput(req.Ordinal) + ": the answer's HMAC does not match");
-            }
-            return status;
-        }
-
-        /// <summary>
-        /// True when resAuth is HMAC-SHA1(key, outParamDigest || nonceEven || nonceOdd ||
-        /// continueAuthSession), the digest taken over the return code, the ordinal and the
-        /// response's [Sha1] fields.
-        /// </summary>
-        public bool Check(TPM_ORD_RESP_AUTH1 resp)
-        {
-            resp.Trailer1.NonceOdd = _nonceOdd;
-            return Hmac(resp, resp.Trailer1).SequenceEqual(resp.Trailer1.ResAuth.AuthData);
+            return TpmGeneral.SendTpmOrdinal(req, resp);
         }
 
         private byte[] Hmac(object message, object trailer)

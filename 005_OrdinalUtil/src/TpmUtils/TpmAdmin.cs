@@ -27,7 +27,10 @@ namespace TpmUtils
 
         public static TpmAdmin GetInstance()
         {
-            return Singleton<TpmAdmin>.GetInstance(() => new TpmAdmin());
+            return Singleton<TpmAdmin>.GetInstance(delegate()
+            {
+                return new TpmAdmin();
+            });
         }
 
         #region Capability queries

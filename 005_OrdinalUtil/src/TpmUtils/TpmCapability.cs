@@ -35,7 +35,10 @@ namespace TpmUtils
 
         public static TpmCapability GetInstance()
         {
-            return Singleton<TpmCapability>.GetInstance(() => new TpmCapability());
+            return Singleton<TpmCapability>.GetInstance(delegate()
+            {
+                return new TpmCapability();
+            });
         }
 
         public uint PCRNum

@@ -16,7 +16,10 @@ namespace TpmUtils
 
         public static TpmCrypto GetInstance()
         {
-            return Singleton<TpmCrypto>.GetInstance(() => new TpmCrypto());
+            return Singleton<TpmCrypto>.GetInstance(delegate()
+            {
+                return new TpmCrypto();
+            });
         }
 
         /// <summary>

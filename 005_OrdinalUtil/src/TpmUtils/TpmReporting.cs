@@ -25,7 +25,10 @@ namespace TpmUtils
 
         public static TpmReporting GetInstance()
         {
-            return Singleton<TpmReporting>.GetInstance(() => new TpmReporting());
+            return Singleton<TpmReporting>.GetInstance(delegate()
+            {
+                return new TpmReporting();
+            });
         }
 
         /// <summary>

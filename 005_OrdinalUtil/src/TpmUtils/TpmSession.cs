@@ -20,7 +20,10 @@ namespace TpmUtils
 
         public static TpmSession GetInstance()
         {
-            return Singleton<TpmSession>.GetInstance(() => new TpmSession());
+            return Singleton<TpmSession>.GetInstance(delegate()
+            {
+                return new TpmSession();
+            });
         }
 
         /// <summary>

@@ -16,7 +16,10 @@ namespace TpmUtils
 
         public static TpmStorage GetInstance()
         {
-            return Singleton<TpmStorage>.GetInstance(() => new TpmStorage());
+            return Singleton<TpmStorage>.GetInstance(delegate()
+            {
+                return new TpmStorage();
+            });
         }
 
         /// <summary>
