@@ -3,6 +3,8 @@ using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Runtime.Remoting;
+using System.Threading;
+using TpmOrdinals.DataEnum;
 using TpmOrdinals.Ordinals.Request;
 using TpmOrdinals.Ordinals.Response;
 using TpmOrdinals.Tddl;
@@ -14,15 +16,20 @@ namespace Security.Tests
     /// <summary>
     /// Each way TpmPipe reaches the TPM (swtpm behind the driver stand-in): TDDL, TBS, the direct
     /// driver, and the remote pipe and remote direct driver through TpmRemoteHost, started in this
-    /// process on a free port of 127.0.0.1.
+    /// process on a free port of 127.0.0.1. The host's power and flash programs are the stand-ins
+    /// in stubs/remote, which write down to a folder of this run.
     /// </summary>
     public class PipeTests
     {
         private const string Tddl = @"\TDDL.dll", Host = "127.0.0.1";
         private static readonly string Port = FreePort();
+        private static readonly string HostDir = Path.Combine(Path.GetTempPath(), "remote-host." + Guid.NewGuid().ToString("N"));
 
         static PipeTests()
         {
+            Environment.SetEnvironmentVariable("PATH", Path.Combine(StubProcess.Stubs, "remote") + ":" + Environment.GetEnvironmentVariable("PATH"));
+            Environment.SetEnvironmentVariable("REMOTE_HOST_DIR", HostDir);
+            Directory.CreateDirectory(HostDir);
             TpmRemoteHost.Program.Start(Port);
             // A fresh swtpm (other tests leave it disabled or owned) starts as a chip after
             // power-on: TPM_Startup(ST_CLEAR) first.
@@ -125,6 +132,50 @@ namespace Security.Tests
             Assert.True(Remote().WriteWord(0x104, 0xBEEF));
             Assert.Equal((ushort)0xBEEF, Basic().ReadWord(0x104));
             Assert.Equal((byte)0x56, Remote().ReadByte(0x101));
+        }
+
+        /// <summary>Waits up to 10 s for the host's power stand-ins to write state down.</summary>
+        private static void AssertPowerLog(string state)
+        {
+            string log = Path.Combine(HostDir, "power");
+            for (int i = 0; i < 100 && !(File.Exists(log) && Array.IndexOf(File.ReadAllLines(log), state) >= 0); i++)
+                Thread.Sleep(100);
+            Assert.Contains(state, File.ReadAllLines(log));
+        }
+
+        [Fact]
+        public void RemoteRestart_TpmWaitsForStartup()
+        {
+            TpmRemotePipe pipe = (TpmRemotePipe)Remote();
+            pipe.Open();
+            pipe.PerformPowerTransaction(TPM_REMOTING_CONSTANT._POWER_TRANSACTION_TYPE.RESTART);
+            AssertPowerLog("restart");
+            TPM_GetRandomResp refused = new TPM_GetRandomResp();
+            Pack.ToObject(pipe.TransmitData(GetRandom()), refused);
+            Assert.Equal(0x26u, refused.ReturnCode);  // TPM_INVALID_POSTINIT
+            TPM_StartupReq startup = new TPM_StartupReq();
+            startup.StartupType = 1;
+            pipe.TransmitData(Pack.ToBuffer(startup, true));
+            AssertRandom(pipe.TransmitData(GetRandom()));
+        }
+
+        [Fact]
+        public void RemoteHibernate_IsWrittenDown()
+        {
+            ((TpmRemotePipe)Remote()).PerformPowerTransaction(TPM_REMOTING_CONSTANT._POWER_TRANSACTION_TYPE.HIBERNATE);
+            AssertPowerLog("hibernate");
+        }
+
+        [Fact]
+        public void RemoteFlash_VerifiesOnlyTheBurntImage()
+        {
+            string a = Path.Combine(HostDir, "a.bin"), b = Path.Combine(HostDir, "b.bin");
+            File.WriteAllBytes(a, new byte[] { 1, 2, 3, 4 });
+            File.WriteAllBytes(b, new byte[] { 1, 2, 3, 5 });
+            TpmRemotePipe pipe = (TpmRemotePipe)Remote();
+            pipe.BurnFlashImageOnRemoteHost(a);
+            Assert.True(pipe.VerifyFlashImageOnRemoteHost(a));
+            Assert.False(pipe.VerifyFlashImageOnRemoteHost(b));
         }
 
         [Fact]
