@@ -34,10 +34,8 @@ namespace Security.Tests
             // A fresh swtpm (other tests leave it disabled or owned) starts as a chip after
             // power-on: TPM_Startup(ST_CLEAR) first.
             OrdinalUtilTests.FreshTpm(false);
-            TPM_StartupReq startup = new TPM_StartupReq();
-            startup.StartupType = 1;
             Basic().Open();
-            Basic().TransmitData(Pack.ToBuffer(startup, true));
+            Basic().TransmitData(Startup());
         }
 
         private static string FreePort()
@@ -52,6 +50,14 @@ namespace Security.Tests
         private static TpmPipe Basic() { return TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, Tddl, 0); }
 
         private static TpmPipe Remote() { return TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, Port); }
+
+        /// <summary>TPM_Startup(ST_CLEAR).</summary>
+        private static byte[] Startup()
+        {
+            TPM_StartupReq request = new TPM_StartupReq();
+            request.StartupType = 1;
+            return Pack.ToBuffer(request, true);
+        }
 
         private static byte[] GetRandom()
         {
@@ -153,9 +159,7 @@ namespace Security.Tests
             TPM_GetRandomResp refused = new TPM_GetRandomResp();
             Pack.ToObject(pipe.TransmitData(GetRandom()), refused);
             Assert.Equal(0x26u, refused.ReturnCode);  // TPM_INVALID_POSTINIT
-            TPM_StartupReq startup = new TPM_StartupReq();
-            startup.StartupType = 1;
-            pipe.TransmitData(Pack.ToBuffer(startup, true));
+            pipe.TransmitData(Startup());
             AssertRandom(pipe.TransmitData(GetRandom()));
         }
 
