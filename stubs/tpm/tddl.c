@@ -278,32 +278,43 @@ static uint32_t tbs_result(uint32_t tddl)
          : tddl == TDDL_E_INSUFFICIENT_BUFFER ? TBS_E_INSUFFICIENT_BUFFER : TBS_E_INTERNAL_ERROR;
 }
 
-uint32_t Tbsi_Context_Create(const uint32_t *version, uint32_t *context)
+/* A TBS context is pointer-sized, as the service's handles are: the address of its slot in the table. */
+static uint32_t tbs_slot(uintptr_t context)
 {
+    uintptr_t first = (uintptr_t)used[TBS];
+    return context >= first && context < first + MAX_HANDLES ? (uint32_t)(context - first) + 1 : 0;
+}
+
+uint32_t Tbsi_Context_Create(const uint32_t *version, uintptr_t *context)
+{
+    uint32_t h;
     if (!version || !context || *version != 1)
         return TBS_E_BAD_PARAMETER;
     if (!device_present())
         return TBS_E_TPM_NOT_FOUND;
-    *context = handle_new(TBS);
-    return *context == INVALID_HANDLE ? TBS_E_TOO_MANY_TBS_CONTEXTS : TBS_SUCCESS;
+    h = handle_new(TBS);
+    if (h == INVALID_HANDLE)
+        return TBS_E_TOO_MANY_TBS_CONTEXTS;
+    *context = (uintptr_t)&used[TBS][h - 1];
+    return TBS_SUCCESS;
 }
 
-uint32_t Tbsi_Context_Close(uint32_t context)
+uint32_t Tbsi_Context_Close(uintptr_t context)
 {
-    return handle_free(TBS, context) ? TBS_SUCCESS : TBS_E_INVALID_CONTEXT;
+    return handle_free(TBS, tbs_slot(context)) ? TBS_SUCCESS : TBS_E_INVALID_CONTEXT;
 }
 
-uint32_t Tbsip_Submit_Command(uint32_t context, uint8_t locality, uint32_t priority,
+uint32_t Tbsip_Submit_Command(uintptr_t context, uint8_t locality, uint32_t priority,
                               const uint8_t *cmd, uint32_t cmdLen, uint8_t *result, uint32_t *resultLen)
 {
-    if (!handle_ok(TBS, context))
+    if (!handle_ok(TBS, tbs_slot(context)))
         return TBS_E_INVALID_CONTEXT;
     return locality ? TBS_E_BAD_PARAMETER : tbs_result(transmit(cmd, cmdLen, result, resultLen));
 }
 
-uint32_t Tbsip_Cancel_Commands(uint32_t context)
+uint32_t Tbsip_Cancel_Commands(uintptr_t context)
 {
-    return handle_ok(TBS, context) ? tbs_result(control(CMD_CANCEL_TPM_CMD, NULL, 0)) : TBS_E_INVALID_CONTEXT;
+    return handle_ok(TBS, tbs_slot(context)) ? tbs_result(control(CMD_CANCEL_TPM_CMD, NULL, 0)) : TBS_E_INVALID_CONTEXT;
 }
 
 /* ---- DriverDirect ---- */

@@ -28,20 +28,20 @@ namespace TpmOrdinals.TBS
         private static TpmVistaPipe _pipe;
 
         [DllImport("tbs.dll", EntryPoint = "Tbsi_Context_Create", SetLastError = true)]
-        private static unsafe extern uint Tbsi_Context_Create(uint* pContextParams, ref uint phContext);
+        private static unsafe extern uint Tbsi_Context_Create(uint* pContextParams, ref UIntPtr phContext);
 
         [DllImport("tbs.dll", EntryPoint = "Tbsi_Context_Close", SetLastError = true)]
-        private static extern uint Tbsi_Context_Close(uint phContext);
+        private static extern uint Tbsi_Context_Close(UIntPtr phContext);
 
         [DllImport("tbs.dll", EntryPoint = "Tbsip_Submit_Command", SetLastError = true)]
-        private static extern uint Tbsip_Submit_Command(uint phContext, byte locality, uint priority,
+        private static extern uint Tbsip_Submit_Command(UIntPtr phContext, byte locality, uint priority,
                                                         byte[] pCommandBuf, uint commandBufLen, byte[] pResultBuf,
                                                         ref uint pResultBufLen);
 
         [DllImport("tbs.dll", EntryPoint = "Tbsip_Cancel_Commands", SetLastError = true)]
-        private static extern uint Tbsip_Cancel_Commands(uint hContext);
+        private static extern uint Tbsip_Cancel_Commands(UIntPtr hContext);
 
-        private uint _phContext = NULL_CONTEXT;
+        private UIntPtr _phContext = new UIntPtr(NULL_CONTEXT);
 
         TpmVistaPipe() : base()
         {
@@ -143,7 +143,7 @@ namespace TpmOrdinals.TBS
             return received;
         }
 
-        private unsafe UInt32 ContextCreate(ref UInt32 phContext)
+        private unsafe UInt32 ContextCreate(ref UIntPtr phContext)
         {
             UInt32 status;
 
@@ -163,7 +163,7 @@ namespace TpmOrdinals.TBS
             // for a later attempt.
             if (status == 0)
             {
-                _phContext = NULL_CONTEXT;
+                _phContext = new UIntPtr(NULL_CONTEXT);
             }
             return status;
         }
@@ -176,7 +176,7 @@ namespace TpmOrdinals.TBS
         public override uint Open()
         {
             // Returns 0 without doing anything if a context is already open.
-            if (_phContext == NULL_CONTEXT)
+            if (_phContext == new UIntPtr(NULL_CONTEXT))
             {
                 return ContextCreate(ref _phContext);
             }
