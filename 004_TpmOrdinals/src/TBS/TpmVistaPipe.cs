@@ -119,10 +119,8 @@ namespace TpmOrdinals.TBS
 
         public byte[] SubmitCommand(byte[] command)
         {
-            // The receive length passed in is a fixed 1112, not recv.Length; if MAX_MESSAGE_SIZE
-            // is smaller than 1112, TBS may write past the buffer.
             byte[] recv = new byte[MAX_MESSAGE_SIZE];
-            UInt32 recvLength = 1112;
+            UInt32 recvLength = MAX_MESSAGE_SIZE;
             // Locality 0 with priority 200.
             UInt32 status = Tbsip_Submit_Command(_phContext, 0, 200, command, (uint)command.Length, recv, ref recvLength);                       
 
