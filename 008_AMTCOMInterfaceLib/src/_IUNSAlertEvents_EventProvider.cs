@@ -20,12 +20,12 @@ namespace AMT_COM_InterfaceLib
 		/// </summary>
 		private void Init()
 		{
-			ComTypes.IConnectionPoint tmp = null;
+			ComTypes.IConnectionPoint connectionPoint = null;
 			Guid tmpGuid = new Guid(new byte[] { 111, 175, 99, 73, 231, 175, 40, 73, 149, 166, 58, 247, 127, 23, 166, 70 });
 
-			m_ConnectionPointContainer.FindConnectionPoint(ref tmpGuid, out tmp);
+			m_ConnectionPointContainer.FindConnectionPoint(ref tmpGuid, out connectionPoint);
 
-			m_ConnectionPoint = (ComTypes.IConnectionPoint) tmp;
+			m_ConnectionPoint = connectionPoint;
 
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
@@ -73,12 +73,12 @@ namespace AMT_COM_InterfaceLib
 
 				for (Int32 index = 0 ; index < count ; index++)
 				{
-					_IUNSAlertEvents_SinkHelper tmp = (_IUNSAlertEvents_SinkHelper)m_aEventSinkHelpers[index];
+					_IUNSAlertEvents_SinkHelper sink = (_IUNSAlertEvents_SinkHelper)m_aEventSinkHelpers[index];
 
-					if ((tmp.m_AlertDelegate != null) && tmp.m_AlertDelegate.Equals(eventDelegate))
+					if ((sink.m_AlertDelegate != null) && sink.m_AlertDelegate.Equals(eventDelegate))
 					{
 						m_aEventSinkHelpers.RemoveAt(index);
-						m_ConnectionPoint.Unadvise(tmp.m_dwCookie);
+						m_ConnectionPoint.Unadvise(sink.m_dwCookie);
 						// count was read before RemoveAt, so 1 means the list is now empty. The
 						// connection point is then released and both fields are nulled, and the
 						// next add_Alert calls Init again.
