@@ -34,7 +34,7 @@ namespace Security.Tests
             Assert.Equal(expected, Pack.ToBuffer(req, true));
 
             // A request sent with the no-auth tag leaves its trailer out.
-            req.Tag = 0xC1;
+            req.Tag = (ushort)TpmOrdinals.DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_COMMAND;
             Assert.Equal(10, Pack.ToBuffer(req, true).Length);
         }
 

@@ -55,7 +55,7 @@ namespace Security.Tests
         private static byte[] Startup()
         {
             TPM_StartupReq request = new TPM_StartupReq();
-            request.StartupType = 1;
+            request.StartupType = (ushort)TpmOrdinals.DataType.TPM_STARTUP_TYPE._TPM_STARTUP_TYPE.TPM_ST_CLEAR;
             return Pack.ToBuffer(request, true);
         }
 
@@ -158,7 +158,7 @@ namespace Security.Tests
             AssertPowerLog("restart");
             TPM_GetRandomResp refused = new TPM_GetRandomResp();
             Pack.ToObject(pipe.TransmitData(GetRandom()), refused);
-            Assert.Equal(0x26u, refused.ReturnCode);  // TPM_INVALID_POSTINIT
+            Assert.Equal((uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_INVALID_POSTINIT, refused.ReturnCode);
             pipe.TransmitData(Startup());
             AssertRandom(pipe.TransmitData(GetRandom()));
         }
