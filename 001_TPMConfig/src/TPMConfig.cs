@@ -80,7 +80,7 @@ namespace TPMConfig
             _EKPubKey = new TPM_STORE_PUBKEY();
 
             // Initialize for the TPM_SHA1_160_HASH_LEN* MAX_PCR_COUNT bytes of PCR data.
-            _pcrValues = new TPM_DIGEST[24];
+            _pcrValues = new TPM_DIGEST[TPM_CONSTANT.TPM_NUM_PCR];
             // Locality starts at 1, not 0.
             _locality = 0x1;
         }
@@ -249,9 +249,9 @@ namespace TPMConfig
             _availableLocalities[0] = TpmHim.Locality.TPM_HIM_Locality.Locality0;
             _isFpga = false;
             // Default memory-mapped base address for silicon parts.
-            _siliconBaseAddress = (uint)0xFED40000;
+            _siliconBaseAddress = 0xFED40000;
             // Default memory-mapped base address for FPGA parts; used only when IsFPGA is true.
-            _fpgaBaseAddress = (uint)0xFE940000;
+            _fpgaBaseAddress = 0xFE940000;
 
             _logHimRegisters = false;
             // Reserved-bit checks are on by default; a tester has to turn them off on purpose.
@@ -604,7 +604,7 @@ namespace TPMConfig
             {
                 _ipAddress = string.Empty;
                 // Default port the remote agent listens on.
-                _listenPort = 4444;
+                _listenPort = TpmOrdinals.Tddl.TpmRemotePipe.TPM_PIPE_LISTEN_PORT;
                 // Set to 10; the unit is whatever the code that reads Timeout expects, and it is
                 // not shown here.
                 _timeout = TEN_MIN_TIMEOUT;
@@ -1170,7 +1170,7 @@ namespace TPMConfig
                         // The serializer is given an existing instance, so one is made first if
                         // none exists yet.
                         if (_config == null) _config = new TpmConfig();
-                        _config = (TpmConfig)objSerializer.Load((object)_config, configurationFilePath, out message);
+                        _config = (TpmConfig)objSerializer.Load(_config, configurationFilePath, out message);
                     }
                     catch (Exception)
                     {
@@ -1181,7 +1181,7 @@ namespace TPMConfig
                     }
                     finally
                     {
-                        //if cnfgX could not load from the configuration file, create a "default" cnfgX
+                        //if the configuration could not load from the configuration file, create a "default" configuration
                         if (null == _config)
                         {
                             // This also covers the serializer returning null without throwing;
