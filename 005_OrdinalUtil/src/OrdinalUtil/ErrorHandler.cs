@@ -52,19 +52,19 @@ namespace OrdinalUtil
         {
             // Both the trace output and the console line share this prefixed text, e.g. "[Error]
             // test error".
-            String temp = String.Format("{0} {1}", ERROR_HEADER, msg);
+            String errorLine = String.Format("{0} {1}", ERROR_HEADER, msg);
             // Exception details go only to trace listeners, never to the console, so the user sees
             // just the message.
             if (ex != null)
             {
                 // The message is repeated in the trace so the source and stack lines that follow
                 // have context.
-                Trace.WriteLine(temp);
+                Trace.WriteLine(errorLine);
                 Trace.WriteLine(ex.Source);
                 Trace.WriteLine(ex.StackTrace);
             }
             // Written to standard error so it stays apart from normal standard output.
-            Console.Error.WriteLine(temp);
+            Console.Error.WriteLine(errorLine);
         }
 
         /// <summary>

@@ -81,7 +81,7 @@ namespace OrdinalUtil
                 if (args.Length < 1)
                 {
                     usage();
-                    Environment.Exit(1);
+                    Environment.Exit(ErrorHandler.EXITCODE_GENERALERROR);
                 }
 
                 OrdinalUtil ordinalUtil = new OrdinalUtil();
@@ -104,7 +104,7 @@ namespace OrdinalUtil
             }
             catch (Exception ex)
             {
-                ErrorHandler.DisplayMsgAndExit(ex.Message, 1, ex);
+                ErrorHandler.DisplayMsgAndExit(ex.Message, ErrorHandler.EXITCODE_GENERALERROR, ex);
             }
         }
 
@@ -113,14 +113,11 @@ namespace OrdinalUtil
         /// </summary>
         private static void PrintVersionAndCopyrights()
         {
-            string result;
             string version = Assembly.GetExecutingAssembly().GetName().Version.ToString();
 
-            result = string.Format(
+            Console.WriteLine(string.Format(
 "TPM Ordinal Util v{0}\nCopyrights 2007 (C) Contoso Ltd. All rights reserved.\n"
-                , version);
-
-            Console.WriteLine(result);
+                , version));
         }
 
         /// <summary>
@@ -210,7 +207,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             // message instead of failing inside the pipe.
             if (!File.Exists(TddlPath))
             {
-                ErrorHandler.DisplayMsgAndExit(string.Format("Can't find tddl in '{0}'", TddlPath), 1);
+                ErrorHandler.DisplayMsgAndExit(string.Format("Can't find tddl in '{0}'", TddlPath), ErrorHandler.EXITCODE_GENERALERROR);
             }
 
             // On OS major version 6 the pipe goes through TBS; on every other version it goes
@@ -229,7 +226,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             // A null pipe means no driver handle could be made, so the tool exits.
             if (pipe == null)
             {
-                ErrorHandler.DisplayMsgAndExit("Failed to open TPM Driver.", 1);
+                ErrorHandler.DisplayMsgAndExit("Failed to open TPM Driver.", ErrorHandler.EXITCODE_GENERALERROR);
             }
             else if (pipe.PreviousCommand == null)
             {
@@ -238,7 +235,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
                 // not stop the tool.
                 if (res != (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS && res != (uint)TDDL_ERROR._TDDL_ERROR.TDDL_E_ALREADY_OPENED)
                 {
-                    ErrorHandler.DisplayMsgAndExit("Failed to open TPM Driver.", 1);
+                    ErrorHandler.DisplayMsgAndExit("Failed to open TPM Driver.", ErrorHandler.EXITCODE_GENERALERROR);
                 }
             }
         }
@@ -385,10 +382,10 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
                 case "physicalsetdeactivated":
                     // 1 deactivates and 0 activates, so both usage entries map to the same
                     // handler.
-                    PhysicalSetDeactivated((byte)1);
+                    PhysicalSetDeactivated(TPM_CONSTANT.TRUE);
                     break;
                 case "physicalsetactivated":
-                    PhysicalSetDeactivated((byte)0);
+                    PhysicalSetDeactivated(TPM_CONSTANT.FALSE);
                     break;
                 case "setoperatorauth":
                     SetOperatorAuth();
@@ -438,7 +435,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
         public static void ExitCLI(string exitString)
         {
             System.Console.WriteLine(exitString);
-            System.Environment.Exit(0);
+            System.Environment.Exit(ErrorHandler.EXITCODE_SUCCESS);
         }
 
        
@@ -465,8 +462,8 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             // as four 16-bit parts, for example 1.2.3.4. Any other size prints "N/A".
             if (result.VendorSpecificSize == 8)
             {
-                ushort[] FwVersion = result.VendorSpecific.ToUInt16Array();
-                fwVersion = FwVersion[0] + "." + FwVersion[1] + "." + FwVersion[2] + "." + FwVersion[3];
+                ushort[] fwVersionParts = result.VendorSpecific.ToUInt16Array();
+                fwVersion = fwVersionParts[0] + "." + fwVersionParts[1] + "." + fwVersionParts[2] + "." + fwVersionParts[3];
             }
 
             verinfo.Version = result.Version;
@@ -574,21 +571,21 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
         /// </summary>
         public static void GetTestResult()
         {
-            byte[] outDate;
+            byte[] outData;
             string meStatus = "N/A";
-            _status = _tpmAdmin.GetTestResult(out outDate);
+            _status = _tpmAdmin.GetTestResult(out outData);
             System.Console.WriteLine("TPM_GetTestResult: " + Common.ReturnCodeOutput(_status));
             if (_status == (uint)TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
-                if ((outDate != null) && (outDate.Length > 3) && (outDate[2] == (byte)ResultDataEnum.ME))
+                if ((outData != null) && (outData.Length > 3) && (outData[2] == (byte)ResultDataEnum.ME))
                 {
-                    meStatus = ME_STATUS.MeStatusOutput(outDate[3]);
+                    meStatus = ME_STATUS.MeStatusOutput(outData[3]);
                 }
-                else if ((outDate != null) && (outDate.Length > 3) && (outDate[2] == (byte)ResultDataEnum.TPM))
+                else if ((outData != null) && (outData.Length > 3) && (outData[2] == (byte)ResultDataEnum.TPM))
                 {
-                    meStatus = TPM_STATUS.TpmErrorOutput(outDate[3]);
+                    meStatus = TPM_STATUS.TpmErrorOutput(outData[3]);
                 }
-                System.Console.WriteLine("TestResult: " + meStatus + " - " + HexEncoding.ToString(outDate));
+                System.Console.WriteLine("TestResult: " + meStatus + " - " + HexEncoding.ToString(outData));
             }
         }
 
@@ -697,7 +694,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
             byte[] passwordDigest = sha1.ComputeHash(arrPasswd);
 
             _status = _tpmStorage.CreateWrapKey(
-                0x40000000u,
+                (uint)TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_SRK,
                 new TPM_AUTHDATA(),
                 new TPM_AUTHDATA(),
                 new TPM_KEY12(),
@@ -720,19 +717,19 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
                 return;
             }
 
-            TPM_KEY_HANDLE_LIST thl = new TPM_KEY_HANDLE_LIST();
-            thl.ToObject(outData);
+            TPM_KEY_HANDLE_LIST handleList = new TPM_KEY_HANDLE_LIST();
+            handleList.ToObject(outData);
 
-            // thl was created just above, so this branch never runs; parse errors surface as
+            // handleList was created just above, so this branch never runs; parse errors surface as
             // exceptions instead.
-            if (thl == null)
+            if (handleList == null)
             {
                 System.Console.WriteLine("EnumerateResource Failed ");
                 return;
             }
 
             System.Console.WriteLine("Resource enumeration for " + Common.ResourceTypeOutput((uint)resType) + ": \n" +
-                                    thl);
+                                    handleList);
         }
 
         /// <summary>
@@ -906,9 +903,9 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
         {
             // Resets the cached table to 24 entries before ReadAllPCRs fills it. The loop below
             // reads the same cache, not the chip, and assumes 24 registers.
-            _tpmConfig.ConfReporting.PcrValues = TpmReporting.GetPCRValuesInitial(24u, new TPM_STARTUP_TYPE._TPM_STARTUP_TYPE[0]);
+            _tpmConfig.ConfReporting.PcrValues = TpmReporting.GetPCRValuesInitial(TPM_CONSTANT.TPM_NUM_PCR, new TPM_STARTUP_TYPE._TPM_STARTUP_TYPE[0]);
             _tpmReporting.ReadAllPCRs();
-            for (int i = 0; i < 24; i++)
+            for (int i = 0; i < TPM_CONSTANT.TPM_NUM_PCR; i++)
             {
                 System.Console.WriteLine("PCR #" + i + " = " + HexEncoding.ToString(_tpmConfig.ConfReporting.PcrValues[i].Digest));
 
@@ -985,7 +982,7 @@ StirRandom            - Adds entropy to the RNG state (need to provide number of
         {
             // Reinitialises the 24-entry cache first. Registers the current locality cannot extend
             // are skipped, as the message says.
-            _tpmConfig.ConfReporting.PcrValues = TpmReporting.GetPCRValuesInitial(24u, new TPM_STARTUP_TYPE._TPM_STARTUP_TYPE[0]);
+            _tpmConfig.ConfReporting.PcrValues = TpmReporting.GetPCRValuesInitial(TPM_CONSTANT.TPM_NUM_PCR, new TPM_STARTUP_TYPE._TPM_STARTUP_TYPE[0]);
             _tpmReporting.AssignRandomValuesToPCRs();
             System.Console.WriteLine("PCRs, for which it's possible given the current locality, were extended with random values");
         }

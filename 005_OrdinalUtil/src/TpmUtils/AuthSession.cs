@@ -4,6 +4,7 @@ using System.Linq;
 using System.Reflection;
 using System.Security.Cryptography;
 using TpmOrdinals;
+using TpmOrdinals.DataEnum;
 using TpmOrdinals.DataStructure;
 using TpmOrdinals.Utils;
 using Utils;
@@ -38,7 +39,7 @@ namespace TpmUtils
         /// </summary>
         public static TPM_NONCE Nonce()
         {
-            return new TPM_NONCE(new Rng().getRandomByteBuffer(20));
+            return new TPM_NONCE(new Rng().getRandomByteBuffer(TPM_CONSTANT.NONCE_SIZE));
         }
 
         public TPM_NONCE NonceEven
@@ -67,7 +68,7 @@ namespace TpmUtils
         /// <returns>The TPM's return code.</returns>
         public uint Send(TPM_ORD_REQ_AUTH1 req, TPM_ORD_RESP_AUTH1 resp)
         {
-            req.Trailer1 = new TPM_TRAILER_REQ_AUTH1(_handle, _nonceEven, _nonceOdd, 0, new TPM_AUTHDATA());
+            req.Trailer1 = new TPM_TRAILER_REQ_AUTH1(_handle, _nonceEven, _nonceOdd, TPM_CONSTANT.FALSE, new TPM_AUTHDATA());
             req.Trailer1.OwnerAuth = new TPM_AUTHDATA(Hmac(req, req.Trailer1));
             return TpmGeneral.SendTpmOrdinal(req, resp);
         }

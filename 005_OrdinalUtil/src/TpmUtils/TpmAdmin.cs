@@ -75,7 +75,7 @@ namespace TpmUtils
         /// </summary>
         private T Query<T>(uint capArea, byte[] subCap, T obj)
         {
-            Check(GetCapability(capArea, subCap, (object)obj));
+            Check(GetCapability(capArea, subCap, obj));
             return obj;
         }
 
@@ -377,12 +377,12 @@ namespace TpmUtils
 
         public uint TPMEnableUsingSetCapabilityWithAuth()
         {
-            return SetDisable(0);
+            return SetDisable(TpmOrdinals.DataEnum.TPM_CONSTANT.FALSE);
         }
 
         public uint TPMDisableUsingSetCapabilityWithAuth()
         {
-            return SetDisable(1);
+            return SetDisable(TpmOrdinals.DataEnum.TPM_CONSTANT.TRUE);
         }
 
         /// <summary>

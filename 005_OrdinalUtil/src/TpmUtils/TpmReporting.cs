@@ -76,7 +76,7 @@ namespace TpmUtils
         {
             TPM_ExtendResp resp = new TPM_ExtendResp();
 
-            uint status = TpmGeneral.SendTpmOrdinal(new TPM_ExtendReq(pcrIndex, new TPM_DIGEST(new Rng().getRandomByteBuffer(20))), resp);
+            uint status = TpmGeneral.SendTpmOrdinal(new TPM_ExtendReq(pcrIndex, new TPM_DIGEST(new Rng().getRandomByteBuffer(TPM_CONSTANT.DIGEST_SIZE))), resp);
             Keep(status, pcrIndex, resp.OutDigest);
             return status;
         }
