@@ -325,10 +325,10 @@ namespace Utils
             if (strToWrite.Length < LINE_LENGTH)
             {
                 int
-                    strLen= (LINE_LENGTH-strToWrite.Length)/2;
+                    padLength= (LINE_LENGTH-strToWrite.Length)/2;
                 string
                     writeStr="";
-                for(int i=0;i < strLen;i++)
+                for(int i=0;i < padLength;i++)
                 {
                     writeStr+=" ";
                 }

@@ -141,10 +141,9 @@ namespace Utils
                                             requestedTypes += ", ";
                                         }
                                     }
-                                    PtException typeNotFound = new PtException("Could not find any valid Configuration assembly in folder '" +
+                                    throw new PtException("Could not find any valid Configuration assembly in folder '" +
                                         _configAssembliesPath + "'. Looked for {" + requestedTypes +
                                         "}. To resolve this issue, Try to reset Assemblies path.");
-                                    throw typeNotFound;
                                 }
                             }
                         }
@@ -163,7 +162,7 @@ namespace Utils
             {
                 // Null is ignored. A trailing "/" is added when missing, so "plugins" becomes
                 // "plugins/". The setting only affects an instance that has not been created yet.
-                string path = (string)value;
+                string path = value;
                 if (path != null)
                 {
                     if (!path.EndsWith("/"))

@@ -30,7 +30,7 @@ namespace Utils
         /// <summary>
         /// Switches the AutoRun key to return to a specified logical state. ONLY Driver proxy uses.
         /// </summary>
-        /// <param name="stateX">AutoRun State</param>
-        void SwitchState(int stateX);
+        /// <param name="autoRunState">AutoRun State</param>
+        void SwitchState(int autoRunState);
     }
 }

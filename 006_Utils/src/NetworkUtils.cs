@@ -113,10 +113,10 @@ namespace Utils
             // of throwing, so a null string gives 0.
             try
             {
-                char[] cs = s.ToCharArray();
-                for (int i = 0; i < cs.Length; ++i)
+                char[] digits = s.ToCharArray();
+                for (int i = 0; i < digits.Length; ++i)
                 {
-                    nResult += (cs[i] - '0') * (int)Math.Pow(10, cs.Length - 1 - i);
+                    nResult += (digits[i] - '0') * (int)Math.Pow(10, digits.Length - 1 - i);
                 }
 
                 return nResult;

@@ -119,9 +119,9 @@ namespace Utils
             {
                 client.ToString(ref scopeToString);
             }
-            foreach (Option Option in _options)
+            foreach (Option option in _options)
             {
-                Option.ToString(ref scopeToString);
+                option.ToString(ref scopeToString);
             }
 
         }

@@ -719,12 +719,9 @@ namespace Utils
 
         private byte[] sha1Digest(byte[] buffer )
         {
-            byte[] hash = new byte[SHA1_LEN];
             System.Security.Cryptography.SHA1 sha1 = new System.Security.Cryptography.SHA1CryptoServiceProvider();
 
-            hash = sha1.ComputeHash( buffer );
-
-            return hash;
+            return sha1.ComputeHash( buffer );
         }
 
         /// <summary>
@@ -738,11 +735,11 @@ namespace Utils
             rndBuff = getRandomByteBuffer(LEN);
             hash = sha1Digest(rndBuff);
 
-            ulong r = 0;
-            ulong rr = 0;
+            ulong randomValue = 0;
+            ulong word = 0;
             // 20 - 8 = 12, so the start offset is 0..11 and one 8-byte read always stays within
             // the 20-byte hash.
-            ulong randomLength = Convert.ToUInt64(SHA1_LEN - System.Runtime.InteropServices.Marshal.SizeOf(rr));
+            ulong randomLength = Convert.ToUInt64(SHA1_LEN - System.Runtime.InteropServices.Marshal.SizeOf(word));
 
             int rndLocationInATable = (int)(randomLength * _rng.NextDouble());
 
@@ -751,11 +748,11 @@ namespace Utils
             // on overflow.
             while (rndLocationInATable < (int)(SHA1_LEN - (SHA1_LEN - randomLength)))
             {
-                r += BitConverter.ToUInt64(hash, rndLocationInATable);
-                rndLocationInATable += System.Runtime.InteropServices.Marshal.SizeOf(rr);
+                randomValue += BitConverter.ToUInt64(hash, rndLocationInATable);
+                rndLocationInATable += System.Runtime.InteropServices.Marshal.SizeOf(word);
             }
 
-            return r; //8 random bytes taken from the random 128 bytes
+            return randomValue; //8 random bytes taken from the random 128 bytes
         }
 
         /// <summary>
@@ -817,7 +814,7 @@ namespace Utils
         /// </summary>
         public static int GetRndNum()
         {
-            int seed = (int)DateTime.Now.TimeOfDay.TotalMilliseconds.GetHashCode();
+            int seed = DateTime.Now.TimeOfDay.TotalMilliseconds.GetHashCode();
 
             Random random = new Random(seed);
 

@@ -21,7 +21,7 @@ namespace Utils.HttpEngine
         {
             try
             {
-                SOAPSerializer s = new SOAPSerializer(service.SoapVersion);
+                SOAPSerializer serializer = new SOAPSerializer(service.SoapVersion);
 
                 // The method is looked up by name on the proxy's runtime type, so an overloaded
                 // name throws AmbiguousMatchException.
@@ -40,7 +40,7 @@ namespace Utils.HttpEngine
 
                 Uri requestUri = new Uri(service.Url);
 
-                HttpManager h = new HttpManager(requestUri, service.ClientCertificates, service.Credentials);
+                HttpManager httpManager = new HttpManager(requestUri, service.ClientCertificates, service.Credentials);
 
                 object[] customAttributes = method.GetCustomAttributes(
                    typeof(System.Web.Services.Protocols.SoapDocumentMethodAttribute),
@@ -53,30 +53,30 @@ namespace Utils.HttpEngine
                     customAttributes.Length > 0 &&
                     customAttributes[0].GetType() == typeof(System.Web.Services.Protocols.SoapDocumentMethodAttribute))
                 {
-                    h.SOAPAction = ((System.Web.Services.Protocols.SoapDocumentMethodAttribute)customAttributes[0]).Action;
+                    httpManager.SOAPAction = ((System.Web.Services.Protocols.SoapDocumentMethodAttribute)customAttributes[0]).Action;
                 }
                 else
                 {
                     throw new System.ArgumentException("Method does not contain SOAPAction information: " + methodName, methodName);
                 }
 
-                s.CreateFunctionCall(service.GetType().GetMethod(methodName), parameters);
+                serializer.CreateFunctionCall(service.GetType().GetMethod(methodName), parameters);
 
                 // The request is sent using the proxy's Url, client certificates and credentials,
                 // but without going through SoapHttpClientProtocol itself.
-                string response = h.Send(s.Xml.OuterXml);
+                string response = httpManager.Send(serializer.Xml.OuterXml);
 
-                s.SetXml(response);
+                serializer.SetXml(response);
 
                 object retVal;
 
                 // The returned array holds the return value first, followed by the out and ref
                 // parameters in declaration order.
-                s.AsFunctionResult(method, out retVal, out parameters);
-                ArrayList l = new ArrayList();
-                l.Add(retVal);
-                l.AddRange(parameters);
-                return l.ToArray();
+                serializer.AsFunctionResult(method, out retVal, out parameters);
+                ArrayList results = new ArrayList();
+                results.Add(retVal);
+                results.AddRange(parameters);
+                return results.ToArray();
             }
             catch (System.Exception)
             {

@@ -162,9 +162,9 @@ namespace Utils.HttpEngine
         {
             System.Net.HttpWebRequest request = CreateRequest(url, certificates, credentials, encoding, method, headers);
             using (System.Net.WebResponse response = SendRequest(request, message))
-            using (System.IO.StreamReader SR = new System.IO.StreamReader(response.GetResponseStream()))
+            using (System.IO.StreamReader reader = new System.IO.StreamReader(response.GetResponseStream()))
             {
-                return SR.ReadToEnd();
+                return reader.ReadToEnd();
             }
         }
 
@@ -216,8 +216,8 @@ namespace Utils.HttpEngine
                 System.Text.UTF8Encoding UTF8 = new System.Text.UTF8Encoding();
                 // The body bytes are always UTF-8. The Encoding setting only chooses the charset
                 // labels sent with them.
-                byte[] bs = UTF8.GetBytes(StringRequest);
-                RequestStream.Write(bs, 0, bs.Length);
+                byte[] bodyBytes = UTF8.GetBytes(StringRequest);
+                RequestStream.Write(bodyBytes, 0, bodyBytes.Length);
                 RequestStream.Close();
 
                 response = request.GetResponse();

@@ -138,7 +138,7 @@ namespace Utils.HttpEngine
 					string faultstring = body.GetElementsByTagName( "faultstring", ALL_WILDCARD )[ 0 ].InnerText;
 				    System.Xml.XmlNode faultcode = body.GetElementsByTagName( "faultcode", ALL_WILDCARD )[ 0 ];
 					string prefix = faultcode.InnerText.Substring( 0, faultcode.InnerText.IndexOf( ":" ) );
-					string qName = Xml.DocumentElement.GetNamespaceOfPrefix( prefix );
+					string faultNamespace = Xml.DocumentElement.GetNamespaceOfPrefix( prefix );
 					string name = faultcode.InnerText.Substring( faultcode.InnerText.IndexOf( ":" ) + 1 );
 
 					// Wrapped in TargetInvocationException, the shape reflection uses for
@@ -146,7 +146,7 @@ namespace Utils.HttpEngine
 					// through InnerException.
 					exc = new System.Reflection.TargetInvocationException(
 						new System.Web.Services.Protocols.SoapException( faultstring,
-						new System.Xml.XmlQualifiedName( name, qName ) ) );
+						new System.Xml.XmlQualifiedName( name, faultNamespace ) ) );
 				}
 				catch ( System.Exception ex )
                 {
@@ -236,8 +236,6 @@ namespace Utils.HttpEngine
 			  System.Xml.XmlElement body,
 			  System.Web.Services.Protocols.SoapDocumentMethodAttribute methodAttr )
         {
-			object result;
-
             System.Reflection.ParameterInfo returnParameter = methodInfo.ReturnParameter;
             object[] attrs = returnParameter.GetCustomAttributes(
                 typeof( System.Xml.Serialization.XmlElementAttribute ), true );
@@ -260,11 +258,9 @@ namespace Utils.HttpEngine
                 System.Console.WriteLine(e.Message);
             }
 
-            result = returnValue;
-
             body.RemoveChild( returnValueXml );
 
-			return result;
+			return returnValue;
         }
 	}
 }

@@ -31,31 +31,31 @@ namespace Utils.HttpEngine
             // Cache key is FullName + "+" + namespace + "/" + root, for example
             // "Utils.Zone+urn:x/Zone". A null namespace or root adds nothing. additionalTypes is
             // not part of the key, so the first call's extra types stay with that key.
-            string namesapceElemet = type.FullName + "+" + namespaceUri + "/" + rootElement;
-            if (_Sers.ContainsKey(namesapceElemet))
-                return _Sers[namesapceElemet];
+            string cacheKey = type.FullName + "+" + namespaceUri + "/" + rootElement;
+            if (_Sers.ContainsKey(cacheKey))
+                return _Sers[cacheKey];
 
             // The check is repeated under the lock so two threads cannot both build a serializer
             // for one key. Caching matters because serializers built with overrides generate a new
             // assembly on each construction.
             lock (_Sers)
             {
-                if (_Sers.ContainsKey(namesapceElemet))
-                    return _Sers[namesapceElemet];
+                if (_Sers.ContainsKey(cacheKey))
+                    return _Sers[cacheKey];
 
                 // A namespace with no root uses the plain constructor. Every other combination
                 // builds an explicit non-nullable root with the given name and namespace.
                 if ((namespaceUri != null && namespaceUri != "") && (rootElement == "" || rootElement == null))
-                    _Sers[namesapceElemet] = new XmlSerializer(type, namespaceUri);
+                    _Sers[cacheKey] = new XmlSerializer(type, namespaceUri);
                 else
                 {
                     XmlRootAttribute xRoot = new XmlRootAttribute();
                     xRoot.ElementName = rootElement;
                     xRoot.Namespace = namespaceUri;
                     xRoot.IsNullable = false;
-                    _Sers[namesapceElemet] = new XmlSerializer(type, new XmlAttributeOverrides(), additionalTypes != null ? additionalTypes : new System.Type[0], xRoot, namespaceUri);
+                    _Sers[cacheKey] = new XmlSerializer(type, new XmlAttributeOverrides(), additionalTypes != null ? additionalTypes : new System.Type[0], xRoot, namespaceUri);
                 }
-                return _Sers[namesapceElemet];
+                return _Sers[cacheKey];
             }
         }
 
@@ -190,10 +190,10 @@ namespace Utils.HttpEngine
                     }
                 }
                 // The declaration is removed only if it matches XML_DECELERATION exactly.
-                int indexOfDeceleration = s.IndexOf(XMLObj.XML_DECELERATION);
-                if (indexOfDeceleration > -1)
+                int indexOfDeclaration = s.IndexOf(XMLObj.XML_DECELERATION);
+                if (indexOfDeclaration > -1)
                 {
-                    s = s.Remove(indexOfDeceleration, XMLObj.XML_DECELERATION.Length);
+                    s = s.Remove(indexOfDeclaration, XMLObj.XML_DECELERATION.Length);
                 }
             }
             catch (System.Exception e)
@@ -232,8 +232,7 @@ namespace Utils.HttpEngine
             if (xml == null)
                 return null;
             XmlSerializer xs = XMLObj.GetXmlSerializer(type, namespaceUri, rootElement, null);
-            object obj = xs.Deserialize(new StringReader(xml));
-            return obj;
+            return xs.Deserialize(new StringReader(xml));
         }
 
 
@@ -280,8 +279,7 @@ namespace Utils.HttpEngine
             if (xml == null)
                 return null;
             XmlSerializer xs = XMLObj.GetXmlSerializer(type, namespaceUri, rootElement, addtionalTypes);
-            object obj = xs.Deserialize(new XmlNodeReader(xml));
-            return obj;
+            return xs.Deserialize(new XmlNodeReader(xml));
         }
 
         /// <summary>
