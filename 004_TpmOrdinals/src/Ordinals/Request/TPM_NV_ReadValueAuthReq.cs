@@ -217,7 +217,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             // A request of exactly 10 bytes is header only, so the capability fields are not
             // printed.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -59,7 +59,7 @@ namespace TpmOrdinals.Ordinals.Request
 		public override String ToString()
 		{
 			// Only the header is printed for a 10-byte (header-only) message.
-			if (Size == 10)
+			if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
 				return base.ToString();
 
 			return base.ToString()

@@ -33,7 +33,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is only a header, such as an error reply, so the key and trailers
             // are left out.
-            if (Size == 10) return base.ToString();
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
             return base.ToString() + "SymmetricKey: " + _symmetricKey.ToString() + Common.NEW_LINE +  
                                      "Trailer1: " + Trailer1 + Common.NEW_LINE +
                                      "Trailer2: " + Trailer2;

@@ -31,7 +31,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // At Size 10 only the base text prints; otherwise the output data and the first auth
             // trailer follow.
-            if (this.Size == 10) return base.ToString();
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
 
             return base.ToString() +
                     "OutData: " + _outData.ToString() +  Common.NEW_LINE +

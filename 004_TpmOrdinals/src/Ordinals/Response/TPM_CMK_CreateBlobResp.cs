@@ -47,7 +47,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override String ToString()
         {
             // The null arrays are not printed when the reply is a 10-byte header only.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A header-only response of 10 bytes skips the key and trailer, which would otherwise
             // be shown with default values.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -42,7 +42,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // Header-only responses of 10 bytes print without the ticket or trailer.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // The trailer is printed only when the response is longer than the 10-byte header.
-            if (this.Size == 10) return base.ToString();
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
             return base.ToString() +
                    "Trailer1: " + Trailer1.ToString() + Common.NEW_LINE;
         }

@@ -63,7 +63,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte Size is a header-only reply, so the certify info, the data and both auth
             // trailers are absent.
-            if (0x0000000A == Size)
+            if (DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE == Size)
             {
                 return base.ToString();
             }

@@ -30,7 +30,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response holds only the header (2-byte tag, 4-byte size, 4-byte return
             // code), so there is no trailer to print.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

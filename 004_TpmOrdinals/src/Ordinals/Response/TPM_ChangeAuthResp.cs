@@ -40,7 +40,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is only the TPM 1.2 header (tag, size, return code), so there is
             // no payload or trailer to print.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override String ToString() 
         {
             // A 10-byte reply is header only, so data and trailer are absent.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -42,7 +42,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte reply is only the header, so the counter fields would still be at their
             // defaults.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

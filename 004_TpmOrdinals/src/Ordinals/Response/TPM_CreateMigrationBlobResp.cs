@@ -52,7 +52,7 @@ namespace TpmOrdinals.Ordinals.Response
 		{
 			// A 10-byte message is a header only (an error reply), and it has no payload or
 			// trailers to show.
-			if (Size == 10)
+			if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
 				return base.ToString();
 
 			return base.ToString()

@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response has no output fields or trailer, so only the base text is
             // printed.
-            if (this.Size == 10) return base.ToString();
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
             return base.ToString() +
                    "OutputSize: " + Common.ValueOutput(_outputSize) +
                    " OutputData: " + HexEncoding.ToString(_outputData) + Common.NEW_LINE +

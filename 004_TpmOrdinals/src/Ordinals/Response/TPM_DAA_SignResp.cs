@@ -41,7 +41,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // Output fields and the trailer are printed only when the response is larger than a
             // bare 10-byte header.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -41,7 +41,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override String ToString()
         {
             // A 10-byte reply means no session was opened and only the header is present.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -54,7 +54,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // A 10-byte response has only the header, so the blob fields are not printed.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -35,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Response
 
         public override String ToString()
         {
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

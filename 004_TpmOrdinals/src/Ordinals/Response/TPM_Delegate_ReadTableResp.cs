@@ -42,7 +42,7 @@ namespace TpmOrdinals.Ordinals.Response
     {
       // A response of exactly 10 bytes is a header only, usually an error reply, so the payload
       // fields are not printed.
-      if (Size == 10)
+      if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
         return base.ToString();
 
       return base.ToString() + "Family Table Size: " + Common.ValueOutput(_familyTableSize) + Common.NEW_LINE +

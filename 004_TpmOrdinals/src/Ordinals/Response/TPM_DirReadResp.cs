@@ -45,7 +45,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // A 10-byte response carries no digest, so only the header is printed.
-            if(Size == 10)
+            if(Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -29,7 +29,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A size of 10 means a header-only response, such as an error reply with no trailer,
             // so only the base text is printed.
-            if(this.Size == 10) return base.ToString();
+            if(this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
             return base.ToString() +
                 "Trailer1 " + _trailer1.ToString() + Common.NEW_LINE;
         }

@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A size of 10 means a bare header with no trailer, which is an error reply, so the
             // trailer is left out.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

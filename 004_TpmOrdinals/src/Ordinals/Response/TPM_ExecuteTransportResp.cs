@@ -55,7 +55,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte reply is header only, so the ticks, locality and wrapped reply are not
             // shown.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

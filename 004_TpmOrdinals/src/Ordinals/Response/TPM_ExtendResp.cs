@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is treated as a header only, so OutDigest is printed only for
             // longer replies.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -43,7 +43,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override String ToString()
         {
             // With a 10-byte reply only the header prints, since version and flags are absent.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -52,7 +52,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte Size is a header-only reply, so RespSize and Resp were not returned and
             // are left out.
-            if (0x0000000A == Size)
+            if (DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE == Size)
             {
                 return base.ToString();
             }

@@ -36,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response holds only the header: a 2-byte tag, a 4-byte size and a 4-byte
             // return code. The key and trailer are absent, so only the header is printed.
-            if (Size == 10)             //TPM_Fail
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)             //TPM_Fail
             {
                 return base.ToString();
             }

@@ -53,7 +53,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A Size of 0x0A is a header-only reply (2-byte tag, 4-byte size, 4-byte return code).
             // In that case no OutData follows, so only the header is printed.
-            if (0x0000000A == Size)
+            if (DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE == Size)
             {
                 return base.ToString();
             }

@@ -30,7 +30,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // A reply of Size 10 prints the base text alone, without the tick value.
-            if (this.Size == 10) return base.ToString();
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
 
             return base.ToString() +
                     "CurrentTime: " + _currentTime.ToString() + Common.NEW_LINE;

@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Response
       {
          // A size of 0x0A is a header-only reply with no auth trailer, so the trailer is left out
          // of the dump.
-         if (Size == 0x0A)
+         if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
          {
             return base.ToString();
          }

@@ -36,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is only the header, so the handle and trailer are left out of the
             // text.
-            if (this.Size == 10) return base.ToString();
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
             return base.ToString() +
                    "IN KEY HANDLE:" + Common.ValueOutput(_inKeyHandle) + Common.NEW_LINE +
                    "TRAILER AUTH1:" + _trailer1.ToString() + Common.NEW_LINE;

@@ -44,7 +44,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte Size is a header-only reply, so no key handle was returned and it is not
             // printed.
-            if (0x0000000A == Size)
+            if (DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE == Size)
             {
                 return base.ToString();
             }

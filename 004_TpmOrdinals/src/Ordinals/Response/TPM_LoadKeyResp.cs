@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // A 10-byte response is the header alone, so there is no handle or trailer to print.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

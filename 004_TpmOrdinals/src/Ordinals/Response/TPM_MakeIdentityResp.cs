@@ -33,7 +33,7 @@ namespace TpmOrdinals.Ordinals.Response
         {  
             // A 10-byte response is a bare header with no payload fields, so only the header is
             // printed.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
                 return base.ToString();
 
       return base.ToString() + Common.NEW_LINE +

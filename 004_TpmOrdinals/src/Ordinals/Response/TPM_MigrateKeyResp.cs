@@ -41,7 +41,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // For a 10-byte error reply only the header prints, and the null output data is not
             // touched.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

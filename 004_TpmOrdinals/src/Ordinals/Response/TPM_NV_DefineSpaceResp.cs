@@ -21,7 +21,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override String ToString()
         {
             // A 10-byte response holds only the header, so there is no auth trailer to print.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -37,7 +37,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is the header alone, returned on an error, so there is no data or
             // trailer to show.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

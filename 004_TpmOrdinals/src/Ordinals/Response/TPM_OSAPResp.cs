@@ -44,7 +44,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A size of 10 means a header-only response with no body, so only the header fields
             // are shown.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is treated as a header only, so the auth trailer is printed only
             // when the reply is longer.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

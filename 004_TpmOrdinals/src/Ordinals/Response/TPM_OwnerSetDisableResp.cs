@@ -34,7 +34,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // For a header-only reply of 10 bytes there is no auth trailer to print.
-            if (0x0000000A == Size)
+            if (DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE == Size)
             {
                 return base.ToString();
             }

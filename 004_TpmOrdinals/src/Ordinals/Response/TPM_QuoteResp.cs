@@ -45,7 +45,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override String ToString()
         {
             // A 10-byte reply holds only the header, so nothing past it is shown.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -55,7 +55,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte reply is a bare header, as sent on an error, so only the base fields exist
             // to show.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

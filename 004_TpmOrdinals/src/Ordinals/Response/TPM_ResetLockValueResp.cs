@@ -19,7 +19,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // At Size 10 only the base text prints; larger replies add the first auth trailer.
-            if (this.Size == 10) return base.ToString();
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
 
             return base.ToString() + Common.NEW_LINE +
                 "Trailer " + _trailer1.ToString() + Common.NEW_LINE;

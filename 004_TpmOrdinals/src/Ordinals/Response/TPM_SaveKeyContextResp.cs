@@ -49,7 +49,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is header only (tag, size and return code), as on failure, so the
             // context fields are not shown.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }
@@ -134,7 +134,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // In TPM1 if the result is FAIL, the return data only contains the response header.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }
@@ -204,7 +204,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response carries only the header, so there is no output data or trailer to
             // print.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

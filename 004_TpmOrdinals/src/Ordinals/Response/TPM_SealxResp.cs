@@ -46,7 +46,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is a header alone, as on an error return, so only the base fields
             // exist and the body and trailer are not printed.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

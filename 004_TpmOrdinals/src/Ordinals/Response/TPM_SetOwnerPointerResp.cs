@@ -34,7 +34,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override string ToString()
         {
             // Both branches return only the header text, because this response has no body fields.
-            if (0x0000000A == Size)
+            if (DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE == Size)
             {
                 return base.ToString();
             }

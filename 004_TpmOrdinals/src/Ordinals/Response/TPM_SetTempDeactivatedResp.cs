@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A 10-byte response is just the TPM 1.2 header with no trailer, so only the base
             // fields are printed.
-            if (this.Size == 10)
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -45,7 +45,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A reply of Size 10 prints only the base text, and the ticks and signature are
             // skipped.
-            if (this.Size == 10) return base.ToString();
+            if (this.Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) return base.ToString();
 
             return base.ToString() +  
                     " CurrentTicks: " + _currentTicks.ToString() + Common.NEW_LINE +

@@ -53,7 +53,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // A Size of 0x0A means only the 10-byte header came back, so no data or auth trailer
             // follows and only the header is printed.
-            if (0x0000000A == Size)
+            if (DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE == Size)
             {
                 return base.ToString();
             }

@@ -35,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Response
 		{
 			// A size of 10 means a bare header, which is an error reply with no body, so only the
 			// base fields are printed.
-			if (Size == 10) // error occurred while executing commnad
+			if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE) // error occurred while executing commnad
 		        return base.ToString();
 
 			return base.ToString() + "SECRET SIZE: " + Common.ValueOutput( _secretSize )

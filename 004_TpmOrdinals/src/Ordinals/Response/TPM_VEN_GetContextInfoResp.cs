@@ -42,7 +42,7 @@ namespace TpmOrdinals.Ordinals.Response
         public override String ToString()
         {
             // With a 10-byte header-only response, the null fields are never dereferenced.
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }

@@ -36,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Response
 		public override string ToString()
 		{
 			// A size of 10 is taken as a header-only response, so the digests are not printed.
-			if (Size == 10)
+			if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
 				return base.ToString();
 			return base.ToString() + " hashValue: " + _hashValue.ToString() + " outDigest: " + _outDigest.ToString() +
 				Common.NEW_LINE;
@@ -90,7 +90,7 @@ namespace TpmOrdinals.Ordinals.Response
 		public override string ToString()
 		{
 			// Header-only responses of size 10 carry no trailer, so only the base text is printed.
-			if (Size == 10)
+			if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
 				return base.ToString();
 			else
 				return base.ToString() + "Trailer1: " + _trailer1.ToString() + Common.NEW_LINE;
@@ -114,7 +114,7 @@ namespace TpmOrdinals.Ordinals.Response
 		/// </summary>
 		public override string ToString()
 		{
-			if (Size == 10)
+			if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
 				return base.ToString();
 			else
 				return base.ToString() + Common.NEW_LINE + " Trailer : " + _trailer1.ToString();
@@ -179,7 +179,7 @@ namespace TpmOrdinals.Ordinals.Response
 		}
 		public override string ToString()
 		{
-			if (Size == 10)
+			if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
 				return base.ToString();
 			else
 				return base.ToString() + Common.NEW_LINE + " Signature Size: " + Common.ValueOutput(_sigSize) +
@@ -224,7 +224,7 @@ namespace TpmOrdinals.Ordinals.Response
 		}
 		public override string ToString()
 		{
-			if (Size == 10)
+			if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
 				return base.ToString();
 			else
 				return base.ToString() + "RetDataSize: " + Common.ValueOutput(_retDataSize) + Common.NEW_LINE +

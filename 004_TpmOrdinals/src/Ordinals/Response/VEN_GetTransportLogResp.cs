@@ -51,7 +51,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// <returns></returns>
         public override string ToString()
         {
-            if (Size == 10)
+            if (Size == DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
             {
                 return base.ToString();
             }
