@@ -20,14 +20,14 @@ namespace TpmOrdinals.Ordinals.Request
  
       public TPM_CMK_ApproveMAReq()               
       {
-         this._ordinal = 0x1D;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_ApproveMA;
          this._migrationAuthorityDigest = new TPM_DIGEST();
       }
 
       public TPM_CMK_ApproveMAReq(TpmOrdinals.TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x1D;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_ApproveMA;
          this._migrationAuthorityDigest = new TPM_DIGEST();
       }
 

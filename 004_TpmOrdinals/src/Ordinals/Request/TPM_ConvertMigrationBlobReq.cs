@@ -42,7 +42,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_ConvertMigrationBlobReq()
         {
-            _ordinal = 0x2A;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ConvertMigrationBlob;
             _parentHandle = 0x00;
             _inDataSize = 0x00;
             _inData = null;
@@ -53,7 +53,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_ConvertMigrationBlobReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x2A;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ConvertMigrationBlob;
             _parentHandle = 0x00;
             _inDataSize = 0x00;
             _inData = null;

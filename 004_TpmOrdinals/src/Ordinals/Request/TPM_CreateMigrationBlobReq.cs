@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Request
 
       public TPM_CreateMigrationBlobReq()
       {
-         this._ordinal = 0x28;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateMigrationBlob;
          this._parentHandle = 0;
          // Defaults to the plain migrate scheme, value 1 of TPM_MIGRATE_SCHEME.
          this._migrationType = (UInt16)TPM_MIGRATE_SCHEME._TPM_MIGRATE_SCHEME.TPM_MS_MIGRATE;
@@ -50,7 +50,7 @@ namespace TpmOrdinals.Ordinals.Request
       public TPM_CreateMigrationBlobReq(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x28;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateMigrationBlob;
          this._parentHandle = 0;
          this._migrationType = (UInt16)TPM_MIGRATE_SCHEME._TPM_MIGRATE_SCHEME.TPM_MS_MIGRATE;
          this._migrationKeyAuth = new TPM_MIGRATIONKEYAUTH();

@@ -46,7 +46,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// </summary>
         public TPM_CreateRevocableEKReq()
         {
-            _ordinal = 0x7F;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateRevocableEK;
             _antiReplay = new TPM_NONCE();
             _keyInfo = new TPM_KEY_PARMS();
             _generateReset = 0x00;
@@ -56,7 +56,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_CreateRevocableEKReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x7F;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CreateRevocableEK;
             _antiReplay = new TPM_NONCE();
             _keyInfo = new TPM_KEY_PARMS();
             _generateReset = 0x00;

@@ -35,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_DSAPReq()
             : base()
         {
-            _ordinal = 0x11;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DSAP;
             _entityType = 0x0002;
             _keyHandle = 0x00;
             _nonceOddDSAP = new TPM_NONCE();
@@ -46,7 +46,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_DSAPReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x11;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DSAP;
             _entityType = 0x0002;
             _keyHandle = 0x00;
             _nonceOddDSAP = new TPM_NONCE();

@@ -21,7 +21,7 @@ namespace TpmOrdinals.Ordinals.Request
 
 		public TPM_Delegate_CreateKeyDelegationReq()
 		{
-			_ordinal = 0x000000D4;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_CreateKeyDelegation;
 			_keyHandle = 0;
 			_publicInfo = new TPM_DELEGATE_PUBLIC();
 			// A fresh auth value is made here, so the caller is expected to replace it with the
@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Request
 		public TPM_Delegate_CreateKeyDelegationReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x000000D4;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_CreateKeyDelegation;
 			_keyHandle = 0;
 			_publicInfo = new TPM_DELEGATE_PUBLIC();
 			_delAuth = new TPM_AUTHDATA();

@@ -28,13 +28,13 @@ namespace TpmOrdinals.Ordinals.Request
 
       public TPM_Delegate_VerifyDelegationReq()
       {
-         _ordinal = 0xD6;
+         _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_VerifyDelegation;
       }
 
       public TPM_Delegate_VerifyDelegationReq(TpmOrdinals.TPM_HEADER header)
          : base(header)
       {
-         _ordinal = 0xD6;
+         _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_VerifyDelegation;
       }
 
       public override string ToString()

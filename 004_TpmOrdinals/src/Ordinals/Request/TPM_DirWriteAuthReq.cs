@@ -24,14 +24,14 @@ namespace TpmOrdinals.Ordinals.Request
       private TPM_DIGEST _newContents;
       public TPM_DirWriteAuthReq()
       {
-         this._ordinal = 0x19;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DirWriteAuth;
          this._dirIndex = 0;
          this._newContents = new TPM_DIGEST();
       }
       public TPM_DirWriteAuthReq(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x19;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DirWriteAuth;
          this._dirIndex = 0;
          this._newContents = new TPM_DIGEST();
       }

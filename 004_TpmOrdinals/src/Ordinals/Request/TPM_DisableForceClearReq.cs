@@ -12,13 +12,13 @@ namespace TpmOrdinals.Ordinals.Request
    {
       public TPM_DisableForceClearReq()
       {
-         this._ordinal = 0x5E;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisableForceClear;
       }
 
       public TPM_DisableForceClearReq(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x5E;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisableForceClear;
       }
 
   }

@@ -10,13 +10,13 @@ namespace TpmOrdinals.Ordinals.Request
 	{
 		public TPM_DisableOwnerClearReq()
 		{
-			_ordinal = 0x0000005C;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisableOwnerClear;
 		}
 
 		public TPM_DisableOwnerClearReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x0000005C;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisableOwnerClear;
 		}
 		public override string ToString()
 		{

@@ -13,13 +13,13 @@ namespace TpmOrdinals.Ordinals.Request
    {
       public TPM_DisablePubekReadReq()
       {
-         this._ordinal = 0x7E;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisablePubekRead;
       }
 
       public TPM_DisablePubekReadReq(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x7E;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisablePubekRead;
       }
 
       public override string ToString()

@@ -25,7 +25,7 @@ namespace TpmOrdinals.Ordinals.Request
 
 		public TPM_EstablishTransportReq()
 		{
-			_ordinal = 0x000000E6;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_EstablishTransport;
 			_transPublic = new TPM_TRANSPORT_PUBLIC();
 			// The default handle is the transport key handle, not a loaded key.
 			_encHandle = (uint)TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_TRANSPORT;
@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Request
 		public TPM_EstablishTransportReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x000000E6;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_EstablishTransport;
 			_transPublic = new TPM_TRANSPORT_PUBLIC();
 			_encHandle = (uint)TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_TRANSPORT;
 			_secretSize = 20;

@@ -10,13 +10,13 @@ namespace TpmOrdinals.Ordinals.Request
 	{
 		public TPM_ForceClearReq()
 		{
-			_ordinal = 0x0000005D;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ForceClear;
 		}
 
 		public TPM_ForceClearReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x0000005D;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ForceClear;
 		}
 	}
 }

@@ -14,14 +14,14 @@ namespace TpmOrdinals.Ordinals.Request
         
 		public TPM_GetRandomReq()
 		{
-			_ordinal = 0x00000046;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetRandom;
 			_bytesRequested = 0;
 		}
 
 		public TPM_GetRandomReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x00000046;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetRandom;
 			_bytesRequested = 0;
 		}
 

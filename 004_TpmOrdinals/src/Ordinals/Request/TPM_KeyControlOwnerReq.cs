@@ -36,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Request
       /// </summary>
       public TPM_KeyControlOwnerReq()
       {
-         _ordinal = 0x23;
+         _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_KeyControlOwner;
          this._keyHandle = 0;
          this._pubKey = new TPM_PUBKEY();
          this._bitName = 0;
@@ -46,7 +46,7 @@ namespace TpmOrdinals.Ordinals.Request
       public TPM_KeyControlOwnerReq(TpmOrdinals.TPM_HEADER header)
          : base(header)
       {
-         _ordinal = 0x23;
+         _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_KeyControlOwner;
          this._keyHandle = 0;
          this._pubKey = new TPM_PUBKEY();
          this._bitName = 0;

@@ -33,7 +33,7 @@ namespace TpmOrdinals.Ordinals.Request
 
         public TPM_LoadContextReq()
         {
-            _ordinal = 0xB9;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadContext;
             _entityHandle = 0x00;
             _keepHandle = 0x00;
             // Starts as the packed size of an empty blob so the size field matches the default
@@ -45,7 +45,7 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_LoadContextReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0xB9;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadContext;
             _entityHandle = 0x00;
             _keepHandle = 0x00;
             _contextSize = Pack.Size(new TPM_CONTEXT_BLOB());

@@ -28,14 +28,14 @@ namespace TpmOrdinals.Ordinals.Request
 
       public TPM_LoadKeyContextReq()
       {
-         this._ordinal = 0xB5;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKeyContext;
          this._keyContextSize = 0;
       }
 
       public TPM_LoadKeyContextReq(TpmOrdinals.TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0xB5;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKeyContext;
          this._keyContextSize = 0;
       }
 

@@ -27,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Request
 
 		public TPM_MigrateKeyReq()
 		{
-			_ordinal = 0x00000025;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_MigrateKey;
 			_maKeyHandle = 0;
 			_pubKey = new TPM_PUBKEY();
 			_inDataSize = 0;
@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Request
 		public TPM_MigrateKeyReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x00000025;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_MigrateKey;
 			_maKeyHandle = 0;
 			_pubKey = new TPM_PUBKEY();
 			_inDataSize = 0;

@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Request
 
       public TPM_OSAPReq()
       {
-         this._ordinal = 0x0B;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OSAP;
          // Entity type defaults to 0x0002 and entity value to 0; callers set both before sending.
          this._entityType = 0x0002;
          this._entityValue = 0;
@@ -35,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Request
       public TPM_OSAPReq(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x0B;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OSAP;
          this._entityType = 0x0002;
          this._entityValue = 0;
          this._nonceOddOSAP = new TPM_NONCE();

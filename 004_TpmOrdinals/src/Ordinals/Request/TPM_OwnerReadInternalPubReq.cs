@@ -18,14 +18,14 @@ namespace TpmOrdinals.Ordinals.Request
 
         public TPM_OwnerReadInternalPubReq()
         {
-            _ordinal = 0x81;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerReadInternalPub;
             _keyHandle = 0x00;
         }
 
         public TPM_OwnerReadInternalPubReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x81;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OwnerReadInternalPub;
             _keyHandle = 0x00;
         }
 

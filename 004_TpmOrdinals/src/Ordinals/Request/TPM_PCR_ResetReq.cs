@@ -15,15 +15,14 @@ namespace TpmOrdinals.Ordinals.Request
         public TPM_PCR_ResetReq()
             : base()
         {
-            // This ordinal is written as the literal 200 instead of a named constant from Common.
-            this._ordinal = 200;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PCR_Reset;
             this._pcrSelection = new TPM_PCR_SELECTION();
         }
 
         public TPM_PCR_ResetReq(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = 200;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_PCR_Reset;
             this._pcrSelection = new TPM_PCR_SELECTION();
         }
 

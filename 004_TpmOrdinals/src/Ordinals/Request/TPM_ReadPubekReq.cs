@@ -15,14 +15,14 @@ namespace TpmOrdinals.Ordinals.Request
         
 		public TPM_ReadPubekReq()
 		{
-			_ordinal = 0x0000007C;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReadPubek;
 			_antiReplay = new TPM_NONCE();
 		}
 
 		public TPM_ReadPubekReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x0000007C;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReadPubek;
 			_antiReplay = new TPM_NONCE();
 		}
 

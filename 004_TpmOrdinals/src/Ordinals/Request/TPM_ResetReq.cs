@@ -13,13 +13,13 @@ namespace TpmOrdinals.Ordinals.Request
    {
       public TPM_ResetReq()
       {
-         this._ordinal = 0x5A;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Reset;
       }
 
       public TPM_ResetReq(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x5A;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Reset;
       }
 
    }

@@ -19,14 +19,14 @@ namespace TpmOrdinals.Ordinals.Request
 
 		public TPM_StirRandomReq()
 		{
-			_ordinal = 0x00000047;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_StirRandom;
 			_dataSize = 0;
 		}
 
 		public TPM_StirRandomReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x00000047;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_StirRandom;
 			_dataSize = 0;
 		}
 

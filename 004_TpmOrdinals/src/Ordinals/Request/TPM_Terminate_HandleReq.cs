@@ -13,14 +13,14 @@ namespace TpmOrdinals.Ordinals.Request
 
         public TPM_Terminate_HandleReq()
         {
-            _ordinal = 0x96;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Terminate_Handle;
             _sessionhandle = 0x00;
         }
 
         public TPM_Terminate_HandleReq(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x96;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Terminate_Handle;
             _sessionhandle = 0x00;
         }
 

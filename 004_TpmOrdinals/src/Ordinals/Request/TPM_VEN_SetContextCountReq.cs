@@ -15,14 +15,12 @@ namespace TpmOrdinals.Ordinals.Request
         private UInt32 _contextCount;
         public TPM_VEN_SetContextCountReq()
         {
-            // This ordinal is a literal rather than an OrdinalType member, and both constructors
-            // must keep it in sync.
-            _ordinal = 0x20000009;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_SetContextCount;
             _contextCount = 0;
         }
         public TPM_VEN_SetContextCountReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = 0x20000009;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_SetContextCount;
             _contextCount = 0;
         }
 

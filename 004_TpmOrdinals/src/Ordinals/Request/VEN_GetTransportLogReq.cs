@@ -16,13 +16,13 @@ namespace TpmOrdinals.Ordinals.Request
         
 		public VEN_GetTransportLogReq()
 		{
-			_ordinal = 0x2000000A;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_GetTransportLog;
 		}
 
 		public VEN_GetTransportLogReq(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x2000000A;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_GetTransportLog;
 		}
 
 		public override string ToString()

@@ -20,7 +20,7 @@ namespace TpmOrdinals.Ordinals.Request
         public VEN_SetLocalityReq()
         {
             // Both constructors set ordinal 0x20000001 and locality 0.
-            _ordinal = 0x20000001;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetLocality;
             _locality = 0;
         }
 
@@ -30,7 +30,7 @@ namespace TpmOrdinals.Ordinals.Request
         /// <param name="header">TPM header</param>
         public VEN_SetLocalityReq(TPM_HEADER header):base(header)
         {
-            _ordinal = 0x20000001;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetLocality;
             _locality = 0;
         }
         #endregion

@@ -19,14 +19,14 @@ namespace TpmOrdinals.Ordinals.Request
         public VEN_TestReq() : base()
         {
             // Both constructors leave _myArray null with a size of 0.
-            _ordinal = 0x20000000;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_TEST;
             _mySize = 0;
             _myDelay = 0;
         }
 
         public VEN_TestReq(TPM_HEADER header) : base(header)
         {
-            _ordinal = 0x20000000;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_TEST;
             _mySize = 0;
             _myDelay = 0;
         }

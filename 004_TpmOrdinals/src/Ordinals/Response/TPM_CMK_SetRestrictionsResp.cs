@@ -12,7 +12,7 @@ namespace TpmOrdinals.Ordinals.Response
         #region Initialization
         public TPM_CMK_SetRestrictionsResp()
         {
-            _ordinal = 28;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_SetRestrictions;
         }
 
         /// <summary>
@@ -20,7 +20,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_CMK_SetRestrictionsResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = 28;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CMK_SetRestrictions;
         }
         #endregion
 

@@ -38,7 +38,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CertifyKey2Resp()
             : base()
         {
-            this._ordinal = 0x33;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CertifyKey2;
             // A fresh TPM_CERTIFY_INFO2 is created so that it carries its default tag and payload
             // type before parsing.
             this._certifyInfo = new TPM_CERTIFY_INFO2();
@@ -51,7 +51,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_CertifyKey2Resp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = 0x33;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CertifyKey2;
             this._certifyInfo = new TPM_CERTIFY_INFO2();
             this._outDataSize = 0;
         }

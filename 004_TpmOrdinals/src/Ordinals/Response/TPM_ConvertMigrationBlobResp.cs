@@ -22,7 +22,7 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_ConvertMigrationBlobResp()
         {
-            _ordinal = 0x2A;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ConvertMigrationBlob;
             _outDataSize = 0x00;
             _outData = null;
         }
@@ -30,7 +30,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ConvertMigrationBlobResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x2A;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ConvertMigrationBlob;
             _outDataSize = 0x00;
             _outData = null;
         }

@@ -29,7 +29,7 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_DAA_JoinResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = 41;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DAA_Join;
             _outputSize = 0;
             _outputData = null;
         }

@@ -23,7 +23,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_DSAPResp()
             : base()
         {
-            _ordinal = 0x11;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DSAP;
             _authHandle = 0x00;
             _nonceEven = new TPM_NONCE();
             _nonceEvenDSAP = new TPM_NONCE();
@@ -32,7 +32,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_DSAPResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x11;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DSAP;
             _authHandle = 0x00;
             _nonceEven = new TPM_NONCE();
             _nonceEvenDSAP = new TPM_NONCE();

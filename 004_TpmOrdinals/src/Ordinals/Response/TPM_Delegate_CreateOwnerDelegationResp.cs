@@ -19,8 +19,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_Delegate_CreateOwnerDelegationResp()
             : base()
         {
-            // The ordinal is written as the literal 213 instead of a named constant.
-            this._ordinal = 213;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_CreateOwnerDelegation;
             this._blobSize = 0;
             this._blob = new TPM_DELEGATE_OWNER_BLOB();
         }
@@ -28,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_Delegate_CreateOwnerDelegationResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = 213;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_CreateOwnerDelegation;
             this._blobSize = 0;
             this._blob = new TPM_DELEGATE_OWNER_BLOB();
         }

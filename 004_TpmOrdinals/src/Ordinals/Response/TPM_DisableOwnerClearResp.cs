@@ -12,7 +12,7 @@ namespace TpmOrdinals.Ordinals.Response
         #region Initialization
         public TPM_DisableOwnerClearResp()
         {
-            _ordinal = 92;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisableOwnerClear;
         }
         /// <summary>
         /// Initialize defaults and Ordinal (_ordinal) for the class.
@@ -20,7 +20,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_DisableOwnerClearResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 92;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisableOwnerClear;
         }
         #endregion
 

@@ -36,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ExecuteTransportResp()
             : base()
         {
-            _ordinal = 0xE7;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ExecuteTransport;
             _currentTicks = 0x00;
             _locality = 0x00;
             _wrappedRspSize = 0x00;
@@ -45,7 +45,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ExecuteTransportResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0xE7;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ExecuteTransport;
             _currentTicks = 0x00;
             _locality = 0x00;
             _wrappedRspSize = 0x00;

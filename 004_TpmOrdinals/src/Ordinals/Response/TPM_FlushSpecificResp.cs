@@ -10,13 +10,13 @@ namespace TpmOrdinals.Ordinals.Response
     {
         public TPM_FlushSpecificResp()
         {
-            _ordinal = 0xBA;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_FlushSpecific;
         }
 
         public TPM_FlushSpecificResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0xBA;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_FlushSpecific;
         }
 
         public override String ToString()

@@ -31,7 +31,7 @@ namespace TpmOrdinals.Ordinals.Response
             : base()
         {
             // _resp stays null until the response body is parsed, which matches the zero size.
-            this._ordinal = 0x65;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetCapability;
             this._respSize = 0;
         }
 
@@ -41,7 +41,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_GetCapabilityResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = 0x65;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetCapability;
             this._respSize = 0;
         }
 

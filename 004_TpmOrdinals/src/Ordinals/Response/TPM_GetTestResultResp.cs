@@ -29,7 +29,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // Both constructors set the same ordinal, which ties this response to its command
             // whichever constructor is used.
-            this._ordinal = 0x54;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetTestResult;
             this._outDataSize = 0;
             this._outData = null;
         }
@@ -41,7 +41,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_GetTestResultResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = 0x54;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_GetTestResult;
             this._outDataSize = 0;
             this._outData = null;
         }

@@ -12,14 +12,14 @@ namespace TpmOrdinals.Ordinals.Response
    {
       public TPM_KeyControlOwnerResp()
       {
-         this._ordinal = 0x23;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_KeyControlOwner;
 
       }
 
       public TPM_KeyControlOwnerResp(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x23;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_KeyControlOwner;
       }
 
       public override string ToString()

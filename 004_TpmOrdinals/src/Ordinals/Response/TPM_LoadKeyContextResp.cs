@@ -23,7 +23,7 @@ namespace TpmOrdinals.Ordinals.Response
             : base()
         {
             // The handle starts at zero until a full response is parsed.
-            this._ordinal = 0xB5;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKeyContext;
             this._keyHandle = 0;
         }
 
@@ -33,7 +33,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_LoadKeyContextResp(TPM_HEADER header)
             : base(header)
         {
-            this._ordinal = 0xB5;
+            this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKeyContext;
             this._keyHandle = 0;
         }
 

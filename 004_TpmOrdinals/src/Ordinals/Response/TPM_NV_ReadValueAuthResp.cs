@@ -24,14 +24,14 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_NV_ReadValueAuthResp()
             : base()
         {
-            _ordinal = 0xD0;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_ReadValueAuth;
             _dataSize = 0x00;
         }
 
         public TPM_NV_ReadValueAuthResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0xD0;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_NV_ReadValueAuth;
             _dataSize = 0x00;
         }
 

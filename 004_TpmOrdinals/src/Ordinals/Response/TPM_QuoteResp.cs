@@ -27,7 +27,7 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_QuoteResp()
         {
-            _ordinal = 0x16;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Quote;
 
             _pcrData = new TPM_PCR_COMPOSITE();
             _sigSize = 0x00;
@@ -36,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_QuoteResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x16;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Quote;
 
             _pcrData = new TPM_PCR_COMPOSITE();
             _sigSize = 0x00;

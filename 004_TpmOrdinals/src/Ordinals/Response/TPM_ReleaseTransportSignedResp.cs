@@ -36,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// </summary>
         public TPM_ReleaseTransportSignedResp()
         {
-            _ordinal = 0xE8;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseTransportSigned;
             _locality = 0x00;
             _currentTicks = new TPM_CURRENT_TICKS();
             _signSize = 0x00;
@@ -45,7 +45,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_ReleaseTransportSignedResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0xE8;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseTransportSigned;
             _locality = 0x00;
             _currentTicks = new TPM_CURRENT_TICKS();
             _signSize = 0x00;

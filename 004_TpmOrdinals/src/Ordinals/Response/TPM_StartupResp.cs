@@ -14,13 +14,13 @@ namespace TpmOrdinals.Ordinals.Response
       /// </summary>
       public TPM_StartupResp()
       {
-         this._ordinal = 0x99;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Startup;
       }
 
       public TPM_StartupResp(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x99;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Startup;
       }
 
    }

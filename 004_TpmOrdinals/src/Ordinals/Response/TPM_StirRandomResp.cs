@@ -14,7 +14,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // This response adds no fields of its own, so its wire form is only the base response;
             // the ordinal is set the same way in both constructors.
-            _ordinal = 71;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_StirRandom;
         }
         /// <summary>
         /// Constructor, initialize default members with specified TPM response header.
@@ -23,7 +23,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_StirRandomResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 71;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_StirRandom;
         }
         /// <summary>
         /// Override ToString() from Object.

@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Response
         {
             // Both constructors set the same ordinal and an empty signature of size 0, so the pair
             // starts out consistent.
-            _ordinal = 242;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_TickStampBlob;
             _currentTicks = new TPM_CURRENT_TICKS();
             _sigSize = 0;
             _sig = new byte[0];
@@ -35,7 +35,7 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_TickStampBlobResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 242;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_TickStampBlob;
             _currentTicks = new TPM_CURRENT_TICKS();
             _sigSize = 0;
             _sig = new byte[0];

@@ -22,9 +22,7 @@ namespace TpmOrdinals.Ordinals.Response
 
         public TPM_VEN_GetContextInfoResp()
         {
-            // This ordinal is a literal rather than an OrdinalType member, and the same value is
-            // used in both constructors.
-            _ordinal = 0x20000008;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_GetContextInfo;
             // The fields start null, so they must be filled in before ToString is called on a
             // response that has a body.
             _keyContextNonce = null;
@@ -33,7 +31,7 @@ namespace TpmOrdinals.Ordinals.Response
         }
         public TPM_VEN_GetContextInfoResp(TPM_HEADER header) : base(header)
         {
-            _ordinal = 0x20000008;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_GetContextInfo;
             _keyContextNonce = null;
             _sessionContextNonce = null;
             _contextKey = null;

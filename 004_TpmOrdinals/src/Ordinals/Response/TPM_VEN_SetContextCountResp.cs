@@ -9,16 +9,14 @@ namespace TpmOrdinals.Ordinals.Response
         public TPM_VEN_SetContextCountResp()
             : base()
         {
-            // The ordinal is a literal here, not a TddlTpm constant, so both constructors must
-            // keep the same value.
-            _ordinal = 0x20000009;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_SetContextCount;
 
         }
 
         public TPM_VEN_SetContextCountResp(TPM_HEADER header)
             : base(header)
         {
-            _ordinal = 0x20000009;
+            _ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_SetContextCount;
 
         }
 

@@ -20,7 +20,7 @@ namespace TpmOrdinals.Ordinals.Response
 
 		public TPM_SHA1CompleteExtendResp()
 		{
-			_ordinal = 0x000000A3;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1CompleteExtend;
 			_hashValue = new TPM_DIGEST();
 			_outDigest = new TPM_DIGEST();
 		}
@@ -28,7 +28,7 @@ namespace TpmOrdinals.Ordinals.Response
 		public TPM_SHA1CompleteExtendResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x000000A3;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SHA1CompleteExtend;
 			_hashValue = new TPM_DIGEST();
 			_outDigest = new TPM_DIGEST();
 		}
@@ -61,13 +61,13 @@ namespace TpmOrdinals.Ordinals.Response
 	{
 		public TPM_SetOperatorAuthResp()
 		{
-			_ordinal = 0x00000074;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetOperatorAuth;
 		}
 
 		public TPM_SetOperatorAuthResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x00000074;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetOperatorAuth;
 		}
 	}
 
@@ -78,13 +78,13 @@ namespace TpmOrdinals.Ordinals.Response
 	{
 		public TPM_SetCapabilityResp()
 		{
-			_ordinal = 0x0000003F;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetCapability;
 		}
 
 		public TPM_SetCapabilityResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x0000003F;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetCapability;
 		}
 
 		public override string ToString()
@@ -101,13 +101,13 @@ namespace TpmOrdinals.Ordinals.Response
 	{
 		public TPM_ReleaseCounterOwnerResp()
 		{
-			_ordinal = 0x000000E0;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseCounterOwner;
 		}
 
 		public TPM_ReleaseCounterOwnerResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x000000E0;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ReleaseCounterOwner;
 		}
 		/// <summary>
 		/// Same header-only check as the other auth1 responses before the trailer is printed.
@@ -125,12 +125,12 @@ namespace TpmOrdinals.Ordinals.Response
 	{
 		public TPM_EvictKeyResp()
 		{
-			_ordinal = 0x00000022;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_EvictKey;
 		}
 		public TPM_EvictKeyResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x00000022;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_EvictKey;
 		}
 		public override string ToString()
 		{
@@ -142,13 +142,13 @@ namespace TpmOrdinals.Ordinals.Response
 	{
 		public TPM_DisableForceClearResp()
 		{
-			_ordinal = 0x0000005E;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisableForceClear;
 		}
 
 		public TPM_DisableForceClearResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x0000005E;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_DisableForceClear;
 		}
 	}
 
@@ -166,14 +166,14 @@ namespace TpmOrdinals.Ordinals.Response
 		private byte[] _sig;
 		public TPM_CertifySelfTestResp()
 		{
-			_ordinal = 0x00000052;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CertifySelfTest;
 			_sigSize = 0;
 			_sig = null;
 		}
 		public TPM_CertifySelfTestResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x00000052;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_CertifySelfTest;
 			_sigSize = 0;
 			_sig = null;
 		}
@@ -215,12 +215,12 @@ namespace TpmOrdinals.Ordinals.Response
 		private byte[] _retData;
 		public TPM_Delegate_ManageResp()
 		{
-			_ordinal = 0x000000D2;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_Manage;
 		}
 		public TPM_Delegate_ManageResp(TPM_HEADER header)
 			: base(header)
 		{
-			_ordinal = 0x000000D2;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_Delegate_Manage;
 		}
 		public override string ToString()
 		{

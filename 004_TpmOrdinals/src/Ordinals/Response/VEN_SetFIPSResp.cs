@@ -9,13 +9,12 @@ namespace TpmOrdinals.Ordinals.Response
 	{
 		public VEN_SetFIPSResp():base()
 		{
-			// This vendor ordinal is written in directly; it is not taken from TPM_ORD.
-			_ordinal=0x20000007;
+			_ordinal=(uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_SetFIPS;
 		}
 	
 		public VEN_SetFIPSResp(TPM_HEADER header):base(header)
 		{
-			_ordinal = 0x20000007;
+			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.VEN_ORD_SetFIPS;
 		}
 	}
 }

@@ -11,13 +11,13 @@ namespace TpmOrdinals.Ordinals.Response
       public VEN_SetLocalityResp()
       {
          // This ordinal lies outside the TPM command range and marks a vendor-specific command.
-         this._ordinal = 0x20000001;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetLocality;
       }
 
       public VEN_SetLocalityResp(TPM_HEADER header)
          : base(header)
       {
-         this._ordinal = 0x20000001;
+         this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetLocality;
       }
 
    }
