@@ -24,7 +24,7 @@ namespace TpmOrdinals
       {
          // 0x00C6 is used as the two-auth response tag; it is set after the base constructor, so
          // it replaces the tag the base set.
-         _header.Tag = 0x00C6;
+         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH2_COMMAND;
          base._trailer1 = new TPM_TRAILER_RESP_AUTH1();
          _trailer2 = new TPM_TRAILER_RESP_AUTH2();
       }
@@ -32,7 +32,7 @@ namespace TpmOrdinals
       public TPM_ORD_RESP_AUTH2(TPM_HEADER header)
          : base(header)
       {
-         _header.Tag = 0x00C6;
+         _header.Tag = (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH2_COMMAND;
          base._trailer1 = new TPM_TRAILER_RESP_AUTH1();
          _trailer2 = new TPM_TRAILER_RESP_AUTH2();
       }

@@ -43,7 +43,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuth;
             // Default parent handle 0x40000000.
-            _parentHandle = 0x40000000;  
+            _parentHandle = (uint)DataType.TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_SRK;  
             // Default protocol ID 0x0004.
             _protocolID = 0x0004; 
             _newAuth = new TPM_AUTHDATA();
@@ -58,7 +58,7 @@ namespace TpmOrdinals.Ordinals.Request
             : base(header)
         {
             _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_ChangeAuth;
-            _parentHandle = 0x40000000; 
+            _parentHandle = (uint)DataType.TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_SRK; 
             _protocolID = 0x0004; 
             _newAuth = new TPM_AUTHDATA();
             _entityType = (ushort)TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_KEY;

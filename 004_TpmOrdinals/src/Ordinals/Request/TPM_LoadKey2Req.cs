@@ -21,7 +21,7 @@ namespace TpmOrdinals.Ordinals.Request
 
 			// Defaults to 0x40000000 as the parent key handle; set ParentHandle to load under
 			// another key.
-			_parentHandle = 0x40000000;
+			_parentHandle = (uint)DataType.TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_SRK;
 
 			// A fresh empty key, so ToString never meets null before InKey is set.
 			_inKey = new TPM_KEY_GEN();
@@ -30,7 +30,7 @@ namespace TpmOrdinals.Ordinals.Request
 		{
 			_ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_LoadKey2;
 
-			_parentHandle = 0x40000000;
+			_parentHandle = (uint)DataType.TPM_RESERVED_KEY_HANDLES._TPM_RESERVED_KEY_HANDLES.TPM_KH_SRK;
 
 			_inKey = new TPM_KEY_GEN();
 		}

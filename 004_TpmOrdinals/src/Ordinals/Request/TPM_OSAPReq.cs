@@ -26,7 +26,7 @@ namespace TpmOrdinals.Ordinals.Request
       {
          this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OSAP;
          // Entity type defaults to 0x0002 and entity value to 0; callers set both before sending.
-         this._entityType = 0x0002;
+         this._entityType = (UInt16)DataType.TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_OWNER;
          this._entityValue = 0;
          // A fresh nonce is created here; the caller must fill it before the request is used.
          this._nonceOddOSAP = new TPM_NONCE();
@@ -36,7 +36,7 @@ namespace TpmOrdinals.Ordinals.Request
          : base(header)
       {
          this._ordinal = (uint)DataEnum.TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_OSAP;
-         this._entityType = 0x0002;
+         this._entityType = (UInt16)DataType.TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_OWNER;
          this._entityValue = 0;
          this._nonceOddOSAP = new TPM_NONCE();
       }

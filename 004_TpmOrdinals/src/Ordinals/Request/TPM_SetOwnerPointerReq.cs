@@ -21,7 +21,7 @@ namespace TpmOrdinals.Ordinals.Request
         {
             _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetOwnerPointer;
             // Both constructors start with entity type 2 and entity value 0.
-            _entityType = 2;
+            _entityType = (UInt16)DataType.TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_OWNER;
             _entityValue = 0;
         }
 
@@ -29,7 +29,7 @@ namespace TpmOrdinals.Ordinals.Request
             : base(header)
         {
             _ordinal = (uint)TPM_ORD_CMD._TPM_ORD_CMD.TPM_ORD_SetOwnerPointer;
-            _entityType = 2;
+            _entityType = (UInt16)DataType.TPM_ENTITY_TYPE._TPM_ENTITY_TYPE.TPM_ET_OWNER;
             _entityValue = 0;
         }
 

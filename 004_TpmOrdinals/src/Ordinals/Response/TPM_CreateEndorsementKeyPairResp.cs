@@ -34,14 +34,14 @@ namespace TpmOrdinals.Ordinals.Response
 
         public override string ToString()
         {
-            string s = base.ToString();
+            string output = base.ToString();
             // The key and checksum are only printed on success; any nonzero return code means the
             // body is absent.
-            if (_returnCode == 0)
+            if (_returnCode == (uint)DataEnum.TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
-                s += "Pub endorsement key " + _pubEndorsementKey + "Chek sum " + _cheksum + Common.NEW_LINE;
+                output += "Pub endorsement key " + _pubEndorsementKey + "Chek sum " + _cheksum + Common.NEW_LINE;
             }
-            return s;
+            return output;
         }
 
         public TPM_PUBKEY PubEndorsementKey

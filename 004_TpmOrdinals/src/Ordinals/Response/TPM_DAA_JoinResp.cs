@@ -24,7 +24,7 @@ namespace TpmOrdinals.Ordinals.Response
         /// The default constructor builds a header with tag 0x00C5 and size 0 and then runs the
         /// same setup as the header constructor.
         /// </summary>
-        public TPM_DAA_JoinResp() : this(new TPM_HEADER((ushort)0x00C5, 0))
+        public TPM_DAA_JoinResp() : this(new TPM_HEADER((ushort)TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH1_COMMAND, 0))
         { }
 
         public TPM_DAA_JoinResp(TPM_HEADER header) : base(header)

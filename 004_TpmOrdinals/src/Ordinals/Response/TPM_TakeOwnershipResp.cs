@@ -36,16 +36,16 @@ namespace TpmOrdinals.Ordinals.Response
 
         public override String ToString()
         {
-            String temp = base.ToString();
+            String output = base.ToString();
             // On a nonzero return code the key and trailer are not printed, since the reply has no
             // body then.
-            if (this._returnCode == 0)
+            if (this._returnCode == (uint)DataEnum.TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS)
             {
-                temp += "srk Pub " + this._srkPub.ToString() + Common.NEW_LINE +
+                output += "srk Pub " + this._srkPub.ToString() + Common.NEW_LINE +
                              "Trailer1 " + this._trailer1.ToString() + Common.NEW_LINE;
             }
 
-            return temp;
+            return output;
         }
 
         public TPM_KEY_GEN SrkPub
