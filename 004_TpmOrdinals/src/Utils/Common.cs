@@ -52,8 +52,7 @@ namespace TpmOrdinals.Utils
         {
             string s = string.Empty;
             string output = string.Empty;
-            //TPM_DEL_OWNER_BITS
-            if (delegateType == 0x00000001)
+            if (delegateType == TPM_CONSTANT.TPM_DEL_OWNER_BITS)
             {
                 foreach (TPM_OWNER_PERMISSION_SETTING._TPM_OWNER_PERMISSION_SETTING item in Enum.GetValues(typeof(TPM_OWNER_PERMISSION_SETTING._TPM_OWNER_PERMISSION_SETTING)))
                 {
@@ -71,7 +70,7 @@ namespace TpmOrdinals.Utils
                     }
                 }
             }
-            else if (delegateType == 0x00000002)    //TPM_DEL_KEY_BITS
+            else if (delegateType == TPM_CONSTANT.TPM_DEL_KEY_BITS)
             {
                 foreach (TPM_KEY_PERMISSION_SETTING._TPM_KEY_PERMISSION_SETTING item in Enum.GetValues(typeof(TPM_KEY_PERMISSION_SETTING._TPM_KEY_PERMISSION_SETTING)))
                 {
@@ -99,11 +98,11 @@ namespace TpmOrdinals.Utils
         {
             string output = string.Empty;
 
-            if (Value == 0x00000001)
+            if (Value == TPM_CONSTANT.TPM_DEL_OWNER_BITS)
             {
                 output = "TPM_DEL_OWNER_BITS";
             }
-            else if (Value == 0x00000002)
+            else if (Value == TPM_CONSTANT.TPM_DEL_KEY_BITS)
             {
                 output = "TPM_DEL_KEY_BITS";
             }
@@ -301,11 +300,11 @@ namespace TpmOrdinals.Utils
             // The high byte is kept in place and not shifted down. The ADIP scheme enum must
             // therefore use values of the form 0xNN00, so 0x0201 splits into scheme 0x0200 and
             // entity type 0x01.
-            UInt16 _hkhn_wellknown = (UInt16)(0xff00 & Value);
-            UInt16 _hkhn_ept = (UInt16)(0x00ff & Value);
+            UInt16 adipSchemeBits = (UInt16)(TPM_ENTITY_TYPE.TPM_ADIP_ENCRYPTION_MASK & Value);
+            UInt16 entityTypeBits = (UInt16)(TPM_ENTITY_TYPE.TPM_ENTITY_TYPE_MASK & Value);
 
-            TPM_ENTITY_TYPE._TPM_ENTITY_TYPE output = (TPM_ENTITY_TYPE._TPM_ENTITY_TYPE)_hkhn_ept;
-            TPM_ENTITY_TYPE._TPM_ADIP_ENCRYPTION_SCHEME schemeOut = (TPM_ENTITY_TYPE._TPM_ADIP_ENCRYPTION_SCHEME)_hkhn_wellknown;
+            TPM_ENTITY_TYPE._TPM_ENTITY_TYPE output = (TPM_ENTITY_TYPE._TPM_ENTITY_TYPE)entityTypeBits;
+            TPM_ENTITY_TYPE._TPM_ADIP_ENCRYPTION_SCHEME schemeOut = (TPM_ENTITY_TYPE._TPM_ADIP_ENCRYPTION_SCHEME)adipSchemeBits;
 
             string _hex = Value.ToString("X").PadLeft(4, '0');
             return (output + " with ADIP Encryption: " + schemeOut + " (0x" + _hex + ")");
