@@ -95,7 +95,7 @@ namespace TpmOrdinals.DataStructure
             }
             // MigrationAuthority is null while MigrationAuthoritySize is zero, so HexEncoding
             // receives null in the default state.
-            return " Tag: " + Common.StructureTagOutput((UInt16) Tag) + Common.NEW_LINE
+            return " Tag: " + Common.StructureTagOutput(Tag) + Common.NEW_LINE
                 + " Fill: " + Common.ValueOutput(Fill) + Common.NEW_LINE
                 + " PayloadType: " + Common.PayloadTypeOutput(PayloadType) + Common.NEW_LINE
                 + base.ToString()

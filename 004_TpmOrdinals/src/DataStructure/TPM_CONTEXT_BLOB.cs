@@ -20,7 +20,7 @@ namespace TpmOrdinals.DataStructure
     /// <summary>
     /// A fixed 16-byte field; the default constructor allocates exactly that size.
     /// </summary>
-    [Size(FixedSize = 16)] private byte[] _label;
+    [Size(FixedSize = DataEnum.TPM_CONSTANT.LABEL_SIZE)] private byte[] _label;
     private uint _contextCount;
     private TPM_DIGEST _integrityDigest;
     private uint _additionalSize;
@@ -39,7 +39,7 @@ namespace TpmOrdinals.DataStructure
       _tag = 0x0001;
       _resourceType = 0x00000001;
       _handle = 0x00000000;
-      _label = new byte[16];
+      _label = new byte[DataEnum.TPM_CONSTANT.LABEL_SIZE];
       _contextCount = 0x00000000;
       _integrityDigest = new TPM_DIGEST();
       _additionalSize = 0x00000000;

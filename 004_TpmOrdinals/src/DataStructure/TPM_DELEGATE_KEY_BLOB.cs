@@ -42,7 +42,7 @@ namespace TpmOrdinals.DataStructure
             _pubKeyDigest = new TPM_DIGEST();
             _additionalSize = 0;
             _sensitiveArea = new TPM_DELEGATE_SENSITIVE();
-            _sensitiveSize = (uint) (Pack.Size(_sensitiveArea));
+            _sensitiveSize = Pack.Size(_sensitiveArea);
         }
 
         /// <summary>

@@ -10,12 +10,12 @@ namespace TpmOrdinals.DataStructure
         /// The serializer expects exactly 20 bytes here; an array that is passed in is not checked
         /// for length.
         /// </summary>
-        [Size(FixedSize = 20)]
+        [Size(FixedSize = DataEnum.TPM_CONSTANT.DIGEST_SIZE)]
         private byte[] _digest;           // Sha1 is defined to be 20 bytes
 
         public TPM_DIGEST()
         {
-            this._digest = new byte[20];
+            this._digest = new byte[DataEnum.TPM_CONSTANT.DIGEST_SIZE];
         }
 
         public TPM_DIGEST(byte[] digest)

@@ -39,7 +39,7 @@ namespace TpmOrdinals.DataStructure
                 // Walks the array itself, not _loaded, so every element present is printed.
                 for (int i = 0; i < _handle.Length; i++)
                 {
-                    str += "Handle[" + i + "]: " + Common.ValueOutput((uint)_handle[i]) + Common.NEW_LINE;
+                    str += "Handle[" + i + "]: " + Common.ValueOutput(_handle[i]) + Common.NEW_LINE;
                 }
             }
             string st = string.Empty;

@@ -121,9 +121,9 @@ namespace TpmOrdinals.DataStructure
                 _algorithmID == (uint)TPM_ALGORITHM_ID._TPM_ALGORITHM_ID.TPM_ALG_MGF1 ||
                 _algorithmID == (uint)TPM_ALGORITHM_ID._TPM_ALGORITHM_ID.TPM_ALG_XOR)
             {
-                TPM_SYMMETRIC_KEY symmetriKey = new TPM_SYMMETRIC_KEY();
-                Pack.ToObject(_parms, symmetriKey);
-                parmsString = symmetriKey.ToString();
+                TPM_SYMMETRIC_KEY symmetricKey = new TPM_SYMMETRIC_KEY();
+                Pack.ToObject(_parms, symmetricKey);
+                parmsString = symmetricKey.ToString();
             }
 
             return "ALGORITHM ID:" + Common.AlgorithmIdOutput(_algorithmID) + Common.NEW_LINE +

@@ -15,12 +15,12 @@ namespace TpmOrdinals.DataStructure
 		/// <summary>
 		/// The nonce is always written as 20 bytes, whatever length the array holds.
 		/// </summary>
-		[Size(FixedSize=20)] private byte [] _nonce;
+		[Size(FixedSize=DataEnum.TPM_CONSTANT.NONCE_SIZE)] private byte [] _nonce;
 		
 		// construct
 		public TPM_NONCE()
 		{
-			_nonce = new byte[20];
+			_nonce = new byte[DataEnum.TPM_CONSTANT.NONCE_SIZE];
 		}
 		
 		/// <summary>

@@ -41,7 +41,7 @@ namespace TpmOrdinals.DataStructure
             {
                 // Byte i holds bits 8i to 8i+7, so PCR n is bit n % 8 of byte n / 8. For example,
                 // 0x00010003 gives 03 00 01, which selects PCRs 0, 1 and 16.
-                bytes[i] = (byte)((iselection >> (sbyte)(i * 8)) & 0xff);
+                bytes[i] = (byte)((iselection >> (i * 8)) & 0xff);
             }
 
             // mask of high bit if the third byte is not set (3 bytes)

@@ -116,7 +116,7 @@ namespace TpmOrdinals.DataStructure
                 {
                     // Registers 0-15 share one pattern: reset 0x00, extend mask 0x1F, reset mask
                     // 0x00. Registers 16-23 have reset 0x01, and each has its own pair of masks.
-                    _tpm_pcr_attributes = new TPM_PCR_ATTRIBUTES[24] { 
+                    _tpm_pcr_attributes = new TPM_PCR_ATTRIBUTES[TPM_CONSTANT.TPM_NUM_PCR] { 
                         //pcr0-pcr15
                         new TPM_PCR_ATTRIBUTES(0x00, 0x1F, 0x00) ,
                         new TPM_PCR_ATTRIBUTES(0x00, 0x1F, 0x00) ,

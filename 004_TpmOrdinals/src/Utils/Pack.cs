@@ -399,7 +399,7 @@ namespace TpmOrdinals.Utils
           {
 	  // Ten bytes are the minimum a header needs: a 2-byte tag, a 4-byte size and a 4-byte third
 	  // word. Shorter buffers would make the reads below throw.
-	  if (buf.Length < 10)
+	  if (buf.Length < DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)
 	  {
 	    return 1;
           }
@@ -426,7 +426,7 @@ namespace TpmOrdinals.Utils
           if ( ((obj.GetType().BaseType == typeof(TPM_ORD_RESP)) ||
                (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH1)) ||
                (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH2))
-              ) && ( (ordinal != 0x00000000) && (size != 10)) 
+              ) && ( (ordinal != 0x00000000) && (size != DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)) 
              )
           {
             return 1;
@@ -709,7 +709,7 @@ namespace TpmOrdinals.Utils
                 else
                 {
                     lenField = null;
-                    iSize = (int)arrSize[0].FixedSize;
+                    iSize = arrSize[0].FixedSize;
                 }
             }
             return iSize;
