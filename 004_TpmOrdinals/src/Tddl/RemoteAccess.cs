@@ -166,7 +166,7 @@ namespace TpmOrdinals.Tddl
                 Console.WriteLine("TDD Returncode from GetStatus = " + (TDDL_ERROR._TDDL_ERROR)iTddlReturnCode + "\n");
                 if (iTddlReturnCode == (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS)
                 {
-                    if (ReqStatusType == 0)
+                    if (ReqStatusType == (uint)TDDL_CONSTANT.STATUS_TYPE.TDDL_DRIVER_STATUS)
                     {
                         Console.WriteLine("Status returned = " + (TDDL_CONSTANT.DRIVER_STATUS)pStatus);
                     }

@@ -86,10 +86,9 @@ namespace TpmOrdinals.Tddl
             int error = Marshal.GetLastWin32Error();
             Win32Exception w32ex = new Win32Exception(error);
             string message = w32ex.Message;
-            string str3 = "Error while accessing TDDL driver. GetLastWin32Error returned " +
+            string exceptionMessage = "Error while accessing TDDL driver. GetLastWin32Error returned " +
             error + ", Message is \"" + message + "\".";
-            Exception ex = new Exception(str3);
-            throw ex;
+            throw new Exception(exceptionMessage);
         }
 
         /// <summary>
@@ -238,13 +237,13 @@ namespace TpmOrdinals.Tddl
         /// <summary>
         /// Gets the platform independent error code.
         /// </summary>
-        /// <param name="o">The o.</param>
+        /// <param name="driverCode">The code returned by the driver.</param>
         /// <returns></returns>
-        private uint GetPlatformIndependentErrorCode(uint o)
+        private uint GetPlatformIndependentErrorCode(uint driverCode)
         {
             // Keeps only the low 16 bits of the driver's code; for example, 0x12340005 becomes
             // 0x0005.
-            return o & 0xFFFF;
+            return driverCode & 0xFFFF;
         }
 
         /// <summary>
@@ -281,8 +280,7 @@ namespace TpmOrdinals.Tddl
         /// <returns></returns>
         public override uint Open()
         {
-            uint o = _tddl_Open();
-            return GetPlatformIndependentErrorCode(o);
+            return GetPlatformIndependentErrorCode(_tddl_Open());
         }
 
         /// <summary>
@@ -291,8 +289,7 @@ namespace TpmOrdinals.Tddl
         /// <returns></returns>
         public override uint Close()
         {
-            uint o = _tddl_Close();
-            return GetPlatformIndependentErrorCode(o);
+            return GetPlatformIndependentErrorCode(_tddl_Close());
         }
 
         /// <summary>
@@ -301,8 +298,7 @@ namespace TpmOrdinals.Tddl
         /// <returns></returns>
         public override uint Cancel()
         {
-            uint o = _tddl_Cancel();
-            return GetPlatformIndependentErrorCode(o);
+            return GetPlatformIndependentErrorCode(_tddl_Cancel());
         }
 
         /// <summary>
@@ -313,8 +309,7 @@ namespace TpmOrdinals.Tddl
         /// <returns></returns>
         public override uint GetStatus(uint ReqStatusType, out uint punStatus)
         {
-            uint o = _tddl_GetStatus(ReqStatusType, out punStatus);
-            return GetPlatformIndependentErrorCode(o);
+            return GetPlatformIndependentErrorCode(_tddl_GetStatus(ReqStatusType, out punStatus));
         }
 
         /// <summary>
@@ -328,8 +323,7 @@ namespace TpmOrdinals.Tddl
             // The native function takes a byte, so the bool is sent as 1 or 0. Precondition: the
             // driver exports SetPowerManagement, because the optional lookup may have left the
             // delegate null.
-            uint o = _tddl_SetPowerManagement(SendSaveStateCommand ? (byte)1 : (byte)0, ref pQuerySetNewTPMPowerState);
-            return GetPlatformIndependentErrorCode(o);
+            return GetPlatformIndependentErrorCode(_tddl_SetPowerManagement(SendSaveStateCommand ? (byte)1 : (byte)0, ref pQuerySetNewTPMPowerState));
         }
 
         /// <summary>
@@ -342,8 +336,7 @@ namespace TpmOrdinals.Tddl
         {
             // Precondition: the driver exports PowerManagementControl. IsVersion12 reports whether
             // it was found.
-            uint o = _tddl_PowerManagementControl(SetPowerManager, out pDriverManagesPowerStates);
-            return GetPlatformIndependentErrorCode(o);
+            return GetPlatformIndependentErrorCode(_tddl_PowerManagementControl(SetPowerManager, out pDriverManagesPowerStates));
         }
 
         /// <summary>
@@ -408,7 +401,7 @@ namespace TpmOrdinals.Tddl
         /// <returns></returns>
         protected unsafe override uint InternalTransmitData(byte[] pTransmitBuf, uint TransmitBufLen, byte[] received, ref uint receivedLen)
         {
-            uint o;
+            uint rc;
             // fixed pins both arrays so the GC cannot move them during the native call. A null or
             // empty array is pinned as a null pointer.
             fixed (byte* pInData = pTransmitBuf, pOutData = received)
@@ -416,12 +409,12 @@ namespace TpmOrdinals.Tddl
                 // On input, outLen is the capacity the driver may fill, taken from receivedLen, so
                 // receivedLen must not exceed received.Length.
                 uint outLen = receivedLen;
-                o = GetPlatformIndependentErrorCode(_tddl_TransmitData(pInData, TransmitBufLen, pOutData, &outLen));
+                rc = GetPlatformIndependentErrorCode(_tddl_TransmitData(pInData, TransmitBufLen, pOutData, &outLen));
                 // After the call, outLen holds the byte count the driver reports, and it is copied
                 // back to the caller.
                 receivedLen = outLen;
             }
-            return o;
+            return rc;
         }
 
         /// <summary>
@@ -434,8 +427,7 @@ namespace TpmOrdinals.Tddl
         public override uint SetCapability(uint CapArea, uint SubCap, byte[] pSetCapBuf)
         {
             // pSetCapBuf must not be null, because its Length is passed as the buffer size.
-            uint o = _tddl_SetCapability(CapArea, SubCap, pSetCapBuf, (uint)pSetCapBuf.Length);
-            return GetPlatformIndependentErrorCode(o);
+            return GetPlatformIndependentErrorCode(_tddl_SetCapability(CapArea, SubCap, pSetCapBuf, (uint)pSetCapBuf.Length));
         }
 
         /// <summary>
@@ -448,8 +440,7 @@ namespace TpmOrdinals.Tddl
         /// <returns></returns>
         public override uint GetCapability(uint CapArea, uint SubCap, byte[] pCapBuf, ref uint pCapBufLen)
         {
-            uint o = _tddl_GetCapability(CapArea, SubCap, pCapBuf, ref pCapBufLen);
-            return GetPlatformIndependentErrorCode(o);
+            return GetPlatformIndependentErrorCode(_tddl_GetCapability(CapArea, SubCap, pCapBuf, ref pCapBufLen));
         }
     }
 }

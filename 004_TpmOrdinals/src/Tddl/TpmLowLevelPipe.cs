@@ -47,11 +47,11 @@ namespace TpmOrdinals.Tddl
         {
             if (this._driver.Open())
             {
-                return (UInt32)0x00000000;
+                return (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS;
             }
             // Open and Cancel report every failure with this same nonzero code, so the cause is
             // not told apart.
-            return (UInt32)0x00001087;
+            return (uint)TDDL_ERROR._TDDL_ERROR.TDDL_E_IOERROR;
         }
 
         /// <summary>
@@ -71,9 +71,9 @@ namespace TpmOrdinals.Tddl
         {
             if (!this._driver.cancel())
             {
-                return (UInt32)0x00001087;
+                return (uint)TDDL_ERROR._TDDL_ERROR.TDDL_E_IOERROR;
             }
-            return (UInt32)0x00000000;
+            return (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS;
         }
 
         /// <summary>
@@ -126,13 +126,13 @@ namespace TpmOrdinals.Tddl
         {
             // The driver works on a copy that it may replace through ref. Its contents are then
             // copied back, and Array.Copy throws if the driver's array is longer than received.
-            byte[] b = (byte[]) received.Clone();
-            receivedLen = this._driver.sendOrd(pTransmitBuf, ref b);
-            Array.Copy(b, received, b.Length);
+            byte[] driverBuffer = (byte[]) received.Clone();
+            receivedLen = this._driver.sendOrd(pTransmitBuf, ref driverBuffer);
+            Array.Copy(driverBuffer, received, driverBuffer.Length);
 
             // The return code is always success, so driver failures show only as exceptions or in
             // the data.
-            return (UInt32)0x00000000;
+            return (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS;
         }
 
         /// <summary>

@@ -317,9 +317,9 @@ namespace TpmOrdinals.Tddl
 
             // Status type 0x0001 asks for device status and 0x0000 asks for driver status, as the
             // exception texts below label them.
-            UInt32 rc = GetStatus(0x0001, out Status);
+            UInt32 rc = GetStatus((uint)TDDL_CONSTANT.STATUS_TYPE.TDDL_DEVICE_STATUS, out Status);
 
-            if (rc != (uint)0x00000000)
+            if (rc != (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS)
             {
                 // Any nonzero rc is treated as a TDDL error. The enum cast is used only to name it
                 // in the message.
@@ -339,9 +339,9 @@ namespace TpmOrdinals.Tddl
         {
             UInt32 Status;
 
-            UInt32 rc = GetStatus((UInt32)0x0000, out Status);
+            UInt32 rc = GetStatus((uint)TDDL_CONSTANT.STATUS_TYPE.TDDL_DRIVER_STATUS, out Status);
 
-            if (rc != (uint)0x00000000)
+            if (rc != (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS)
             {
                 throw new Exception("GetStatus(TDDL_DRIVER_STATUS) returned " + (TDDL_ERROR._TDDL_ERROR)rc);
             }
@@ -420,7 +420,7 @@ namespace TpmOrdinals.Tddl
             UInt32 length = (UInt32)received.Length;
             UInt32 rc = TransmitData(command, (UInt32)command.Length, received, ref length);
 
-            if (rc != (uint)0x00000000)
+            if (rc != (uint)TDDL_ERROR._TDDL_ERROR.TDDL_SUCCESS)
             {
                 // By this point _previous has already been set to this command, so Current and
                 // Previous show the same bytes.
@@ -619,13 +619,13 @@ namespace TpmOrdinals.Tddl
             }
 
             /* Find and remove pipe */
-            TpmPipe tmp;
+            TpmPipe pipe;
             // The indexer throws KeyNotFoundException if no pipe is stored under this key.
-            tmp = _pipeStore[id];
+            pipe = _pipeStore[id];
             _pipeStore.Remove(id);
             // The entry is removed before Dispose, so it stays out of the store even if Dispose
             // throws.
-            tmp.Dispose();
+            pipe.Dispose();
         }
 
         #endregion
