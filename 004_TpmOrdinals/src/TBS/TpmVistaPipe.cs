@@ -81,10 +81,10 @@ namespace TpmOrdinals.TBS
                     return 0;
 
                 case TBS_ERROR._TBS_ERROR.TBS_E_BAD_PARAMETER:
-                    return 0x1003;
+                    return (uint)TDDL_ERROR._TDDL_ERROR.TDDL_E_BAD_PARAMETER;
 
                 case TBS_ERROR._TBS_ERROR.TBS_E_INTERNAL_ERROR:
-                    return 0x1002;
+                    return (uint)TDDL_ERROR._TDDL_ERROR.TDDL_E_FAIL;
 
                 default:
                     break;
@@ -105,8 +105,8 @@ namespace TpmOrdinals.TBS
                 message += "Last status code received : " + ((TBS_ERROR._TBS_ERROR) statusCode[0]);
             }
             int errorId = Marshal.GetLastWin32Error();
-            Win32Exception we = new Win32Exception(errorId);
-            string errorMessage = we.Message;
+            Win32Exception win32Exception = new Win32Exception(errorId);
+            string errorMessage = win32Exception.Message;
             string exceptionMessage = "Error while accessing TDDL driver. GetLastWin32Error returned " + errorId +
                                       ", Message is \"" + errorMessage + "\"." + message;
             return new Exception(exceptionMessage);
@@ -121,8 +121,8 @@ namespace TpmOrdinals.TBS
         {
             byte[] recv = new byte[MAX_MESSAGE_SIZE];
             UInt32 recvLength = MAX_MESSAGE_SIZE;
-            // Locality 0 with priority 200.
-            UInt32 status = Tbsip_Submit_Command(_phContext, 0, 200, command, (uint)command.Length, recv, ref recvLength);                       
+            // Locality 0 with normal priority.
+            UInt32 status = Tbsip_Submit_Command(_phContext, 0, (uint)TBS_COMMAND_PRIORITY._TBS_COMMAND_PRIORITY.TBS_COMMAND_PRIORITY_NORMAL, command, (uint)command.Length, recv, ref recvLength);                       
 
             if (status != 0)
             {
@@ -143,15 +143,12 @@ namespace TpmOrdinals.TBS
 
         private unsafe UInt32 ContextCreate(ref UIntPtr phContext)
         {
-            UInt32 status;
-
             TBS_CONTEXT_PARAMS contextParams = new TBS_CONTEXT_PARAMS();
             contextParams.Version = TBS_CONTEXT_VERSION_ONE;
             uint ver = TBS_CONTEXT_VERSION_ONE;
             // A pointer to a single uint holding the version is passed as the context parameters;
             // contextParams is filled in but never passed.
-            status = Tbsi_Context_Create(&ver, ref phContext);
-            return status;
+            return Tbsi_Context_Create(&ver, ref phContext);
         }
 
         public UInt32 ContextClose()
@@ -209,9 +206,9 @@ namespace TpmOrdinals.TBS
         {
             // Unlike SubmitCommand, this path passes the caller's buffer length, waits 200 ms, and
             // maps the TBS result with TBS2TSS instead of always throwing.
-            UInt32 rslt = Tbsip_Submit_Command(_phContext, 0, 200, pTransmitBuf, TransmitBufLen, received, ref receivedLen);
+            UInt32 tbsResult = Tbsip_Submit_Command(_phContext, 0, (uint)TBS_COMMAND_PRIORITY._TBS_COMMAND_PRIORITY.TBS_COMMAND_PRIORITY_NORMAL, pTransmitBuf, TransmitBufLen, received, ref receivedLen);
             Thread.Sleep(200);
-            return TBS2TSS(rslt);
+            return TBS2TSS(tbsResult);
         }
         public override UInt32 SetPowerManagement(Boolean SendSaveStateCommand, ref UInt32 pQuerySetNewTPMPowerState)
         {
