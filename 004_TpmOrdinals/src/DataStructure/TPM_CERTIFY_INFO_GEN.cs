@@ -87,7 +87,7 @@ namespace TpmOrdinals.DataStructure
 			_PCRInfoSize = 0x00000000;
 		}
 		/// <summary>
-		/// _PCRInfo is not printed, so equality below ignores its bytes.
+		/// _PCRInfo is not printed, so equality below compares its bytes separately.
 		/// </summary>
 		public override string ToString()
 		{
@@ -101,12 +101,21 @@ namespace TpmOrdinals.DataStructure
 				" PCRInfoSize: " + Common.ValueOutput(_PCRInfoSize) + Common.NEW_LINE;
 		}
 		/// <summary>
-		/// Two objects count as equal when their text output hashes match, which only compares the
-		/// printed fields and can match distinct values on a hash collision.
+		/// Two objects count as equal when they have the same type, the same text output and the
+		/// same _PCRInfo bytes.
 		/// </summary>
 		public override bool Equals(object other)
 		{
-			return other != null && this.GetHashCode() == other.GetHashCode();
+			TPM_CERTIFY_INFO_GEN o = other as TPM_CERTIFY_INFO_GEN;
+			return o != null && this.GetType() == o.GetType() && this.ToString() == o.ToString() && BytesEqual(_PCRInfo, o._PCRInfo);
+		}
+		private static bool BytesEqual(byte[] a, byte[] b)
+		{
+			if (a == null || b == null) return a == b;
+			if (a.Length != b.Length) return false;
+			for (int i = 0; i < a.Length; i++)
+				if (a[i] != b[i]) return false;
+			return true;
 		}
 		/// <summary>
 		/// Derived from the text output, so it changes whenever any printed field changes.

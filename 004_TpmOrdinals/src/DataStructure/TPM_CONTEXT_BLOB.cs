@@ -86,9 +86,9 @@ namespace TpmOrdinals.DataStructure
     /// <remarks>Uses a string comparison to determine equality</remarks>
     public override bool Equals(object other)
     {
-      // Equality compares the hash codes of the printed text, so any field that ToString prints
-      // identically counts as the same.
-      return other != null && GetHashCode() == other.GetHashCode();
+      // Equality compares the printed text, so any field that ToString prints identically counts
+      // as the same.
+      return other != null && GetType() == other.GetType() && ToString() == other.ToString();
     }
 
     /// <summary>Gets hash code</summary>

@@ -52,12 +52,12 @@ namespace TpmOrdinals.DataStructure
         }
 
         /// <summary>
-        /// Equality compares hash codes of the printed form, so two values are equal when their
-        /// ToString output matches; distinct objects whose text hashes collide also compare equal.
+        /// Equality compares the type and the printed form, so two values are equal when their
+        /// ToString output matches.
         /// </summary>
         public override bool Equals(object other)
         {
-            return other != null && GetHashCode() == other.GetHashCode();
+            return other != null && GetType() == other.GetType() && ToString() == other.ToString();
         }
 
         public override int GetHashCode()

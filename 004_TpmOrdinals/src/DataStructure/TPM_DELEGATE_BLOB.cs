@@ -39,12 +39,11 @@ namespace TpmOrdinals.DataStructure
 		
 		#region overide
 		/// <summary>
-		/// Equality works through the hash code and so through ToString; two blobs that print alike
-		/// are treated as equal.
+		/// Equality works through ToString; two blobs that print alike are treated as equal.
 		/// </summary>
 		public override bool Equals(object other)
 		{
-			return other != null && GetHashCode() == other.GetHashCode();
+			return other != null && GetType() == other.GetType() && ToString() == other.ToString();
 		}
 
 		public override int GetHashCode()

@@ -131,7 +131,7 @@ namespace TpmOrdinals.DataStructure
         /// </summary>
         public override bool Equals(Object other)
         {
-            return other != null && GetHashCode() == other.GetHashCode();
+            return other != null && GetType() == other.GetType() && ToString() == other.ToString();
         }
 
         public override int GetHashCode()

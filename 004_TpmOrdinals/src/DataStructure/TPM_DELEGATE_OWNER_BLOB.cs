@@ -102,7 +102,7 @@ namespace TpmOrdinals.DataStructure
         /// </summary>
         public override bool Equals(object other)
         {
-            return (other != null && this.GetHashCode() == other.GetHashCode());
+            return other != null && this.GetType() == other.GetType() && this.ToString() == other.ToString();
         }
 
         public override int GetHashCode()

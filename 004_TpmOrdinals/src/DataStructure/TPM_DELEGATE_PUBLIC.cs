@@ -91,12 +91,11 @@ namespace TpmOrdinals.DataStructure
         }
 
         /// <summary>
-        /// Two objects count as equal when the hash codes of their text forms match. A different
-        /// type that happens to produce the same hash therefore also compares equal.
+        /// Two objects count as equal when they have the same type and the same text form.
         /// </summary>
         public override bool Equals(Object other)
         {
-            return other != null && GetHashCode() == other.GetHashCode();
+            return other != null && GetType() == other.GetType() && ToString() == other.ToString();
         }
 
         public override int GetHashCode()

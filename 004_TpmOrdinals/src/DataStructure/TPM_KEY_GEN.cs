@@ -176,9 +176,7 @@ namespace TpmOrdinals.DataStructure
         //equality based on the textual representation
         public override bool Equals(object other)
         {
-            // Two keys count as equal when their ToString hashes match, so objects of different
-            // types, or a hash collision, can also compare equal.
-            return other != null && GetHashCode() == other.GetHashCode();
+            return other != null && GetType() == other.GetType() && ToString() == other.ToString();
         }
 
         public override int GetHashCode()

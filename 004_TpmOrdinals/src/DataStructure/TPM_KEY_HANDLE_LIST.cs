@@ -59,7 +59,7 @@ namespace TpmOrdinals.DataStructure
 
         public override bool Equals(object other)
         {
-            return this.GetHashCode() == other.GetHashCode();
+            return other != null && this.GetType() == other.GetType() && this.ToString() == other.ToString();
         }
 
         public override int GetHashCode()

@@ -134,12 +134,12 @@ namespace TpmOrdinals.DataStructure
         }
 
         /// <summary>
-        /// Equality compares the hash of the rendered text, so two objects whose text matches are
-        /// treated as equal.
+        /// Equality compares the type and the rendered text, so two objects of the same type whose
+        /// text matches are treated as equal.
         /// </summary>
         public override bool Equals(Object other)
         {
-            return other != null && GetHashCode() == other.GetHashCode();
+            return other != null && GetType() == other.GetType() && ToString() == other.ToString();
         }
 
         public override int GetHashCode()

@@ -281,13 +281,12 @@ namespace TpmOrdinals.DataStructure
         }
 
         /// <summary>
-        /// Equality is judged by matching hash codes of the ToString text. Two entries that print
-        /// the same are equal, and so can two different texts whose hashes collide. Any non-null
-        /// object, even of another type, is compared the same way.
+        /// Equality is judged by the type and the ToString text. Two entries of the same type that
+        /// print the same are equal.
         /// </summary>
         public override bool Equals(object other)
         {
-            return other != null && this.GetHashCode() == other.GetHashCode();
+            return other != null && this.GetType() == other.GetType() && this.ToString() == other.ToString();
         }
 
         /// <summary>
