@@ -116,12 +116,12 @@ namespace TpmOrdinals.DataStructure
             // line.
             return base.ToString() +
                 "Tag: " + TpmOrdinals.Utils.Common.StructureTagOutput(_tag) + Utils.Common.NEW_LINE +
-                "Pub: " + _pub.ToString() + Utils.Common.NEW_LINE +
-                "IntegrityDigest: " + _integrityDigest.ToString() + Utils.Common.NEW_LINE +
+                "Pub: " + _pub + Utils.Common.NEW_LINE +
+                "IntegrityDigest: " + _integrityDigest + Utils.Common.NEW_LINE +
                 "AdditionalSize: " + Utils.Common.ValueOutput(_additionalSize) + Utils.Common.NEW_LINE +
                 "AdditionalArea: " + HexEncoding.ToString(_additionalArea) + Utils.Common.NEW_LINE +
                 "SensitiveSize: " + Utils.Common.ValueOutput(_sensitiveSize) + Utils.Common.NEW_LINE +
-                "SensitiveArea: " + _sensitiveArea.ToString() + Utils.Common.NEW_LINE;
+                "SensitiveArea: " + _sensitiveArea + Utils.Common.NEW_LINE;
         }
 
 
