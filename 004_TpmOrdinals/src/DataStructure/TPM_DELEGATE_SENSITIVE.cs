@@ -62,7 +62,7 @@ namespace TpmOrdinals.DataStructure
         public override String ToString()
         {
             return "Tag: " + Common.StructureTagOutput(this._tag)+ Common.NEW_LINE +
-                "AuthValue: " + this._authValue.ToString() + Common.NEW_LINE;
+                "AuthValue: " + this._authValue + Common.NEW_LINE;
         }
 
         #region getter_setter
