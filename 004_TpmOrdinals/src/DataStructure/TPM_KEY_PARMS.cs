@@ -182,8 +182,8 @@ namespace TpmOrdinals.DataStructure
 
         /// <summary>
         /// Parses a fresh object each time it is read, so changes to the returned object are not
-        /// written back until it is assigned again. Assigning it updates _parms but not _parmSize,
-        /// which has to be set separately. For non-RSA algorithms the getter returns null and the
+        /// written back until it is assigned again. Assigning it updates _parms and, for RSA,
+        /// _parmSize to match. For non-RSA algorithms the getter returns null and the
         /// setter clears _parms.
         /// </summary>
         public TPM_RSA_KEY_PARMS RsaKeyParms
@@ -205,6 +205,7 @@ namespace TpmOrdinals.DataStructure
                 if (_algorithmID == (uint)TPM_ALGORITHM_ID._TPM_ALGORITHM_ID.TPM_ALG_RSA)
                 {
                     _parms = Pack.ToBuffer(value);
+                    _parmSize = (uint)_parms.Length;
                 }
                 else
                 {
