@@ -187,6 +187,8 @@ namespace Security.Tests
         {
             string port = FreePort();
             Exception e = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, port));
+            // Nothing is kept from the failed attempt, so a second one fails the same way.
+            Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, port));
             Exception missing = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, @"\NoSuchTddl.dll", 0));
             // The half-built pipes are finalized without ending the process.
             GC.Collect();

@@ -81,11 +81,12 @@ namespace TpmOrdinals.Tddl
 
             if (!_remoteObjectStore.ContainsKey(key))
             {
-                _remoteObjectStore[key] = (RemoteAccess)Activator.GetObject(typeof(RemoteAccess),
+                RemoteAccess remoteObject = (RemoteAccess)Activator.GetObject(typeof(RemoteAccess),
                                                       "tcp://" + ipAddr +":"+serverPort+ "/RemoteActivation");
-                _remoteObjectStore[key].InitPipe(localDLLPath);
+                remoteObject.InitPipe(localDLLPath);
                 if (openTDDConnection)
-                    _remoteObjectStore[key].Tddli_Open();
+                    remoteObject.Tddli_Open();
+                _remoteObjectStore[key] = remoteObject;
             }
             return _remoteObjectStore[key];
         }
@@ -366,10 +367,10 @@ namespace TpmOrdinals.Tddl
 
             //start the process
             process.Start();
-            //wait until process exit
-            process.WaitForExit();
             //store the stdout in a string
             string result = process.StandardOutput.ReadToEnd();
+            //wait until process exit
+            process.WaitForExit();
 
             //look for string
             if (result.Contains("RESULT: The data is identical."))
