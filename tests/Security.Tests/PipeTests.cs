@@ -190,11 +190,14 @@ namespace Security.Tests
             // Nothing is kept from the failed attempt, so a second one fails the same way.
             Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, port));
             Exception missing = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, @"\NoSuchTddl.dll", 0));
+            string notADriver = typeof(PipeTests).Assembly.Location;
+            Exception unloadable = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, notADriver, 0));
             // The half-built pipes are finalized without ending the process.
             GC.Collect();
             GC.WaitForPendingFinalizers();
             Assert.Equal("Failed to create reference to remote object at " + Host + ":" + port + " (check if ip & port are correct)", e.Message);
             Assert.Equal(@"\NoSuchTddl.dll file not found", missing.Message);
+            Assert.Equal("Cannot open DLL " + notADriver, unloadable.Message);
         }
     }
 }

@@ -197,6 +197,7 @@ namespace TpmOrdinals.Tddl
             {
                 NativeMethods.FreeLibrary(_dll);
             }
+            GC.SuppressFinalize(this);
         }
     }
 

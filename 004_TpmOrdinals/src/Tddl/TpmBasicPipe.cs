@@ -146,14 +146,18 @@ namespace TpmOrdinals.Tddl
         public override void Dispose()
         {
             Dispose(true);
+            GC.SuppressFinalize(this);
         }
 
         public void Dispose(bool disposing)
         {
-            // Close is called on every path. FreeLibrary runs only when disposing is false, which
-            // is the finalizer's call.
-            Close();
-            if(!disposing)
+            // Close is called when the driver's Close export was loaded. FreeLibrary runs on every
+            // path once the library was loaded.
+            if (_tddl_Close != null)
+            {
+                Close();
+            }
+            if (_dll != IntPtr.Zero)
             {
                 NativeMethods.FreeLibrary(_dll);
             }
