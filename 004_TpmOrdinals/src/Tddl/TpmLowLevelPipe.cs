@@ -172,6 +172,7 @@ namespace TpmOrdinals.Tddl
         /// </summary>
         public override void Dispose()
         {
+            this._driver.Dispose();
         }
         #endregion
     }
