@@ -97,6 +97,11 @@ namespace Security.Tests
             AssertRandom(pipe.TransmitData(GetRandom()));
             // The driver's cancel is reached; swtpm refuses it, which the pipe reports as 0x1087.
             Assert.Equal(0x1087u, pipe.Cancel());
+            // Disposing closes the connection and forgets the pipe; a new one that was never opened
+            // is disposed too.
+            TpmPipe.DisposePipe(TpmPipe._PIPETYPE.DRIVERTDDL, null, 0, null, null);
+            Assert.NotSame(pipe, TpmPipe.GetDirectPipe(DriverDirect.DRIVER_INTERFACE.TDDL, new string[] { null, null }));
+            TpmPipe.DisposePipe(TpmPipe._PIPETYPE.DRIVERTDDL, null, 0, null, null);
         }
 
         [Fact]

@@ -607,9 +607,9 @@ namespace TpmOrdinals.Tddl
 
             /* Calculate the key */
             string id;
-            // Unlike GetPipe, only REMOTE uses the channel for the key here. Other types always
-            // use dllPath.
-            if (_PIPETYPE.REMOTE == pipeType)
+            // As in GetPipe, any call that passes a channel is keyed by its first two entries.
+            // Otherwise the key is dllPath.
+            if (null != netChannel && 0 < netChannel.Length)
             {
                 id = netChannel[0] + netChannel[1];
             }
