@@ -36,6 +36,11 @@ namespace Security.Tests
             // A request sent with the no-auth tag leaves its trailer out.
             req.Tag = (ushort)TpmOrdinals.DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_COMMAND;
             Assert.Equal(10, Pack.ToBuffer(req, true).Length);
+
+            // A refused no-auth answer leaves the next authorised request's trailer in place.
+            Assert.Equal(1u, Pack.ToObject(new byte[] { 0x00, 0xC4, 0, 0, 0, 11, 0, 0, 0, 0, 0 }, new TPM_OwnerClearResp()));
+            req.Tag = (ushort)TpmOrdinals.DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND;
+            Assert.Equal(expected, Pack.ToBuffer(req, true));
         }
 
         [Fact]

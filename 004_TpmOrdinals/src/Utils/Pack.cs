@@ -118,12 +118,18 @@ namespace TpmOrdinals.Utils
 	        ((TPM_ORD_REQ_AUTH2)obj).Trailer2.Present = false;
               }
 
-              // This only clears the static removal flags. The Present flags set false above are
-              // left as they are.
+              // This clears the static removal flags and marks the trailers present again.
               if ( DontRemoveTrailer )
               {
                 removeTrailer1 = false;
                 removeTrailer2 = false;
+                if ( obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH1) )
+                  ((TPM_ORD_REQ_AUTH1)obj).Trailer1.Present = true;
+                if ( obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2) )
+                {
+                  ((TPM_ORD_REQ_AUTH2)obj).Trailer1.Present = true;
+                  ((TPM_ORD_REQ_AUTH2)obj).Trailer2.Present = true;
+                }
               }
 
 	      // Size must run after the trailer flags are settled, because it skips removed trailers.
@@ -474,6 +480,8 @@ namespace TpmOrdinals.Utils
             // disagree.
             if ( (ordinal == 0x00000000) && (buffSize != buf.Length) )
             {
+              removeTrailer1 = false;
+              removeTrailer2 = false;
               return 1;
             }
           }
@@ -481,12 +489,14 @@ namespace TpmOrdinals.Utils
           if (buffer.BaseStream.Position != buffer.BaseStream.Length)
           {
             buffer.Close();
+            removeTrailer1 = false;
+            removeTrailer2 = false;
             return 1;
           }
 	
           buffer.Close();
-          // The flags are cleared only on the success path. Every early return above leaves any
-          // flags set by this call in place for the next conversion.
+          // The flags are cleared here and on the failure returns after parsing, so flags set by
+          // this call do not carry over to the next conversion.
           removeTrailer1 = false;
           removeTrailer2 = false;
           return 0;
