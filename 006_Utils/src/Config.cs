@@ -108,7 +108,7 @@ namespace Utils
                                         object[] methodParams = new Object[2];
                                         methodParams[0] = fileName;
                                         methodParams[1] = workingFolder;
-                                        _instance = constructor.Invoke(
+                                        Config config = constructor.Invoke(
                                             BindingFlags.CreateInstance,
                                             null,
                                             constructParams, null) as Config;
@@ -118,10 +118,15 @@ namespace Utils
                                         _instance = type.InvokeMember("LoadConfiguration",
                                             BindingFlags.Instance | BindingFlags.InvokeMethod | BindingFlags.Public,
                                             null,
-                                            _instance,
+                                            config,
                                             methodParams) as Config;
                                         break;
                                     }
+                                }
+                                if (_instance == null)
+                                {
+                                    throw new PtException("No valid Configuration loaded from '" +
+                                        configTypes[i] + "'.");
                                 }
                             }
                             catch (Exception)
