@@ -123,10 +123,9 @@ namespace Utils
         /// machine is not defined or the machine cannot be contacted.</returns>
         public List<Scope> GetScopes(string serverName)
         {
-            // Dictionary indexing throws KeyNotFoundException for an unknown name, so this null
-            // check only catches a name mapped to null and the null return is not reached for
-            // missing servers. The same holds for every method below.
-            if (_servers[serverName] != null)
+            // An unknown name or a name mapped to null reaches the null return.
+            // The same holds for every method below.
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].GetScopes();
             }
@@ -144,7 +143,7 @@ namespace Utils
         /// on error or if no scopes exist</returns>
         public List<Client> GetClients(string serverName, Scope scope)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].GetClients(scope);
             }
@@ -160,7 +159,7 @@ namespace Utils
         /// <param name="newScope">The new scope to add</param>
         public bool AddScope(string serverName, Scope newScope)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].AddScope(newScope);
             }
@@ -178,7 +177,7 @@ namespace Utils
         /// <returns>True if del successful, false if error or scope not found</returns>
         public bool DelScope(string serverName, Scope delScope)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].DelScope(delScope);
             }
@@ -197,7 +196,7 @@ namespace Utils
         /// <returns>True if addition successful, false otherwhise</returns>
         public bool ExcludeRangeAdd(string serverName, Scope scope, Scope.Range newRange)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].ExcludeRangeAdd(scope, newRange);
             }
@@ -216,7 +215,7 @@ namespace Utils
         /// <returns>True if del successful, false otherwhise</returns>
         public bool ExcludeRangeDel(string serverName, Scope scope, Scope.Range delRange)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].ExcludeRangeDel(scope, delRange);
             }
@@ -235,7 +234,7 @@ namespace Utils
         /// <returns>The list of excluded ip ranges</returns>
         public List<Scope.Range> GetExcludeRange(string serverName, Scope scope)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].GetExcludeRange(scope);
             }
@@ -253,7 +252,7 @@ namespace Utils
         /// <returns>The range ip addresses in the specified scope</returns>
         public Scope.Range GetIPRange(string serverName, Scope scope)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].GetIPRange(scope);
             }
@@ -272,7 +271,7 @@ namespace Utils
         /// <returns>Scope state, 'EMPTY' if no such state found</returns>
         public Scope.States GetState(string serverName, Scope scope)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].GetState(scope);
             }
@@ -293,7 +292,7 @@ namespace Utils
         /// <returns>True if setting was successful, false otherwhise</returns>
         public bool SetState(string serverName, Scope scope, Scope.States state)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].SetState(scope, state);
             }
@@ -310,7 +309,7 @@ namespace Utils
         /// <param name="leaseToDel">The IPAddress of the lease to del (usually of a DHCP client)</param>
         public bool DelLease(string serverName, Scope scope, string leaseToDel)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].DelLease(scope, leaseToDel);
             }
@@ -329,7 +328,7 @@ namespace Utils
         /// <returns>True if the operation was successful, false otherwhise</returns>
         public bool SetScopeOption(string serverName, Scope scope, Scope.Option option)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].SetScopeOption(scope, option);
             }
@@ -348,7 +347,7 @@ namespace Utils
         /// or an error has occurred</returns>
         public List<Scope.Option> GetScopeOptions(string serverName, Scope scope)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].GetScopeOptions(scope);
             }
@@ -367,7 +366,7 @@ namespace Utils
         /// <returns>True if update of excluded range list was successful, false otherwise</returns>
         public bool UpdateExcludeRange(string serverName, Scope scope)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 // Runs delete, add and bad-lease cleanup on the server, and returns false if any
                 // step failed.
@@ -385,7 +384,7 @@ namespace Utils
         /// <param name="clientName">Name of the client for which to return the scope</param>
         public Scope GetClientDHCPScope(string serverName, string clientName)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].GetClientDHCPScope(clientName);
             }
@@ -403,7 +402,7 @@ namespace Utils
         /// <returns>The Client object if found, null otherwise</returns>
         public Client GetDHCPClientByName(string serverName, string clientName)
         {
-            if (_servers[serverName] != null)
+            if (_servers.ContainsKey(serverName) && _servers[serverName] != null)
             {
                 return _servers[serverName].GetDHCPClientByName(clientName);
             }

@@ -94,6 +94,7 @@ namespace Security.Tests
             Assert.Equal("10.1.5.0", Dhcp.GetClientDHCPScope(Host, "pc 10.1.5.7").Address);
             Assert.Equal("10.1.5.7", Dhcp.GetDHCPClientByName(Host, "pc 10.1.5.7").Address);
             Assert.Null(Dhcp.GetClientDHCPScope(Host, "nobody"));
+            Assert.Null(Dhcp.GetScopes("unknown"));
         }
 
         // DNS
