@@ -78,8 +78,8 @@ namespace Utils
         /// otherwise false</returns>
         public bool GetDriverMode(string MACAddress)
         {
-            // The result is true whenever an IP-enabled adapter with this MAC exists. DHCPEnabled
-            // is not read here.
+            // The result is true only when an IP-enabled adapter with this MAC exists and has
+            // DHCPEnabled set.
             bool DHCPDriverMode = false;
             string localMAC = null;
 
@@ -96,7 +96,7 @@ namespace Utils
                 localMAC = (string)managementObject["MACAddress"];
                 if (localMAC.Equals(MACAddress))
                 {
-                    DHCPDriverMode = true;
+                    DHCPDriverMode = (bool)managementObject["DHCPEnabled"];
                     break;
                 }
             }

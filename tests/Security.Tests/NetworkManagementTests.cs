@@ -140,10 +140,12 @@ namespace Security.Tests
             Client config = Lan.GetLocalIPConfigByMAC(Host, Mac);
             Assert.Equal(("10.3.0.5", "255.255.0.0", false), (config.Address, config.SubnetMask, config.IPMode));
             Assert.Equal(1u, Lan.GetLocalIPMode(Host, "10.3.0.5"));
+            Assert.False(Lan.GetLocalDriverMode(Host, Mac));
             Assert.True(Lan.SetLocalDHCP(Host, Mac));
             config = Lan.GetLocalIPConfigByMAC(Host, Mac);
             Assert.Equal((OwnAddress, true), (config.Address, config.IPMode));
             Assert.Equal(2u, Lan.GetLocalIPMode(Host, OwnAddress));
+            Assert.True(Lan.GetLocalDriverMode(Host, Mac));
         }
 
         [Fact]
