@@ -97,6 +97,11 @@ namespace Security.Tests
             AssertRandom(pipe.TransmitData(GetRandom()));
             // The driver's cancel is reached; swtpm refuses it, which the pipe reports as 0x1087.
             Assert.Equal(0x1087u, pipe.Cancel());
+            // Disposing closes the connection and forgets the pipe; a new one that was never opened
+            // is disposed too.
+            TpmPipe.DisposePipe(TpmPipe._PIPETYPE.DRIVERTDDL, null, 0, null, null);
+            Assert.NotSame(pipe, TpmPipe.GetDirectPipe(DriverDirect.DRIVER_INTERFACE.TDDL, new string[] { null, null }));
+            TpmPipe.DisposePipe(TpmPipe._PIPETYPE.DRIVERTDDL, null, 0, null, null);
         }
 
         [Fact]
@@ -187,12 +192,17 @@ namespace Security.Tests
         {
             string port = FreePort();
             Exception e = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, port));
+            // Nothing is kept from the failed attempt, so a second one fails the same way.
+            Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.REMOTE, Tddl, 1, Host, port));
             Exception missing = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, @"\NoSuchTddl.dll", 0));
+            string notADriver = typeof(PipeTests).Assembly.Location;
+            Exception unloadable = Assert.Throws<Exception>(() => TpmPipe.GetPipe(TpmPipe._PIPETYPE.BASIC, notADriver, 0));
             // The half-built pipes are finalized without ending the process.
             GC.Collect();
             GC.WaitForPendingFinalizers();
             Assert.Equal("Failed to create reference to remote object at " + Host + ":" + port + " (check if ip & port are correct)", e.Message);
             Assert.Equal(@"\NoSuchTddl.dll file not found", missing.Message);
+            Assert.Equal("Cannot open DLL " + notADriver, unloadable.Message);
         }
     }
 }

@@ -134,12 +134,12 @@ namespace TpmOrdinals.DataStructure
         }
 
         /// <summary>
-        /// Equality compares the hash of the rendered text, so two objects whose text matches are
-        /// treated as equal.
+        /// Equality compares the type and the rendered text, so two objects of the same type whose
+        /// text matches are treated as equal.
         /// </summary>
         public override bool Equals(Object other)
         {
-            return other != null && GetHashCode() == other.GetHashCode();
+            return other != null && GetType() == other.GetType() && ToString() == other.ToString();
         }
 
         public override int GetHashCode()
@@ -182,8 +182,8 @@ namespace TpmOrdinals.DataStructure
 
         /// <summary>
         /// Parses a fresh object each time it is read, so changes to the returned object are not
-        /// written back until it is assigned again. Assigning it updates _parms but not _parmSize,
-        /// which has to be set separately. For non-RSA algorithms the getter returns null and the
+        /// written back until it is assigned again. Assigning it updates _parms and, for RSA,
+        /// _parmSize to match. For non-RSA algorithms the getter returns null and the
         /// setter clears _parms.
         /// </summary>
         public TPM_RSA_KEY_PARMS RsaKeyParms
@@ -205,6 +205,7 @@ namespace TpmOrdinals.DataStructure
                 if (_algorithmID == (uint)TPM_ALGORITHM_ID._TPM_ALGORITHM_ID.TPM_ALG_RSA)
                 {
                     _parms = Pack.ToBuffer(value);
+                    _parmSize = (uint)_parms.Length;
                 }
                 else
                 {
