@@ -23,7 +23,7 @@ namespace TpmOrdinals.Utils
         public static string FamilyFlagsOutput(UInt32 flags)
         {
             string str = string.Empty;
-            if((flags & 1) != 0)
+            if((flags & TPM_CONSTANT.TPM_FAMFLAG_ENABLED_BIT) != 0)
             {
                 str += "Enabled + ";
             }
@@ -32,7 +32,7 @@ namespace TpmOrdinals.Utils
                 str += "Disabled + ";
             }
 
-            if ((flags & 2) != 0)
+            if ((flags & TPM_CONSTANT.TPM_DELEGATE_ADMIN_LOCK_BIT) != 0)
             {
                 str += "Locked";
             }
