@@ -96,21 +96,21 @@ namespace TpmOrdinals.Utils
                (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2))    )
           {
 	      // if the object tag is 0xC1 do not include Trailer1
-              if ( (((TPM_ORD)obj).Tag == 0xC1) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH1)) )
+              if ( (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH1)) )
               {
                 RemoveTrailer1 = true;
 	        ((TPM_ORD_REQ_AUTH1)obj).Trailer1.Present = false;
               }
 	      
 	      // if the object tag is 0xc2 do not include Trailer2
-              if ( (((TPM_ORD)obj).Tag == 0xC2) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2)) )
+              if ( (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2)) )
               {
                 RemoveTrailer2 = true;
 	        ((TPM_ORD_REQ_AUTH2)obj).Trailer2.Present = false;
               }
 	      
 	      // if the object tag is 0xc1 do not include trailer1 or trailer2
-              if ( (((TPM_ORD)obj).Tag == 0xC1) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2)) )
+              if ( (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2)) )
               {
                 RemoveTrailer1 = true;
                 RemoveTrailer2 = true;
@@ -432,28 +432,28 @@ namespace TpmOrdinals.Utils
           if ( ((obj.GetType().BaseType == typeof(TPM_ORD_RESP)) ||
                (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH1)) ||
                (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH2))
-              ) && ( (ordinal != 0x00000000) && (size != DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)) 
+              ) && ( (ordinal != (uint)DataEnum.TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS) && (size != DataEnum.TPM_CONSTANT.TPM_HEADER_SIZE)) 
              )
           {
             return 1;
           }
 
           // if the object tag is 0xC4 do not include Trailer1
-          if ( (tag == 0xC4) && (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH1)) )
+          if ( (tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RSP_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH1)) )
           {
             RemoveTrailer1 = true;
 	    ((TPM_ORD_RESP_AUTH1)obj).Trailer1.Present = false;
           }
 
           // if the object tag is 0xc5 do not include Trailer2
-          if ( (tag == 0xC5) && (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH2)) )
+          if ( (tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RSP_AUTH1_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH2)) )
           {
             RemoveTrailer2 = true;
 	    ((TPM_ORD_RESP_AUTH2)obj).Trailer2.Present = false;
           }
 
           // if the object tag is 0xc4 do not include trailer1 or trailer2
-          if ( (tag == 0xC4) && (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH2)) )
+          if ( (tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RSP_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_RESP_AUTH2)) )
           {
             RemoveTrailer1 = true;
             RemoveTrailer2 = true;
@@ -478,7 +478,7 @@ namespace TpmOrdinals.Utils
             // For a successful response, the size computed from the filled object must equal the
             // buffer length. This catches buffers where the field layout and the received length
             // disagree.
-            if ( (ordinal == 0x00000000) && (buffSize != buf.Length) )
+            if ( (ordinal == (uint)DataEnum.TPM_RETURN_CODE._TPM_RETURN_CODE.TPM_SUCCESS) && (buffSize != buf.Length) )
             {
               removeTrailer1 = false;
               removeTrailer2 = false;
