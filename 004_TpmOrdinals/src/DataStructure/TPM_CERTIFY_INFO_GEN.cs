@@ -1,6 +1,7 @@
 using TpmOrdinals.DataType;
 using TpmOrdinals.Utils;
 using System;
+using System.Linq;
 using System.Runtime.InteropServices;
 
 namespace TpmOrdinals.DataStructure
@@ -107,15 +108,8 @@ namespace TpmOrdinals.DataStructure
 		public override bool Equals(object other)
 		{
 			TPM_CERTIFY_INFO_GEN o = other as TPM_CERTIFY_INFO_GEN;
-			return o != null && this.GetType() == o.GetType() && this.ToString() == o.ToString() && BytesEqual(_PCRInfo, o._PCRInfo);
-		}
-		private static bool BytesEqual(byte[] a, byte[] b)
-		{
-			if (a == null || b == null) return a == b;
-			if (a.Length != b.Length) return false;
-			for (int i = 0; i < a.Length; i++)
-				if (a[i] != b[i]) return false;
-			return true;
+			return o != null && this.GetType() == o.GetType() && this.ToString() == o.ToString() &&
+				(_PCRInfo == null || o._PCRInfo == null ? _PCRInfo == o._PCRInfo : _PCRInfo.SequenceEqual(o._PCRInfo));
 		}
 		/// <summary>
 		/// Derived from the text output, so it changes whenever any printed field changes.
