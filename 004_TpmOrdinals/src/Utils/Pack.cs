@@ -96,21 +96,21 @@ namespace TpmOrdinals.Utils
                (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2))    )
           {
 	      // if the object tag is 0xC1 do not include Trailer1
-              if ( (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH1)) )
+              if ( !DontRemoveTrailer && (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH1)) )
               {
                 RemoveTrailer1 = true;
 	        ((TPM_ORD_REQ_AUTH1)obj).Trailer1.Present = false;
               }
 	      
 	      // if the object tag is 0xc2 do not include Trailer2
-              if ( (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2)) )
+              if ( !DontRemoveTrailer && (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_AUTH1_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2)) )
               {
                 RemoveTrailer2 = true;
 	        ((TPM_ORD_REQ_AUTH2)obj).Trailer2.Present = false;
               }
 	      
 	      // if the object tag is 0xc1 do not include trailer1 or trailer2
-              if ( (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2)) )
+              if ( !DontRemoveTrailer && (((TPM_ORD)obj).Tag == (ushort)DataEnum.TPM_TAG._TPM_TAG.TPM_TAG_RQU_COMMAND) && (obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2)) )
               {
                 RemoveTrailer1 = true;
                 RemoveTrailer2 = true;
@@ -118,18 +118,12 @@ namespace TpmOrdinals.Utils
 	        ((TPM_ORD_REQ_AUTH2)obj).Trailer2.Present = false;
               }
 
-              // This clears the static removal flags and marks the trailers present again.
+              // With DontRemoveTrailer the removals above are skipped, so the trailers stay present;
+              // this also clears the static removal flags.
               if ( DontRemoveTrailer )
               {
                 removeTrailer1 = false;
                 removeTrailer2 = false;
-                if ( obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH1) )
-                  ((TPM_ORD_REQ_AUTH1)obj).Trailer1.Present = true;
-                if ( obj.GetType().BaseType == typeof(TPM_ORD_REQ_AUTH2) )
-                {
-                  ((TPM_ORD_REQ_AUTH2)obj).Trailer1.Present = true;
-                  ((TPM_ORD_REQ_AUTH2)obj).Trailer2.Present = true;
-                }
               }
 
 	      // Size must run after the trailer flags are settled, because it skips removed trailers.
