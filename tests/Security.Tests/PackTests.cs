@@ -44,6 +44,18 @@ namespace Security.Tests
         }
 
         [Fact]
+        public void DelegateBlob_KeepsWholeAreasUnderTheOwnerBlobTag()
+        {
+            Assert.Equal(new byte[] { 0x00, 0x2A }, Pack.ToBuffer(new TPM_DELEGATE_BLOB()).Take(2).ToArray());
+
+            byte[] blob = new byte[] { 0x00, 0x2A }.Concat(Pack.ToBuffer(new TPM_DELEGATE_PUBLIC())).Concat(Fill(0, 20))
+                .Concat(new byte[] { 0, 0, 0, 2, 1, 2, 0, 0, 0, 3, 3, 4, 5 }).ToArray();
+            TPM_DELEGATE_BLOB parsed = new TPM_DELEGATE_BLOB();
+            Assert.Equal(0u, Pack.ToObject(blob, parsed));
+            Assert.Equal(blob, Pack.ToBuffer(parsed));
+        }
+
+        [Fact]
         public void Response_IsParsedIntoFieldsOrReturnCode()
         {
             byte[] digest = Enumerable.Range(1, 20).Select(i => (byte)i).ToArray();

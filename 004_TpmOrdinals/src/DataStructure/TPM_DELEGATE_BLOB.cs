@@ -18,20 +18,16 @@ namespace TpmOrdinals.DataStructure
 		[Order(Order=3)]private TPM_DELEGATE_PUBLIC _pub;
 		[Order(Order=4)]private TPM_DIGEST _integrityDigest;
 		[Order(Order=5)]private uint 				_additionalSize;
-		/// <summary>
-		/// Declared as a single byte while _additionalSize is a uint.
-		/// </summary>
-		[Order(Order=6)]private byte 				_additionalArea;
+		[Order(Order=6)][Size(VariableSize = "_additionalSize")]private byte[] 				_additionalArea;
 		[Order(Order=7)]private uint 				_sensitiveSize;
-		[Order(Order=8)]private byte				_sensitiveArea;
+		[Order(Order=8)][Size(VariableSize = "_sensitiveSize")]private byte[]				_sensitiveArea;
 		#endregion
 
 
 		#region construction
 		public TPM_DELEGATE_BLOB()
 		{
-			// 0x0027 is written in directly rather than taken from TPM_TAG.
-			_tag = 0x0027;
+			_tag = (ushort)DataEnum.TPM_STRUCTURE_TAG._TPM_STRUCTURE_TAG.TPM_TAG_DELEGATE_OWNER_BLOB;
 			_pub = new TPM_DELEGATE_PUBLIC();
 			_integrityDigest = new TPM_DIGEST();
 		}
@@ -65,9 +61,9 @@ namespace TpmOrdinals.DataStructure
 				"Pub: " + _pub.ToString() + Common.NEW_LINE +
 				"Integrity Digest: " + _integrityDigest.ToString() + Common.NEW_LINE +
 				"Additional Size: " + Common.ValueOutput(_additionalSize) + Common.NEW_LINE +
-				"Additional Area: " + Common.ValueOutput(_additionalArea) + Common.NEW_LINE +
+				"Additional Area: " + HexEncoding.ToString(_additionalArea) + Common.NEW_LINE +
 				"Sensitive Size: " + Common.ValueOutput(_sensitiveSize) + Common.NEW_LINE +
-				"Sensitive Area: " + Common.ValueOutput(_sensitiveArea) + Common.NEW_LINE;
+				"Sensitive Area: " + HexEncoding.ToString(_sensitiveArea) + Common.NEW_LINE;
 		}
 		#endregion
 
@@ -111,7 +107,7 @@ namespace TpmOrdinals.DataStructure
 		/// <summary>
 		/// Get or set _additionalArea
 		/// </summary>
-		public byte AdditionalArea
+		public byte[] AdditionalArea
 		{
 			set{_additionalArea = value;}
 			get{return _additionalArea;}
@@ -129,7 +125,7 @@ namespace TpmOrdinals.DataStructure
 		/// <summary>
 		/// Get or set _sensitiveArea
 		/// </summary>
-		public byte SensitiveArea
+		public byte[] SensitiveArea
 		{
 			set{_sensitiveArea = value;}
 			get{return _sensitiveArea;}
