@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Runtime.Remoting;
@@ -75,6 +76,16 @@ namespace Security.Tests
             Assert.Equal(8, response.randomBytes.Length);
         }
 
+        /// <summary>Sends GetRandom from a longer buffer, naming the command's own length.</summary>
+        private static void AssertRandomFromLongerBuffer(TpmPipe pipe)
+        {
+            byte[] command = GetRandom();
+            byte[] received = new byte[TpmPipe.MAX_MESSAGE_SIZE];
+            uint length = (uint)received.Length;
+            Assert.Equal(0u, pipe.TransmitData(command.Concat(new byte[4]).ToArray(), (uint)command.Length, received, ref length));
+            AssertRandom(received.Take((int)length).ToArray());
+        }
+
         [Fact]
         public void TddlPipe_CarriesCommand()
         {
@@ -95,6 +106,7 @@ namespace Security.Tests
             TpmPipe pipe = TpmPipe.GetDirectPipe(DriverDirect.DRIVER_INTERFACE.TDDL, new string[] { null, null });
             Assert.Equal(0u, pipe.Open());
             AssertRandom(pipe.TransmitData(GetRandom()));
+            AssertRandomFromLongerBuffer(pipe);
             // The driver's cancel is reached; swtpm refuses it, which the pipe reports as 0x1087.
             Assert.Equal(0x1087u, pipe.Cancel());
             // Disposing closes the connection and forgets the pipe; a new one that was never opened
@@ -114,6 +126,7 @@ namespace Security.Tests
             {
                 Remote().Open();
                 AssertRandom(Remote().TransmitData(GetRandom()));
+                AssertRandomFromLongerBuffer(Remote());
             }
             finally
             {

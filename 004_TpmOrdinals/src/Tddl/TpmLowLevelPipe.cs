@@ -126,8 +126,12 @@ namespace TpmOrdinals.Tddl
         {
             // The driver works on a copy that it may replace through ref. Its contents are then
             // copied back, and Array.Copy throws if the driver's array is longer than received.
+            // The driver sends the whole array it gets, so only the command's TransmitBufLen bytes
+            // are passed.
+            byte[] command = new byte[TransmitBufLen];
+            Array.Copy(pTransmitBuf, command, TransmitBufLen);
             byte[] driverBuffer = (byte[]) received.Clone();
-            receivedLen = this._driver.sendOrd(pTransmitBuf, ref driverBuffer);
+            receivedLen = this._driver.sendOrd(command, ref driverBuffer);
             Array.Copy(driverBuffer, received, driverBuffer.Length);
 
             // The return code is always success, so driver failures show only as exceptions or in

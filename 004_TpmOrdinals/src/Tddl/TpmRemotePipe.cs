@@ -101,10 +101,12 @@ namespace TpmOrdinals.Tddl
 
         protected override uint InternalTransmitData(byte[] pTransmitBuf, uint TransmitBufLen, byte[] received, ref uint receivedLen)
         {
-            // Same copy-back as GetCapability. The whole pTransmitBuf is sent because
-            // TransmitBufLen is not forwarded, so any bytes past the command in that array go too.
+            // Same copy-back as GetCapability. The remote side sends the whole array it gets, so
+            // only the first TransmitBufLen bytes of pTransmitBuf are passed.
+            byte[] command = new byte[TransmitBufLen];
+            Array.Copy(pTransmitBuf, command, TransmitBufLen);
             byte[] remoteReceived = new byte[received.Length];
-            uint returnVal = _remoteAccess.Tddli_TransmitData(pTransmitBuf, ref remoteReceived, ref receivedLen);
+            uint returnVal = _remoteAccess.Tddli_TransmitData(command, ref remoteReceived, ref receivedLen);
             Array.Copy(remoteReceived, received, received.Length);
             return returnVal;
         }
