@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Net;
 using System.Reflection;
 using System.Web.Services;
 using System.Web.Services.Protocols;
@@ -32,6 +33,13 @@ namespace Security.Tests
         public void Fault(string reason)
         {
             new HttpEngine().InvokeEngine("Fault", new object[] { reason }, this);
+        }
+
+        [SoapDocumentMethod("urn:calc/Join", RequestNamespace = "urn:calc", ResponseNamespace = "urn:calc")]
+        [return: XmlElement("JoinResult")]
+        public int Join(string a)
+        {
+            return (int)new HttpEngine().InvokeEngine("Join", new object[] { a }, this)[0];
         }
 
         public int Mean(int a)
@@ -83,6 +91,13 @@ namespace Security.Tests
                 "<s:Envelope xmlns:s='http://schemas.xmlsoap.org/soap/envelope/'><s:Body>" +
                 "<Add xmlns='urn:calc'><a>1</a><b>2</b></Add></s:Body></s:Envelope>", "urn:calc/Add");
             Assert.Contains("AddResult>3</", reply);
+
+            // A manager built with another encoding writes the body in that encoding.
+            reply = new HttpManager("<?xml version='1.0' encoding='iso-8859-1'?>" +
+                "<s:Envelope xmlns:s='http://schemas.xmlsoap.org/soap/envelope/'><s:Body>" +
+                "<Join xmlns='urn:calc'><a>caf\u00e9</a></Join></s:Body></s:Envelope>", new Uri(_proxy.Url), null,
+                new CredentialCache(), System.Text.Encoding.GetEncoding("iso-8859-1"), "POST").Send();
+            Assert.Contains("JoinResult>caf\u00e9</", reply);
         }
 
         [Fact]
@@ -92,6 +107,9 @@ namespace Security.Tests
             var fault = Assert.IsType<SoapException>(e.InnerException);
             Assert.Equal("bad input", fault.Message);
             Assert.Equal(SoapException.ClientFaultCode, fault.Code);
+
+            // A result that does not read as the return type is an error, not a null result.
+            Assert.Throws<InvalidOperationException>(() => _proxy.Join("x"));
         }
 
         [Fact]

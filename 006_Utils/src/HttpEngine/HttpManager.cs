@@ -161,7 +161,7 @@ namespace Utils.HttpEngine
         public static string Send(string message, Uri url, X509CertificateCollection certificates, ICredentials credentials, System.Text.Encoding encoding, string method, IDictionary<string,string> headers)
         {
             System.Net.HttpWebRequest request = CreateRequest(url, certificates, credentials, encoding, method, headers);
-            using (System.Net.WebResponse response = SendRequest(request, message))
+            using (System.Net.WebResponse response = SendRequest(request, message, encoding))
             using (System.IO.StreamReader reader = new System.IO.StreamReader(response.GetResponseStream()))
             {
                 return reader.ReadToEnd();
@@ -207,16 +207,14 @@ namespace Utils.HttpEngine
             return request;
         }
 
-        private static System.Net.WebResponse SendRequest(System.Net.HttpWebRequest request, string StringRequest)
+        private static System.Net.WebResponse SendRequest(System.Net.HttpWebRequest request, string StringRequest, System.Text.Encoding encoding)
         {
             System.Net.WebResponse response = null;
             try
             {
                 System.IO.Stream RequestStream = request.GetRequestStream();
-                System.Text.UTF8Encoding UTF8 = new System.Text.UTF8Encoding();
-                // The body bytes are always UTF-8. The Encoding setting only chooses the charset
-                // labels sent with them.
-                byte[] bodyBytes = UTF8.GetBytes(StringRequest);
+                // The body bytes are written in the same encoding that the charset labels name.
+                byte[] bodyBytes = encoding.GetBytes(StringRequest);
                 RequestStream.Write(bodyBytes, 0, bodyBytes.Length);
                 RequestStream.Close();
 

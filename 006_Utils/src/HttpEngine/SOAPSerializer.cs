@@ -228,8 +228,8 @@ namespace Utils.HttpEngine
 
         /// <summary>
         /// Requires an XmlElementAttribute on the return value, whose ElementName is looked up in
-        /// the ResponseNamespace. A deserialization error is printed and the result becomes null.
-        /// The element is still removed, so the parameter loop does not see it.
+        /// the ResponseNamespace. A deserialization error is printed and thrown on. Otherwise the
+        /// element is removed, so the parameter loop does not see it.
         /// </summary>
         private static object ExtractResultValue
             ( System.Reflection.MethodInfo methodInfo,
@@ -256,6 +256,7 @@ namespace Utils.HttpEngine
             catch( System.Exception e)
             {
                 System.Console.WriteLine(e.Message);
+                throw;
             }
 
             body.RemoveChild( returnValueXml );
