@@ -10,7 +10,7 @@ namespace Utils.HttpEngine
         /// <summary>
         /// Holds xml serializers in a dictionary by full type name
         /// </summary>
-        public static Dictionary<string,XmlSerializer> _Sers = new Dictionary<string,XmlSerializer>();
+        public static System.Collections.Concurrent.ConcurrentDictionary<string,XmlSerializer> _Sers = new System.Collections.Concurrent.ConcurrentDictionary<string,XmlSerializer>();
 
         /// <summary>
         /// StringWriter reports UTF-16, so XmlSerializer writes this exact declaration.
@@ -35,6 +35,7 @@ namespace Utils.HttpEngine
             if (_Sers.ContainsKey(cacheKey))
                 return _Sers[cacheKey];
 
+            // The dictionary is a concurrent one, so the check above may run beside a write.
             // The check is repeated under the lock so two threads cannot both build a serializer
             // for one key. Caching matters because serializers built with overrides generate a new
             // assembly on each construction.
