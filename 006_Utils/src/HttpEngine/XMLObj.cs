@@ -1,6 +1,6 @@
 using System.Xml;
 using System.Xml.Serialization;
-using System.Collections.Generic;
+using System.Collections.Concurrent;
 using System.IO;
 
 namespace Utils.HttpEngine
@@ -10,7 +10,7 @@ namespace Utils.HttpEngine
         /// <summary>
         /// Holds xml serializers in a dictionary by full type name
         /// </summary>
-        public static System.Collections.Concurrent.ConcurrentDictionary<string,XmlSerializer> _Sers = new System.Collections.Concurrent.ConcurrentDictionary<string,XmlSerializer>();
+        public static ConcurrentDictionary<string,XmlSerializer> _Sers = new ConcurrentDictionary<string,XmlSerializer>();
 
         /// <summary>
         /// StringWriter reports UTF-16, so XmlSerializer writes this exact declaration.
